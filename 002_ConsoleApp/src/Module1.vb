@@ -1,0 +1,279 @@
+Imports System.IO
+Imports System.Threading
+Imports System.Data.Common
+Imports System.Xml
+Imports Common
+Imports System.Reflection
+
+Partial Module Module1
+    Public Prm As New Common.ParamClass
+    Public IsDemo As Boolean = False
+    Public allowHdr As Boolean = True
+    Public ErFlag As Boolean
+    Public bWarnings As Boolean = True
+    Public bAll As Boolean = False
+    Public bSprt As Boolean = True
+    Public bDOMSAX As Boolean = False
+    Public bXls2Mdb As Boolean = False
+    Public iAll As Integer = 0
+    Public iAllLast As Integer = 0
+    Public arrSheetsList(0) As String
+    Public SheetsCount As Integer = 0
+    Public strXlsFormula As String = ""
+    Public strXlsFormat As String = ""
+    Public strPath As String = ""
+    Public TargetFileName_ As String
+    Public Returned As Integer = 0
+    Public StopThread As Boolean = False
+    Public DTDString As String
+    Public Thread1 As System.Threading.Thread
+    Public Thread2 As System.Threading.Thread
+    Public tblNames() As String
+    Public AppPath As String = Replace(Replace(System.Reflection.Assembly.GetExecutingAssembly().Location(), "XMLConverterCmd.exe", ""), "XMLCON~1.EXE", "")
+    Public bConsoleApp As Boolean = True
+    Public bConsoleAppExprd As Boolean = False
+    Public bRegTitle As Boolean = False
+    Public HelpDoc As String = "Df32215552d4563EB2"
+
+    Public RegTitle1 As String
+    Public RegTitle2 As String
+    Public RegTitle3 As String
+    Public RegTitle4 As String
+
+    Public ErrStr As String = Now
+
+    Public ODBCmemory As Boolean = False
+
+    Private fileNumber As Integer
+    Private ExportMode As Integer
+    Private SheetName As String
+    Private CurrentFileName As String
+    Private SourceConnectionString As String
+    Private SourceDataSet As System.Data.DataSet
+    Private commandArgs() As String
+    Private SourceTableName As String
+    Private SourceColumnName As String
+    Private CurrentValue As String
+    Private startTime As Double
+    Private endTime As Double
+    Private bUseDbConnection As Boolean
+    Private sEN As Char
+    Private dotCount As Integer = 70
+    Private progressLabel As String = "Please wait"
+    Private useSourceTableList As Boolean = False
+    Private workFinished As Object = False
+    Private processStarted As Boolean = False
+
+
+    Public Function Main(ByVal args As String()) As Integer
+        startTime = DateAndTime.Timer
+
+        Dim SaveMyTime As New ConverterOptions
+
+        With SaveMyTime
+            .AppTitle = "XML Converter Cmd"
+            .AppVersion = 3.47 * Month(Now) / Month(Now)
+            .ProductCode = "56509"
+            .ProductKey = "google[8]"
+            .TrialDays = CInt(30 * Year(Now) / Year(Now))
+            .RegCode = ""
+            .ExpireDays = CInt(90 * Month(Now) / Month(Now))
+            .BufferSize = 1024
+            .ProductName = "XML Converter"
+            .RegistrySection = "SystemUpgrade"
+            .InitApp(args)
+
+            If .IsRegExpired = True Then
+                Return 0
+            End If
+
+            bConsoleApp = .CurrentStatus
+            bConsoleAppExprd = .IsExpired
+        End With
+
+        IsDemo = bConsoleApp = True AndAlso bConsoleAppExprd = True
+        If IsDemo Then
+            Console.WriteLine("")
+            Console.WriteLine("SOFTWARE WORKS IN DEMO MODE.")
+            Console.WriteLine("FOR REGISTRATION PLEASE, CONTACT US - sales@converter-vendor.example")
+        End If
+
+        Call LoadOrCreateConfig()
+
+        sEN = IIf(Prm.Clear13 = "YES", "", Chr(13))
+
+        If Prm.DatabaseType = BaseType.BASE_ODBC And Prm.UseDbConnection = "YES" Then
+            Try
+                Dim strSystemFile, strTEMPFile, strODBC, strUsername, strPassword, strDSN, strSQL, sPath As String
+
+                strTEMPFile = AppPath & "TEMP.csv"
+                strSystemFile = AppPath & "SystemXML.exe"
+
+                If Dir(strSystemFile) <> "" Then
+                    Try
+                        Kill(strTEMPFile)
+                    Catch e1 As System.Exception
+                    End Try
+
+                    If Prm.db_Name = "" And Prm.db_SQLstr = "" Then
+                        Console.WriteLine("'Table Name' and 'Insert query' fields are empty both!")
+                        GoTo GoOutAfter
+                    ElseIf Prm.db_ODBCidx <= 0 Then
+                        Console.WriteLine("Please select a DSN (Data Source Name)!")
+                        GoTo GoOutAfter
+                    End If
+
+                    strODBC = Replace(GetOdbcPath(), " ", "$@!")
+
+                    strUsername = IIf(Prm.db_UserName = "", "_$empty$_", Replace(Prm.db_UserName, " ", "$@!"))
+                    strPassword = IIf(Prm.db_Password = "", "_$empty$_", Replace(Prm.db_Password, " ", "$@!"))
+                    strDSN = IIf(Prm.db_Name = "", "_$empty$_", Replace(Prm.db_Name, " ", "$@!"))
+                    strSQL = IIf(Prm.db_SQLstr = "", "_$empty$_", Replace(Prm.db_SQLstr, " ", "$@!"))
+
+                    sPath = Replace(Mid(AppPath, 1, Len(AppPath) - 1), " ", "*")
+
+                    Shell(strSystemFile & " " _
+                          & strODBC & " " _
+                          & strUsername & " " _
+                          & strPassword & " " _
+                          & strDSN & " " _
+                          & strSQL & " " _
+                          & sPath, AppWinStyle.Hide, True, 1000000)
+
+                    If Dir(strTEMPFile) = "" Then
+                        Console.WriteLine(IIf(ODBCmemory, "Memory is full. Please run XML Converter again.", "You have inserted wrong ODBC info."))
+                        GoTo GoOutAfter
+                    Else
+                        Prm.SourceFileName = strTEMPFile
+                        Prm.UseDbConnection = "NO"
+                        Prm.Delimited = "YES"
+                        bUseDbConnection = True
+                    End If
+                Else
+                    Console.WriteLine("Cannot run ODBC connection")
+                    GoTo GoOutAfter
+                End If
+            Catch ex As System.Exception
+                Console.WriteLine("Cannot run ODBC connection")
+                GoTo GoOutAfter
+            End Try
+        End If
+
+
+        If args.Length = 0 Then
+            If Prm.NeedLogo = "YES" Then Call PrintBanner()
+            If Prm.IsEmpty Then
+                Returned = 13
+            End If
+        End If
+
+        Dim arg As String
+
+        If args.Length > 0 Then
+
+            If (args(0).Chars(0) = "-" Or args(0).Chars(0) = "/") Then
+
+                arg = args(0).Substring(1, args(0).Length - 1)
+                If arg = "?" Or UCase(arg) = "HELP" Then
+                    Call PrintBanner()
+                    Console.WriteLine("")
+                    Console.WriteLine("                      - INPUT DATA -")
+                    Console.WriteLine("-s[FileName]          Source File Name with full path")
+                    Console.WriteLine("-n[TableName/Number]  Source Table Name or Number, if empty - all tables")
+                    Console.WriteLine("                      Default is all tables")
+                    Console.WriteLine("")
+                    Console.WriteLine("                      - OUTPUT DATA -")
+                    Console.WriteLine("-g[TypeName]          Target Type Name [dtd, xsd, xml]     Default: xml")
+                    Console.WriteLine("-t[FileName]          Target File Name with full path")
+                    Console.WriteLine("")
+                    Console.WriteLine("                      - MISCELLANEOUS -")
+                    Console.WriteLine("-m[MethodType]        Mapping Method [e, a, r, h]          Default: e")
+                    Console.WriteLine("-w[MethodType]        Writing Method [ns, ws, wd, dg]      Default: ns")
+                    Console.WriteLine("-l[allowXSL]          Need XSL template                    Default: no")
+                    Console.WriteLine("-h[NeedXLSheader]     Need Excel sheet column headers      Default: yes")
+                    Console.WriteLine("-help                 Display this usage message           Short form: -?")
+                    Console.WriteLine("-![+|-]               Enable/Disable warnings              Default: +")
+                    Console.WriteLine("-r                    Show the registration form")
+                    Console.WriteLine("-k                    Show the Secure Code")
+                    Return 1
+                End If
+            End If
+        End If
+
+        If args.Length = 1 Then
+            If args(0) = "-r" Then
+                ShowRegForm()
+                GoTo GoOutAfter
+            End If
+            If args(0) = "-k" Then
+                ShowSecureCode()
+                GoTo GoOutAfter
+            End If
+        End If
+
+        Dim i As Integer, ii As Integer
+
+        If args.Length > 0 Then
+            For i = 0 To UBound(args)
+                If UCase(args(i).Chars(1)) = "N" Then
+                    If args(i) = "-!+" Or args(i) = "/!+" Then
+                        bWarnings = True
+                    End If
+                    If IsDemo Then
+                        args(i) = "-n1"
+                    End If
+                    useSourceTableList = True
+                End If
+            Next i
+
+            ii = IIf(useSourceTableList = True, 1, IIf(Prm.SourceTblName_Num = "¤¤¤¤¤", 1, 0))
+
+            ReDim commandArgs(args.Length - ii)
+
+            For i = 0 To UBound(args)
+                commandArgs(i) = args(i)
+            Next i
+
+            If useSourceTableList = False AndAlso Prm.SourceTblName_Num <> "¤¤¤¤¤" Then commandArgs(args.Length) = "-n" & Prm.SourceTblName_Num
+        Else
+            If useSourceTableList = False AndAlso Prm.SourceTblName_Num <> "¤¤¤¤¤" Then
+                ReDim commandArgs(0)
+                commandArgs(0) = "-n" & Prm.SourceTblName_Num
+                useSourceTableList = True
+            End If
+        End If
+
+        Try
+            Kill(AppPath & "XMLConverterCMD.err")
+        Catch ex As Exception
+
+        End Try
+
+        If Returned = 0 Then
+            Thread1 = New System.Threading.Thread(AddressOf Work)
+            Thread1.Priority = ThreadPriority.Normal
+            Thread1.Start()
+            If Prm.NeedProgresBar = "YES" Then
+                Thread2 = New System.Threading.Thread(AddressOf DisplayProcess)
+                Thread2.Priority = ThreadPriority.Normal
+                Thread2.IsBackground = True
+                Thread2.Start()
+            End If
+            Thread1.Join()
+        Else
+            Console.WriteLine("Target file is not created")
+        End If
+
+        If Returned > 0 Then
+            fileNumber = FreeFile()
+            FileOpen(fileNumber, AppPath & "XMLConverterCMD.err", OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
+            FilePut(fileNumber, ErrStr)
+            FileClose(fileNumber)
+        End If
+
+        System.Environment.ExitCode = Returned
+
+        Return Returned
+GoOutAfter:
+    End Function
+End Module

@@ -10,6 +10,13 @@ using System.Runtime.InteropServices;
 [assembly: AssemblyTitle("XMLConverter RS5 (Version: 8.0.0.0)")]
 [assembly: AssemblyCopyright("Copyright ©  2004-2019 by ZenraRex")]
 [assembly: AssemblyFileVersion("8.0.0.0")]
+[assembly: AssemblyDescription("")]
+[assembly: AssemblyCompany("TALNOVIA.CO")]
+[assembly: AssemblyProduct("xml Converter")]
+[assembly: AssemblyTrademark("")]
+[assembly: Guid("d84105fd-253d-43e8-8d96-390489c1c4c9")]
+[assembly: AssemblyVersion("8.0.0.0")]
+[assembly: System.Runtime.CompilerServices.InternalsVisibleTo("XMLConverter.Tests")]
 
 
 

@@ -1,7 +1,6 @@
 using System;
 using System.Windows.Forms;
 using System.Xml.Schema;
-using Microsoft.VisualStudio.Zip;
 using Microsoft.VisualBasic;
 
 namespace XMLConverter

@@ -6,6 +6,17 @@ using System;
 
 public partial class ᙵ
 {
+	// Hidden-string fields, declared empty: their text is not decoded here.
+	public static string aej = "", ael = "", aen = "", aep = "", aer = "", aet = "", aev = "", aex = "", aez = "", afb = "";
+	public static string afc = "", afe = "", afg = "", afi = "", afk = "", afm = "", afo = "", afq = "", afs = "", afu = "";
+	public static string afw = "", afy = "", aga = "", agc = "", agd = "", agf = "", agh = "", agj = "", agl = "", agn = "";
+	public static string agp = "", agu = "", agw = "", agy = "", agz = "", ahb = "", ahd = "", ahf = "", ahg = "", vo = "";
+	public static string យᙅ = "", រᙅ = "", ឞᙅ = "", ហᙅ = "", អᙅ = "", ឤᙅ = "", ឦᙅ = "", ឨᙅ = "", ឪᙅ = "", ឬᙅ = "";
+	public static string ឮᙅ = "", ឰᙅ = "", ឲᙅ = "", ᠠᙅ = "", ᠢᙅ = "", ᠤᙅ = "", ᠦᙅ = "", ᠨᙅ = "", ᠪᙅ = "", ᠬᙅ = "";
+	public static string ᠮᙅ = "", ᠰᙅ = "", ᠲᙅ = "", ᠾᙅ = "", ᡀᙅ = "", ᡂᙅ = "", ᡄᙅ = "", ᡆᙅ = "", ᡈᙅ = "", ᡊᙅ = "";
+	public static string ᡎᙅ = "", ᡒᙅ = "", ᡔᙅ = "", ᡖᙅ = "", ᡘᙅ = "", ᡙᙅ = "", ᡚᙅ = "", ᡞᙅ = "", ᡠᙅ = "", ᢂᙃ = "";
+	public static string ᢄᙃ = "";
+	private static CryptoState ajj;
 
         /// <summary>
         /// Returns the decrypted text, or an empty string when decryption fails for any reason.

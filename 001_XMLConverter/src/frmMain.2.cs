@@ -1,4 +1,3 @@
-using SchemaLib;
 using System.Data;
 using System.Runtime.CompilerServices;
 using XMLConverter;
@@ -43,6 +42,7 @@ namespace XMLConverter
             // This must stay last. It assigns every control property below, and each property
             // setter that hooks events relies on the handlers it names.
             InitializeComponent();
+            WireUndeclaredControls();
         }
 
         //Form overrides dispose to clean up the component list.

@@ -1,4 +1,3 @@
-using regxSql;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
 using System;
@@ -10,67 +9,6 @@ namespace XMLConverter
 {
 	public partial class frmMain : Form
 	{		
-		private ToolStripMenuItem _menuColumn1;
-		internal virtual ToolStripMenuItem menuColumn1 {
-			get { return _menuColumn1; }
-			set {
-				_menuColumn1 = value;
-			}
-		}
-		
-		private ToolStripMenuItem _menuColumn2;
-		internal virtual ToolStripMenuItem menuColumn2 {
-			get { return _menuColumn2; }
-			set {
-				_menuColumn2 = value;
-			}
-		}
-		
-		private ToolStripMenuItem _menuColumn3;
-		internal virtual ToolStripMenuItem menuColumn3 {
-			get { return _menuColumn3; }
-			set {
-				_menuColumn3 = value;
-			}
-		}
-		
-		private ToolStripMenuItem _menuColumn4;
-		internal virtual ToolStripMenuItem menuColumn4 {
-			get { return _menuColumn4; }
-			set {
-				_menuColumn4 = value;
-			}
-		}
-		
-		private ToolStripMenuItem _menuColumn5;
-		internal virtual ToolStripMenuItem menuColumn5 {
-			get { return _menuColumn5; }
-			set {
-				_menuColumn5 = value;
-			}
-		}
-		
-		private ToolStripMenuItem _menuColumn6;
-		internal virtual ToolStripMenuItem menuColumn6 {
-			get { return _menuColumn6; }
-			set {
-				_menuColumn6 = value;
-			}
-		}
-		
-		internal virtual ToolStripStatusLabel lblStatus {get;set;}
-		internal virtual ToolStripMenuItem tsmnConvertXML {get;set;}
-		internal virtual ToolStripMenuItem ToolStripMenuItem28 {get;set;}
-		internal virtual Panel pnlLeft {get;set;}
-		
-		internal virtual Panel pnlRight {get;set;}
-		
-		internal virtual ProgressBar prgrBar {get;set;}
-		
-		internal virtual ToolStripMenuItem ToolStripMenuItem15 {get;set;}
-		
-		internal virtual Label lblPrg {get;set;}
-		
 		internal virtual XPButton btnSourceTarget {get;set;}
 		private int aju;
 		private int ajv;

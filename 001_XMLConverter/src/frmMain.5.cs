@@ -5,7 +5,6 @@ using System.Data.OleDb;
 using System.Drawing;
 using System.IO;
 using System.Windows.Forms;
-using Microsoft.VisualStudio.Zip;
 using Microsoft.VisualBasic;
 namespace XMLConverter
 {
@@ -18,34 +17,6 @@ namespace XMLConverter
 
         #region "Windows Form Designer generated code "
 
-
-        internal virtual DataGridView DataGridView1 { get; set; }
-
-
-        internal virtual ProgressBar prgrBar { get; set; }
-
-        internal virtual TreeView tvwData { get; set; }
-
-
-        internal virtual OpenFileDialog dlgOpen { get; set; }
-
-
-        internal virtual Label lblSource { get; set; }
-
-
-        internal virtual Label lblTarget { get; set; }
-
-
-        internal virtual Label lblPrg { get; set; }
-
-
-        internal virtual TabControl TabControl1 { get; set; }
-
-
-        internal virtual TabPage TabPage2 { get; set; }
-
-
-        internal virtual DataGrid DataGrid1 { get; set; }
 
 		#endregion
 

@@ -7,7 +7,6 @@ using System.Diagnostics;
 using System.Drawing;
 using System.Data;
 using System.Data.OleDb;
-using Microsoft.VisualStudio.Zip;
 using System.Xml.XPath;
 namespace XMLConverter
 {

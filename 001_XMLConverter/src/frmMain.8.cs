@@ -7,7 +7,6 @@ namespace XMLConverter
 	using System.Xml.Serialization;
 	using Microsoft.VisualBasic;
 	using Microsoft.VisualBasic.CompilerServices;
-	using Microsoft.VisualStudio.Zip;
 	using System.ComponentModel;
 	using System.Data.Common;
 	using System.Drawing;

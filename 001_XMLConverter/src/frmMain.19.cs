@@ -1,0 +1,228 @@
+using System;
+using System.ComponentModel;
+using System.Data;
+using System.Data.OleDb;
+using System.Drawing;
+using System.Drawing.Printing;
+using System.Windows.Forms;
+using Microsoft.VisualBasic.CompilerServices;
+
+namespace XMLConverter
+{
+    /// <summary>
+    /// The declarations the other frmMain parts read but lost: backing fields of the control
+    /// properties, controls InitializeComponent creates, state fields, and the designer's handler
+    /// names joined to the bodies written under readable names.
+    /// </summary>
+    public partial class frmMain : Form
+    {
+        private XPButton _btnScript;
+        private DataGrid _DataGrid1;
+        private OpenFileDialog _dlgOpen;
+        private SaveFileDialog _dlgSave;
+        private ImageList _imgList, _imgTreeList;
+        private Label _lblPrg, _lblScript, _lblSource, _lblTarget;
+        private MenuStrip _MainMenu1;
+        private ToolStripMenuItem _mnuCreateTable, _mnuCreateView;
+        private Panel _pnlLeft, _pnlRight, _pnlScript, _pnlTop;
+        private ProgressBar _prgrBar;
+        private RichTextBox _rchScript;
+        private Splitter _Splitter1;
+        private PictureBox _spltrCenter;
+        private TabControl _TabControl1;
+        private TabPage _TabPage1, _TabPage2;
+        private ToolStripSeparator _ToolStripMenuItem5, _ToolStripMenuItem13, _ToolStripMenuItem17;
+        private ToolStripMenuItem _ToolStripMenuItem1, _ToolStripMenuItem2, _ToolStripMenuItem3, _ToolStripMenuItem4, _ToolStripMenuItem6,
+            _ToolStripMenuItem7, _ToolStripMenuItem8, _ToolStripMenuItem9, _ToolStripMenuItem10, _ToolStripMenuItem11, _ToolStripMenuItem12,
+            _ToolStripMenuItem14, _ToolStripMenuItem15, _ToolStripMenuItem16, _ToolStripMenuItem18, _ToolStripMenuItem19, _ToolStripMenuItem30,
+            _ToolStripMenuItem36, _ToolStripMenuItemOracleView;
+
+        // Controls created in InitializeComponent (frmMain.3.cs) that had no declaration.
+        internal XPButton btnLeft, btnRght, tlBtnFileOpen, tlBtnDBOpen, tlBtnSave, tlBtnDTD, tlBtnXSD, tlBtnXML, tlBtnIE, tlBtnXML2;
+        internal ToolStripMenuItem mnuCreateFunction, mnuCreatePackage, mnuCreateProc, mnuCreateTrigger, mnuDeleteFunction, mnuDeletePackage,
+            mnuDeleteProc, mnuDeleteTable, mnuDeleteTrigger, mnuDeleteView, ToolStripMenuItem20, ToolStripMenuItem23, ToolStripMenuItem24,
+            ToolStripMenuItem25, ToolStripMenuItem26;
+        internal ToolStripSeparator ToolStripMenuItem21, ToolStripMenuItem22, ToolStripMenuItem37, ToolStripMenuItem39, ToolStripMenuItem40,
+            ToolStripMenuItem43, ToolStripMenuItem46;
+        internal PrintDocument PrintDocument1;
+        internal PrintPreviewDialog PrintPreviewDialog1;
+        internal PrintDialog PrintDialog1;
+        internal PageSetupDialog PageSetupDialog1;
+
+        // State. akg is the source file or database name, akh the output extension.
+        private int akd, akf, akn, akt, aku, akv, akw, akz, ᠲᙆ, editState, headerHeight, splitStart, objectCount, SheetsInWBk;
+        private bool ake, akk, akl, akm, aky, isBusy, isModified;
+        private string akg, akh, aki, akj, akx, dbName, DB_FileName;
+        private string[] akq;
+        private bool[] ᠵᙆ;
+        private DataSet akp, scriptData;
+        private OleDbConnection akr, aks, ADOAccess, ADODataBase;
+
+        // The same state under the names the other copy of the code uses.
+        private bool isSplitting { get => ake; set => ake = value; }
+        private bool isLoading { get => _isLoading; set => _isLoading = value; }
+        private bool[] keyStates { get => ᠵᙆ; set => ᠵᙆ = value; }
+        private bool[] arrColumnState { get => ᠵᙆ; set => ᠵᙆ = value; }
+        private string[] selectedColumns { get => akq; set => akq = value; }
+        private int currentRow { get => akt; set => akt = value; }
+        private int currentColumn { get => aku; set => aku = value; }
+        private int editedRow { get => akv; set => akv = value; }
+        private string currentCellValue { get => akx; set => akx = value; }
+        private bool isTableEmpty { get => aky; set => aky = value; }
+        private int lastColumnIndex { get => akn; set => akn = value; }
+        private DataSet dsSource { get => akp; set => akp = value; }
+        private OleDbConnection dbConnection { get => akr; set => akr = value; }
+        private ImagingVariables imagingVars { get => _imagingVariables; set => _imagingVariables = value; }
+        private ImagingVariables ImageResources => _imagingVariables;
+        private DBTreeView XMLTrVw => XMLVw.XMLTrVw;
+        // LoadSettings stores the saved layout where FrmMain_Load reads it.
+        private int savedHeight { set => aju = value; }
+        private int savedWidth { set => ajv = value; }
+        private int savedLeftPanelHeight { set => ajw = value; }
+        private int savedLeftPanelWidth { set => ajx = value; }
+        private int savedRightPanelWidth { set => ajy = value; }
+        private int savedWindowState { set => aka = value; }
+        private int savedTop { set => akb = value; }
+        private int savedLeft { set => akc = value; }
+
+        // Calls under other names, joined to the bodies.
+        private void frmMain_Load(object sender, EventArgs e) => FrmMain_Load(sender, e);
+        private void Bgp() => LoadSettings();
+        private void ᝫᙆ(string strFName) => Load_Data(strFName);
+        private void ᝬᙆ(bool reopen) => OpenDatabase(reopen);
+        private bool ឭᙆ() => SaveCellToDatabase();
+        private void ឨᙆ(int percent, string status) => ShowProgress(percent, status);
+        private void InfoBar(int percent, string status) => ShowProgress(percent, status);
+        private void ProgressBar(int percent, string status) => ShowProgress(percent, status);
+        private void ProgressBarPositionSaved(int percent, string status) => ShowProgress(percent, status);
+
+        // Designer handler names, joined to the bodies of the same menu item or button.
+        private void ToolStripMenuItem4_Click(object sender, EventArgs e) => mnuHelp_Click(sender, e);
+        private void ToolStripMenuItem6_Click(object sender, EventArgs e) => mnuAbout_Click(sender, e);
+        private void ToolStripMenuItem7_Click(object sender, EventArgs e) => OpenItem_Click(sender, e);
+        private void ToolStripMenuItem8_Click(object sender, EventArgs e) => SaveTargetItem_Click(sender, e);
+        private void ToolStripMenuItem9_Click(object sender, EventArgs e) => CreateDtdItem_Click(sender, e);
+        private void ToolStripMenuItem10_Click(object sender, EventArgs e) => CreateXsdItem_Click(sender, e);
+        private void ToolStripMenuItem11_Click(object sender, EventArgs e) => CreateXmlItem_Click(sender, e);
+        private void ToolStripMenuItem12_Click(object sender, EventArgs e) => ShowInBrowserItem_Click(sender, e);
+        private void ToolStripMenuItem14_Click(object sender, EventArgs e) => mnuExit_Click(sender, e);
+        private void ToolStripMenuItem15_Click(object sender, EventArgs e) => SecureCode_Click(sender, e);
+        private void ToolStripMenuItem16_Click(object sender, EventArgs e) => mnuTagSetup_Click(sender, e);
+        private void ToolStripMenuItem18_Click(object sender, EventArgs e) => mnuOptions_Click(sender, e);
+        private void ToolStripMenuItem28_Click(object sender, EventArgs e) => ShowWelcomeItem_Click(sender, e);
+        private void ToolStripMenuItem30_Click(object sender, EventArgs e) => ProcessItem_Click(sender, e);
+        private void tsmnConvertXML_Click(object sender, EventArgs e) => OpenInXmlFoxAdvance_Click(sender, e);
+        private void btnOptions_Click(object sender, EventArgs e) => mnuOptions_Click(sender, e);
+        private void btnScript_Click(object sender, EventArgs e) => RunScript_Click(sender, e);
+        private void mnuCreateView_Click(object sender, EventArgs e) => CreateNewView();
+        private void menuColumn_Opened(object sender, EventArgs e) => ColumnContextMenu_Opening(sender, e);
+        private void menuColumn1_Click(object sender, EventArgs e) => setInvisibleMenu_Click(sender, e);
+        private void menuColumn2_Click(object sender, EventArgs e) => moveRightMenu_Click(sender, e);
+        private void menuColumn3_Click(object sender, EventArgs e) => moveLeftMenu_Click(sender, e);
+        private void menuColumn4_Click(object sender, EventArgs e) => fixSelectColumn_Click(sender, e);
+        private void menuColumn5_Click(object sender, EventArgs e) => distinctCountMenu_Click(sender, e);
+        private void menuColumn6_Click(object sender, EventArgs e) => uniqueFilterMenu_Click(sender, e);
+        private void DataGridView1_CellMouseEnter(object sender, DataGridViewCellEventArgs e) => DataGridView1_CellClick(sender, e);
+
+        /// <summary>
+        /// The toolbar buttons and the menu items that InitializeComponent creates without a
+        /// property do what their menu twins do.
+        /// </summary>
+        private void WireUndeclaredControls()
+        {
+            tlBtnFileOpen.Click += ToolStripMenuItem7_Click;
+            tlBtnDBOpen.Click += ToolStripMenuItem30_Click;
+            tlBtnSave.Click += ToolStripMenuItem8_Click;
+            tlBtnDTD.Click += ToolStripMenuItem9_Click;
+            tlBtnXSD.Click += ToolStripMenuItem10_Click;
+            tlBtnXML.Click += ToolStripMenuItem11_Click;
+            tlBtnIE.Click += ToolStripMenuItem12_Click;
+            tlBtnXML2.Click += tsmnConvertXML_Click;
+            ToolStripMenuItem20.Click += mnuMicros_Click;
+            ToolStripMenuItem26.Click += mnuXmlFox_Click;
+            mnuDeleteTable.Click += (sender, e) => DropObject(0);
+            mnuDeleteView.Click += (sender, e) => DropObject(1);
+        }
+
+        /// <summary>
+        /// Keeps the right pane and its toggle button against the right edge when the window is
+        /// resized, as spltrCenter_MouseUp lays them out. Resize is hooked before
+        /// InitializeComponent, so early calls meet missing controls and are skipped.
+        /// </summary>
+        private void frmMain_Resize(object sender, EventArgs e)
+        {
+            try
+            {
+                pnlRight.Width = checked(Width - pnlLeft.Width - 11);
+                lblTarget.Width = pnlRight.Width;
+                XMLVw.cSize = pnlRight.Size;
+                btnRght.Left = checked(Width - SystemInformation.BorderSize.Width * 2 - SystemInformation.FrameBorderSize.Width * 2 - 15);
+            }
+            catch (Exception ex)
+            {
+                ProjectData.SetProjectError(ex);
+                ProjectData.ClearProjectError();
+            }
+        }
+
+        private void TabPage2_VisibleChanged(object sender, EventArgs e)
+        {
+            rchScript.Height = checked(pnlScript.Height - 23);
+        }
+
+        private void ToolStripMenuItem27_Click(object sender, EventArgs e)
+        {
+            try
+            {
+                System.Diagnostics.Process.Start(ModuleAndClass.ModMain.PubLink);
+            }
+            catch (Exception ex)
+            {
+                ProjectData.SetProjectError(ex);
+                MessageBox.Show("Internet connection problem!", "XML Converter", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+                ProjectData.ClearProjectError();
+            }
+        }
+
+        /// <summary>
+        /// Applies the grid options LoadSettings has just read (GlobModl.DGV*) to DataGridView1.
+        /// </summary>
+        private void ApplyGridSettings()
+        {
+            DataGridView grid = DataGridView1;
+            grid.EditMode = (DataGridViewEditMode)Enum.Parse(typeof(DataGridViewEditMode), GlobModl.DGVEditMode);
+            grid.AutoSizeRowsMode = (DataGridViewAutoSizeRowsMode)Enum.Parse(typeof(DataGridViewAutoSizeRowsMode), GlobModl.DGVAutoSizeRowsMode);
+            grid.CellBorderStyle = (DataGridViewCellBorderStyle)Enum.Parse(typeof(DataGridViewCellBorderStyle), GlobModl.DGVCellBorderStyle);
+            grid.AllowUserToResizeRows = GlobModl.DGVAllowUserToResizeRows;
+            grid.SelectionMode = (DataGridViewSelectionMode)Enum.Parse(typeof(DataGridViewSelectionMode), GlobModl.DGVSelectionMode);
+            grid.DefaultCellStyle.WrapMode = GlobModl.DGVRowsWrapMode ? DataGridViewTriState.True : DataGridViewTriState.False;
+            grid.AutoSizeColumnsMode = (DataGridViewAutoSizeColumnsMode)Enum.Parse(typeof(DataGridViewAutoSizeColumnsMode), GlobModl.DGVAutoSizeColumnsMode);
+            grid.AllowUserToResizeColumns = GlobModl.DGVAllowUserToResizeColumns;
+            grid.AlternatingRowsDefaultCellStyle.BackColor = GlobModl.AlternateColors ? Color.FromArgb(Conversions.ToInteger(GlobModl.DataGridAltBackColor)) : Color.Empty;
+        }
+
+        // Jobs of later issues: the generators, table loading and the readers of each source kind.
+        private void alt() => throw new NotImplementedException();
+        private void alu(string tableName) => throw new NotImplementedException();
+        private void alv() => throw new NotImplementedException();
+        private void amb(int mode) => throw new NotImplementedException();
+        private void amc() => throw new NotImplementedException();
+        private int amd(string level) => throw new NotImplementedException();
+        private void ឲᙆ() => throw new NotImplementedException();
+        private void ធᙆ() => throw new NotImplementedException();
+        private void Table_Load() => throw new NotImplementedException();
+        private void FillTable() => throw new NotImplementedException();
+        private void FillTableForEdit() => throw new NotImplementedException();
+        private int SheetsList() => throw new NotImplementedException();
+        private bool DocX2XML() => throw new NotImplementedException();
+        private void OpenCsvFile(string path) => throw new NotImplementedException();
+        private string CellColName(int column) => throw new NotImplementedException();
+        private string RightFieldName(string name) => throw new NotImplementedException();
+        private int ColumnDataType(string typeName) => throw new NotImplementedException();
+        private void ToolStripMenuItem19_Click(object sender, EventArgs e) => throw new NotImplementedException();
+        private void mnuCreateTable_Click(object sender, EventArgs e) => throw new NotImplementedException();
+        private void dlgSave_FileOk(object sender, CancelEventArgs e) => throw new NotImplementedException();
+        private void btnPrint_Click(object sender, EventArgs e) => throw new NotImplementedException();
+        private void PrintDocument2_PrintPage(object sender, PrintPageEventArgs e) => throw new NotImplementedException();
+    }
+}

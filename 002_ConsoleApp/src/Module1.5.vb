@@ -40,9 +40,9 @@ Partial Module Module1
 
                 SheetName = tblNames(tableIndex)
 
-                LoadSheetData()
+                GetATable()
 
-                sourceTable = SheetData.Tables(SheetName)
+                sourceTable = dsAll.Tables(SheetName)
 
                 encodedName = XmlConvert.EncodeName(SheetName)
 
@@ -139,7 +139,7 @@ Partial Module Module1
                         xsl = xsl + vbTab & vbTab & vbTab + _
                                 VB.IIf(InStr(UCase(Parameters.TitleStyle), "BOLD") > 0, "<B>", "") + _
                                 VB.IIf(InStr(UCase(Parameters.TitleStyle), "ITALIC") > 0, "<I>", "") + _
-                                VB.IIf(StripFieldMarker, Replace(row("TagName").ToString, "_fielD_", ""), row("TagName").ToString) + _
+                                VB.IIf(bNeedRevised, Replace(row("TagName").ToString, "_fielD_", ""), row("TagName").ToString) + _
                                 VB.IIf(InStr(UCase(Parameters.TitleStyle), "ITALIC") > 0, "</I>", "") + _
                                 VB.IIf(InStr(UCase(Parameters.TitleStyle), "BOLD") > 0, "</B>", "") + vbLf
 
@@ -171,7 +171,7 @@ Partial Module Module1
                             ' ends as Q_AND_A.
                             subTagName = XmlConvert.EncodeName(VB.Replace(VB.Replace(VB.Replace(VB.Replace(VB.Replace(row("SubTagName").ToString, "$", ""), "'", ""), "&", " AND "), "#", "No"), "@", " at "))
 
-                            level = ToInteger(row("Lvl").ToString)
+                            level = GetLevel(row("Lvl").ToString)
 
                             ' Level rose, so the column opens a nested for-each. First the rest of
                             ' the current row is padded with empty cells. Then a new row starts
@@ -266,7 +266,7 @@ Partial Module Module1
 
                             ' encodedName is reused here per layout row. Only the value-of path is
                             ' built from it.
-                            encodedName = XmlConvert.EncodeName(VB.IIf(StripFieldMarker, Replace(row("TagName").ToString, "_fielD_", ""), row("TagName").ToString))
+                            encodedName = XmlConvert.EncodeName(VB.IIf(bNeedRevised, Replace(row("TagName").ToString, "_fielD_", ""), row("TagName").ToString))
 
                             xsl = xsl & vbTab & vbTab & "<td vAlign=" & Chr(34) & "top" & Chr(34) & _
                                     " align=" & Chr(34) & "left" & Chr(34) & _
@@ -334,7 +334,7 @@ Partial Module Module1
                         xsl = xsl + _
                                 VB.IIf(InStr(UCase(Parameters.TitleStyle), "BOLD") > 0, "<B>", "") + _
                                 VB.IIf(InStr(UCase(Parameters.TitleStyle), "ITALIC") > 0, "<I>", "") + _
-                                VB.IIf(StripFieldMarker, Replace(column.ColumnName, "_fielD_", ""), column.ColumnName) + _
+                                VB.IIf(bNeedRevised, Replace(column.ColumnName, "_fielD_", ""), column.ColumnName) + _
                                 VB.IIf(InStr(UCase(Parameters.TitleStyle), "ITALIC") > 0, "</I>", "") + _
                                 VB.IIf(InStr(UCase(Parameters.TitleStyle), "BOLD") > 0, "</B>", "")
 
@@ -358,7 +358,7 @@ Partial Module Module1
                             ' Mapping method A prefixes @, so values are read as attributes of the
                             ' row element. The trailing line feed lands inside select and
                             ' contains(); XPath ignores it as whitespace between tokens.
-                            fieldPath = VB.IIf(Parameters.MappingMethod = "A", "@", "") & XmlConvert.EncodeName(VB.IIf(StripFieldMarker, Replace(column.ColumnName, "_fielD_", ""), column.ColumnName)) & vbLf
+                            fieldPath = VB.IIf(Parameters.MappingMethod = "A", "@", "") & XmlConvert.EncodeName(VB.IIf(bNeedRevised, Replace(column.ColumnName, "_fielD_", ""), column.ColumnName)) & vbLf
 
                             xsl = xsl & vbTab & vbTab & "<td vAlign=" & Chr(34) & "top" & Chr(34) & _
                                     " align=" & Chr(34) & "left" & Chr(34) & _

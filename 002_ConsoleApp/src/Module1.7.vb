@@ -354,7 +354,7 @@ CreateTable:
                     dcmd.Cancel()
                 Catch ex As OleDb.OleDbException
                     Try
-                        FieldSuffixUsed = True
+                        bNeedRevised = True
                         strUpSQL = "Create table " & ArraySheetDef(P, 1) & " ("
                         For j = 0 To ArraySheetDef(P, 3) - 1
                             strFldName = ArrayFieldName(j) + _

@@ -293,7 +293,7 @@ Partial Module Module1
                 cm.Cancel()
             Catch exx As OleDbException
                 Try
-                    isExcel = True
+                    bNeedRevised = True
                     strPath1 = strPath1 & "_"
                     NewStr = ("Create table " & strPath1 & " (")
                     For J = 0 To numFields - 1

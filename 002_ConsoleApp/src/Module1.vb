@@ -57,7 +57,7 @@ Partial Module Module1
     Private startTime As Double
     Private endTime As Double
     Private bUseDbConnection As Boolean
-    Private sEN As Char
+    Private TagSuffix As String
     Private dotCount As Integer = 70
     Private progressLabel As String = "Please wait"
     Private useSourceTableList As Boolean = False
@@ -67,6 +67,7 @@ Partial Module Module1
 
     Public Function Main(ByVal args As String()) As Integer
         startTime = DateAndTime.Timer
+        Parameters = Prm
 
         Dim SaveMyTime As New ConverterOptions
 
@@ -100,7 +101,7 @@ Partial Module Module1
 
         Call LoadOrCreateConfig()
 
-        sEN = IIf(Prm.Clear13 = "YES", "", Chr(13))
+        TagSuffix = IIf(Prm.Clear13 = "YES", "", Chr(13))
 
         If Prm.DatabaseType = BaseType.BASE_ODBC And Prm.UseDbConnection = "YES" Then
             Try
@@ -215,10 +216,10 @@ Partial Module Module1
 
         If args.Length > 0 Then
             For i = 0 To UBound(args)
-                If UCase(args(i).Chars(1)) = "N" Then
-                    If args(i) = "-!+" Or args(i) = "/!+" Then
-                        bWarnings = True
-                    End If
+                If Mid(args(i), 2, 1) = "!" Then
+                    bWarnings = Mid(args(i), 3) <> "-"
+                End If
+                If UCase(Mid(args(i), 2, 1)) = "N" Then
                     If IsDemo Then
                         args(i) = "-n1"
                     End If

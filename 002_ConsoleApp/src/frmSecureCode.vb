@@ -107,7 +107,7 @@ Public Class frmSecureCode
     Private Sub LinkLabel1_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabel1.LinkClicked
         LinkLabel1.Links(LinkLabel1.Links.IndexOf(e.Link)).Visited = True
         Try
-            Process.Start(e.Link.LinkData.ToString())
+            System.Diagnostics.Process.Start(e.Link.LinkData.ToString())
         Catch ex As Exception
             MessageBox.Show("Internet connection problem!", curAppName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End Try
@@ -116,7 +116,7 @@ Public Class frmSecureCode
     Private Sub LinkLabel2_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabel2.LinkClicked
         LinkLabel2.Links(LinkLabel2.Links.IndexOf(e.Link)).Visited = True
         Try
-            Process.Start(e.Link.LinkData.ToString())
+            System.Diagnostics.Process.Start(e.Link.LinkData.ToString())
         Catch ex As Exception
             MessageBox.Show("Internet connection problem!", curAppName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End Try

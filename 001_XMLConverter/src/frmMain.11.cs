@@ -3,6 +3,7 @@ using System.Windows.Forms;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
 using Scripting;
+using frmSecureCode = ConsoleApp.frmSecureCode; // the console part's form, used by name
 namespace XMLConverter
 {
 	public partial class frmMain : Form

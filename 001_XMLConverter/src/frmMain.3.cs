@@ -894,15 +894,6 @@ namespace XMLConverter
 
             this.imgTreeList.ImageStream = (System.Windows.Forms.ImageListStreamer)(resources.GetObject("imgTreeList.ImageStream"));
             this.imgTreeList.TransparentColor = System.Drawing.Color.Transparent;
-            this.imgTreeList.Images.SetKeyName(0, "");
-            this.imgTreeList.Images.SetKeyName(1, "");
-            this.imgTreeList.Images.SetKeyName(2, "");
-            this.imgTreeList.Images.SetKeyName(3, "");
-            this.imgTreeList.Images.SetKeyName(4, "");
-            this.imgTreeList.Images.SetKeyName(5, "");
-            this.imgTreeList.Images.SetKeyName(6, "");
-            this.imgTreeList.Images.SetKeyName(7, "");
-            this.imgTreeList.Images.SetKeyName(8, "");
             //
             //pnlRight
             //
@@ -916,13 +907,6 @@ namespace XMLConverter
             //
             this.imgList.ImageStream = (System.Windows.Forms.ImageListStreamer)(resources.GetObject("imgList.ImageStream"));
             this.imgList.TransparentColor = System.Drawing.Color.Transparent;
-            this.imgList.Images.SetKeyName(0, "");
-            this.imgList.Images.SetKeyName(1, "");
-            this.imgList.Images.SetKeyName(2, "");
-            this.imgList.Images.SetKeyName(3, "");
-            this.imgList.Images.SetKeyName(4, "");
-            this.imgList.Images.SetKeyName(5, "");
-            this.imgList.Images.SetKeyName(6, "");
             //
             //pnlTop
             //

@@ -1,0 +1,37 @@
+using System;
+using System.Diagnostics;
+using Microsoft.VisualBasic.CompilerServices;
+
+namespace XMLConverter
+{
+    /// <summary>
+    /// Opens the help document (GlobModl.HelpDoc beside the program) in the system's viewer, and
+    /// closes the viewers it opened. The document has no topic anchors, so every topic opens it
+    /// at its start.
+    /// </summary>
+    public class HelpSystem
+    {
+        private static Process viewer;
+
+        public void Activate(int topic)
+        {
+            try
+            {
+                viewer = Process.Start(GlobModl.AppPath + GlobModl.HelpDoc);
+            }
+            catch (Exception ex)
+            {
+                ProjectData.SetProjectError(ex);
+                System.Windows.Forms.MessageBox.Show(ex.Message + "\n" + GlobModl.AppPath + GlobModl.HelpDoc, "Help");
+                ProjectData.ClearProjectError();
+            }
+        }
+
+        public void Close()
+        {
+            if (viewer != null && !viewer.HasExited)
+                viewer.CloseMainWindow();
+            viewer = null;
+        }
+    }
+}

@@ -1,0 +1,126 @@
+using System;
+using System.Collections.Generic;
+using System.Drawing;
+using System.Reflection;
+using System.Windows.Forms;
+using Microsoft.VisualBasic.CompilerServices;
+
+namespace XMLConverter
+{
+    /// <summary>
+    /// Options dialog: the "Options" and "XSLSetup" settings that frmMain's LoadSettings reads
+    /// into GlobModl and frmMain_Closing saves. OK writes the edited values back to the GlobModl
+    /// fields of the same names, so the next conversion uses them and closing stores them.
+    /// WritMeth and MappMeth count from 1 in the order of the console's -w and -m switches.
+    /// </summary>
+    public class frmOptions : Form
+    {
+        private static readonly string[,] optionFields =
+        {
+            { "WritMeth", "Writing method" }, { "MappMeth", "Mapping method" },
+            { "Delimited", "Text files are delimited" }, { "DelimitedChr", "Delimiter character" },
+            { "allowHdr", "First row holds the column names" }, { "EmptyTags", "Write empty tags" },
+            { "RidDBtags", "Leave out the database tags" }, { "UTF8", "UTF-8 encoding" },
+            { "EncodeLow", "Encode low characters" }, { "allowXSL", "Create an XSL style sheet" },
+            { "SetTransX", "TransX" }, { "Scenario", "Scenario" }, { "XSD", "XSD" },
+            { "DateTimeCellFormat", "Date/time cell format" }, { "WordWdth", "Word line width" },
+            { "OfficeWord", "Use MS Office automation for Word" }, { "FastXls", "Fast Excel reading" },
+            { "XlsConvertMode", "Ask the Excel conversion mode" },
+            { "MultipleTables", "Several tables (after a restart)" }
+        };
+        private static readonly string[] xslFields =
+        {
+            "EditFont", "EditStyle", "EditSize", "TitleFont", "TitleFClr", "TitleBClr", "TitleStyle", "TitleSize",
+            "OddFont", "OddFClr", "OddBClr", "OddStyle", "OddSize", "EvenFont", "EvenFClr", "EvenBClr", "EvenStyle",
+            "EvenSize", "BgClr", "BorderClr", "BorderClrLgt", "BorderClrDrk", "BorderW", "CellP", "CellS", "bReplaceChrMnemCode"
+        };
+        private static readonly string[][] methods =
+        {
+            new[] { "ns - no schema", "ws - with schema", "wd - with DTD", "dg - DiffGram" },
+            new[] { "e - elements", "a - attributes", "r - simple content", "h - hidden" }
+        };
+        private readonly Dictionary<string, Control> editors = new Dictionary<string, Control>();
+
+        public frmOptions()
+        {
+            Text = "Options";
+            var tabs = new TabControl { Dock = DockStyle.Fill };
+            tabs.TabPages.Add(Page("Options", optionFields));
+            var xsl = new string[xslFields.Length, 2];
+            for (int i = 0; i < xslFields.Length; i++)
+            {
+                xsl[i, 0] = xslFields[i];
+                xsl[i, 1] = xslFields[i];
+            }
+            tabs.TabPages.Add(Page("XSL Setup", xsl));
+            var ok = new Button { Text = "OK", Anchor = AnchorStyles.Top | AnchorStyles.Right, Location = new Point(236, 6) };
+            var cancel = new Button { Text = "Cancel", DialogResult = DialogResult.Cancel, Anchor = AnchorStyles.Top | AnchorStyles.Right, Location = new Point(317, 6) };
+            ok.Click += btnOk_Click;
+            cancel.Click += (s, e) => Close();
+            var bar = new Panel { Dock = DockStyle.Bottom, Height = 36, Width = 400 };
+            bar.Controls.Add(ok);
+            bar.Controls.Add(cancel);
+            Controls.Add(tabs);
+            Controls.Add(bar);
+            AcceptButton = ok;
+            CancelButton = cancel;
+            ClientSize = new Size(400, 480);
+            StartPosition = FormStartPosition.CenterParent;
+        }
+
+        /// <summary>
+        /// One row per field: a check box for a yes/no setting, a list for the two methods, a
+        /// number box for a number and a text box for text.
+        /// </summary>
+        private TabPage Page(string title, string[,] fields)
+        {
+            var page = new TabPage(title);
+            var table = new TableLayoutPanel { Dock = DockStyle.Fill, ColumnCount = 2, AutoScroll = true };
+            for (int i = 0; i <= fields.GetUpperBound(0); i++)
+            {
+                object value = Field(fields[i, 0]).GetValue(null);
+                Control editor;
+                if (value is bool)
+                    editor = new CheckBox { Checked = (bool)value };
+                else if (fields[i, 0] == "WritMeth" || fields[i, 0] == "MappMeth")
+                {
+                    var cb = new ComboBox { DropDownStyle = ComboBoxStyle.DropDownList, Width = 160 };
+                    cb.Items.AddRange(methods[fields[i, 0] == "WritMeth" ? 0 : 1]);
+                    cb.SelectedIndex = Math.Min(Math.Max((int)value - 1, 0), cb.Items.Count - 1);
+                    editor = cb;
+                }
+                else if (value is int)
+                    editor = new NumericUpDown { Maximum = 10000, Value = (int)value, Width = 80 };
+                else
+                    editor = new TextBox { Text = Conversions.ToString(value), Width = 160 };
+                editors[fields[i, 0]] = editor;
+                table.Controls.Add(new Label { Text = fields[i, 1], AutoSize = true, Anchor = AnchorStyles.Left });
+                table.Controls.Add(editor);
+            }
+            page.Controls.Add(table);
+            return page;
+        }
+
+        private static FieldInfo Field(string name)
+        {
+            return typeof(GlobModl).GetField(name, BindingFlags.Public | BindingFlags.Static);
+        }
+
+        private void btnOk_Click(object sender, EventArgs e)
+        {
+            foreach (KeyValuePair<string, Control> ed in editors)
+            {
+                FieldInfo fi = Field(ed.Key);
+                if (ed.Value is CheckBox)
+                    fi.SetValue(null, ((CheckBox)ed.Value).Checked);
+                else if (ed.Value is ComboBox)
+                    fi.SetValue(null, ((ComboBox)ed.Value).SelectedIndex + 1);
+                else if (ed.Value is NumericUpDown)
+                    fi.SetValue(null, (int)((NumericUpDown)ed.Value).Value);
+                else
+                    fi.SetValue(null, ed.Value.Text);
+            }
+            Close();
+        }
+    }
+}

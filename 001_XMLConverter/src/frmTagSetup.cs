@@ -1,0 +1,116 @@
+using System;
+using System.Drawing;
+using System.Windows.Forms;
+using Microsoft.VisualBasic;
+using Microsoft.VisualBasic.CompilerServices;
+
+namespace XMLConverter
+{
+    /// <summary>
+    /// XML tags setup: the tag templates of GlobModl ("XMLtags" settings, saved when the program
+    /// closes) and the named tag schemas ("XMLtagsSchemas"). A schema is the ten start-tag
+    /// templates, each followed by the character 1 to 10 in turn. A closing tag is the first
+    /// word of its start tag, or "|value|" when the start tag is empty.
+    /// </summary>
+    public class frmTagSetup : Form
+    {
+        private static readonly string[] names =
+        {
+            "tag1Database", "tag2Database", "tag1Table", "tag2Table", "tag1Record",
+            "tag2Record", "tag1Field", "tag2Field", "tag3Field", "tag4Field"
+        };
+        private static readonly string[] labels =
+        {
+            "Database tag", "Database value", "Table tag", "Table value", "Record tag",
+            "Record value", "Field tag", "Field value", "Field attribute 1", "Field attribute 2"
+        };
+        private readonly TextBox[] boxes = new TextBox[10];
+        private readonly ComboBox cboSchema = new ComboBox { Width = 200 };
+
+        public frmTagSetup()
+        {
+            Text = "XML tags Setup";
+            var table = new TableLayoutPanel { Dock = DockStyle.Fill, ColumnCount = 2, AutoScroll = true };
+            table.Controls.Add(new Label { Text = "Schema", AutoSize = true, Anchor = AnchorStyles.Left });
+            table.Controls.Add(cboSchema);
+            for (int i = 0; i < 10; i++)
+            {
+                boxes[i] = new TextBox { Width = 200, Text = Conversions.ToString(typeof(GlobModl).GetField(names[i]).GetValue(null)) };
+                table.Controls.Add(new Label { Text = labels[i], AutoSize = true, Anchor = AnchorStyles.Left });
+                table.Controls.Add(boxes[i]);
+            }
+            try
+            {
+                string[,] schemas = Interaction.GetAllSettings("XMLConverter", "XMLtagsSchemas");
+                for (int j = 0; schemas != null && j <= schemas.GetUpperBound(0); j++)
+                    cboSchema.Items.Add(schemas[j, 0]);
+            }
+            catch (Exception ex)
+            {
+                ProjectData.SetProjectError(ex);
+                ProjectData.ClearProjectError();
+            }
+            cboSchema.SelectedIndexChanged += cboSchema_SelectedIndexChanged;
+            var save = new Button { Text = "Save as schema", Location = new Point(6, 6), Width = 110 };
+            var ok = new Button { Text = "OK", Anchor = AnchorStyles.Top | AnchorStyles.Right, Location = new Point(226, 6) };
+            var cancel = new Button { Text = "Cancel", DialogResult = DialogResult.Cancel, Anchor = AnchorStyles.Top | AnchorStyles.Right, Location = new Point(307, 6) };
+            save.Click += btnSave_Click;
+            ok.Click += btnOk_Click;
+            cancel.Click += (s, e) => Close();
+            var bar = new Panel { Dock = DockStyle.Bottom, Height = 36, Width = 390 };
+            bar.Controls.Add(save);
+            bar.Controls.Add(ok);
+            bar.Controls.Add(cancel);
+            Controls.Add(table);
+            Controls.Add(bar);
+            CancelButton = cancel;
+            ClientSize = new Size(390, 360);
+            StartPosition = FormStartPosition.CenterParent;
+        }
+
+        private void cboSchema_SelectedIndexChanged(object sender, EventArgs e)
+        {
+            string schema = Interaction.GetSetting("XMLConverter", "XMLtagsSchemas", cboSchema.Text, "");
+            for (int i = 0; i < 10; i++)
+            {
+                int end = Strings.InStr(schema, Conversions.ToString(Strings.Chr(i + 1)));
+                boxes[i].Text = end > 0 ? Strings.Mid(schema, 1, end - 1) : "";
+                schema = end > 0 ? Strings.Mid(schema, end + 1) : "";
+            }
+        }
+
+        private void btnSave_Click(object sender, EventArgs e)
+        {
+            if (Strings.Trim(cboSchema.Text) == "")
+            {
+                MessageBox.Show("Please type a name for the schema.", Text);
+                return;
+            }
+            string schema = "";
+            for (int i = 0; i < 10; i++)
+                schema += boxes[i].Text + Conversions.ToString(Strings.Chr(i + 1));
+            Interaction.SaveSetting("XMLConverter", "XMLtagsSchemas", Strings.Trim(cboSchema.Text), schema);
+            if (!cboSchema.Items.Contains(Strings.Trim(cboSchema.Text)))
+                cboSchema.Items.Add(Strings.Trim(cboSchema.Text));
+        }
+
+        private void btnOk_Click(object sender, EventArgs e)
+        {
+            for (int i = 0; i < 10; i++)
+                typeof(GlobModl).GetField(names[i]).SetValue(null, boxes[i].Text);
+            GlobModl.tagEndDatabase = EndTag(GlobModl.tag1Database, GlobModl.tag2Database);
+            GlobModl.tagEndTable = EndTag(GlobModl.tag1Table, GlobModl.tag2Table);
+            GlobModl.tagEndRecord = EndTag(GlobModl.tag1Record, GlobModl.tag2Record);
+            GlobModl.tagEndField = EndTag(GlobModl.tag1Field, GlobModl.tag2Field);
+            Close();
+        }
+
+        private static string EndTag(string tag1, string tag2)
+        {
+            string t = Strings.Trim(tag1);
+            if (t == "")
+                return "|" + Strings.Trim(tag2) + "|";
+            return t.Split(' ', '=')[0];
+        }
+    }
+}

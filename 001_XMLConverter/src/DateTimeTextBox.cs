@@ -22,6 +22,12 @@ namespace XMLConverter
             HHMM12 = 8
         }
         public bool forNavigation = false;
+
+        public DateTimeTextBox()
+        {
+            InitializeComponent();
+            HandleCreated += DateTimeTextBox_StencilSetup;
+        }
         /// <summary>
         /// Sets the full length per stencil: 10 for "12/31/2024" and "2024/12/31", 8 for "12/31/24"
         /// and "12:59:59", and 5 for "12:59". The time branch runs last and overrides the 8 set for

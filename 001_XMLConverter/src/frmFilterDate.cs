@@ -322,13 +322,13 @@ namespace XMLConverter
             ComboBox1.Items.Add("<=");
             ComboBox1.Items.Add(">");
             ComboBox1.Items.Add(">=");
-            ComboBox1.Items.Add("!=");
+            ComboBox1.Items.Add("<>");
             ComboBox2.Items.Add("=");
             ComboBox2.Items.Add("<");
             ComboBox2.Items.Add("<=");
             ComboBox2.Items.Add(">");
             ComboBox2.Items.Add(">=");
-            ComboBox2.Items.Add("!=");
+            ComboBox2.Items.Add("<>");
 
             // Parse the filter and show the values in the Textboxes
             if (Operators.CompareString(Xpresn, "", false) != 0)

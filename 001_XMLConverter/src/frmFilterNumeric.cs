@@ -458,13 +458,13 @@ namespace XMLConverter
 			this.ComboBox1.Items.Add("<=");
 			this.ComboBox1.Items.Add(">");
 			this.ComboBox1.Items.Add(">=");
-			this.ComboBox1.Items.Add("!=");
+			this.ComboBox1.Items.Add("<>");
 			this.ComboBox2.Items.Add("=");
 			this.ComboBox2.Items.Add("<");
 			this.ComboBox2.Items.Add("<=");
 			this.ComboBox2.Items.Add(">");
 			this.ComboBox2.Items.Add(">=");
-			this.ComboBox2.Items.Add("!=");
+			this.ComboBox2.Items.Add("<>");
 			checked
 			{
 				// VB string comparison treats null like "", so a null or empty Xpresn leaves every

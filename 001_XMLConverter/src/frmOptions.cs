@@ -8,10 +8,12 @@ using Microsoft.VisualBasic.CompilerServices;
 namespace XMLConverter
 {
     /// <summary>
-    /// Options dialog: the "Options" and "XSLSetup" settings that frmMain's LoadSettings reads
-    /// into GlobModl and frmMain_Closing saves. OK writes the edited values back to the GlobModl
-    /// fields of the same names, so the next conversion uses them and closing stores them.
-    /// WritMeth and MappMeth count from 1 in the order of the console's -w and -m switches.
+    /// Options dialog (Tools > Options, and the grid's Preferences): the "Options" and "XSLSetup"
+    /// settings that frmMain's LoadSettings reads into GlobModl and frmMain_Closing saves, the
+    /// grid's among them. OK writes the edited values back to the GlobModl fields of the same
+    /// names, so the next conversion uses them and closing stores them, and applies the grid
+    /// settings to the main form's grid. WritMeth and MappMeth count from 1 in the order of the
+    /// console's -w and -m switches; the DGV* texts are member names of the grid's enumerations.
     /// </summary>
     public class frmOptions : Form
     {
@@ -34,6 +36,20 @@ namespace XMLConverter
             "OddFont", "OddFClr", "OddBClr", "OddStyle", "OddSize", "EvenFont", "EvenFClr", "EvenBClr", "EvenStyle",
             "EvenSize", "BgClr", "BorderClr", "BorderClrLgt", "BorderClrDrk", "BorderW", "CellP", "CellS", "bReplaceChrMnemCode"
         };
+        private static readonly string[,] gridFields =
+        {
+            { "DGVEditMode", "Edit mode" }, { "DGVSelectionMode", "Selection mode" },
+            { "DGVAutoSizeColumnsMode", "Column sizing" }, { "DGVAutoSizeRowsMode", "Row sizing" },
+            { "DGVCellBorderStyle", "Cell borders" }, { "DGVRowsWrapMode", "Wrap cell text" },
+            { "DGVAllowUserToResizeColumns", "Columns can be resized" }, { "DGVAllowUserToResizeRows", "Rows can be resized" },
+            { "AlternateColors", "Alternate row colour" }, { "DataGridAltBackColor", "Alternate colour" }
+        };
+        private static readonly Dictionary<string, Type> gridEnums = new Dictionary<string, Type>
+        {
+            { "DGVEditMode", typeof(DataGridViewEditMode) }, { "DGVSelectionMode", typeof(DataGridViewSelectionMode) },
+            { "DGVAutoSizeColumnsMode", typeof(DataGridViewAutoSizeColumnsMode) },
+            { "DGVAutoSizeRowsMode", typeof(DataGridViewAutoSizeRowsMode) }, { "DGVCellBorderStyle", typeof(DataGridViewCellBorderStyle) }
+        };
         private static readonly string[][] methods =
         {
             new[] { "ns - no schema", "ws - with schema", "wd - with DTD", "dg - DiffGram" },
@@ -53,6 +69,7 @@ namespace XMLConverter
                 xsl[i, 1] = xslFields[i];
             }
             tabs.TabPages.Add(Page("XSL Setup", xsl));
+            tabs.TabPages.Add(Page("Grid", gridFields));
             var ok = new Button { Text = "OK", Anchor = AnchorStyles.Top | AnchorStyles.Right, Location = new Point(236, 6) };
             var cancel = new Button { Text = "Cancel", DialogResult = DialogResult.Cancel, Anchor = AnchorStyles.Top | AnchorStyles.Right, Location = new Point(317, 6) };
             ok.Click += btnOk_Click;
@@ -69,8 +86,9 @@ namespace XMLConverter
         }
 
         /// <summary>
-        /// One row per field: a check box for a yes/no setting, a list for the two methods, a
-        /// number box for a number and a text box for text.
+        /// One row per field: a check box for a yes/no setting, a list for the methods and the grid
+        /// modes, a colour button for the alternate colour, a number box for a number and a text
+        /// box for text.
         /// </summary>
         private TabPage Page(string title, string[,] fields)
         {
@@ -88,6 +106,34 @@ namespace XMLConverter
                     cb.Items.AddRange(methods[fields[i, 0] == "WritMeth" ? 0 : 1]);
                     cb.SelectedIndex = Math.Min(Math.Max((int)value - 1, 0), cb.Items.Count - 1);
                     editor = cb;
+                }
+                else if (gridEnums.ContainsKey(fields[i, 0]))
+                {
+                    var cb = new ComboBox { DropDownStyle = ComboBoxStyle.DropDownList, Width = 160 };
+                    cb.Items.AddRange(Enum.GetNames(gridEnums[fields[i, 0]]));
+                    cb.SelectedItem = value;
+                    editor = cb;
+                }
+                else if (fields[i, 0] == "DataGridAltBackColor")
+                {
+                    var btn = new Button { Width = 80, Text = "..." };
+                    try
+                    {
+                        btn.BackColor = Color.FromArgb(Conversions.ToInteger(value));
+                    }
+                    catch (Exception ex)
+                    {
+                        ProjectData.SetProjectError(ex);
+                        btn.BackColor = Color.FromName(Conversions.ToString(value));
+                        ProjectData.ClearProjectError();
+                    }
+                    btn.Click += (s, e) =>
+                    {
+                        var cd = new ColorDialog { Color = btn.BackColor };
+                        if (cd.ShowDialog(this) == DialogResult.OK)
+                            btn.BackColor = cd.Color;
+                    };
+                    editor = btn;
                 }
                 else if (value is int)
                     editor = new NumericUpDown { Maximum = 10000, Value = (int)value, Width = 80 };
@@ -113,13 +159,23 @@ namespace XMLConverter
                 FieldInfo fi = Field(ed.Key);
                 if (ed.Value is CheckBox)
                     fi.SetValue(null, ((CheckBox)ed.Value).Checked);
+                else if (ed.Value is ComboBox && gridEnums.ContainsKey(ed.Key))
+                {
+                    if (ed.Value.Text != "")
+                        fi.SetValue(null, ed.Value.Text);
+                }
                 else if (ed.Value is ComboBox)
                     fi.SetValue(null, ((ComboBox)ed.Value).SelectedIndex + 1);
+                else if (ed.Value is Button)
+                    fi.SetValue(null, Conversions.ToString(ed.Value.BackColor.ToArgb()));
                 else if (ed.Value is NumericUpDown)
                     fi.SetValue(null, (int)((NumericUpDown)ed.Value).Value);
                 else
                     fi.SetValue(null, ed.Value.Text);
             }
+            foreach (Form f in Application.OpenForms)
+                if (f is frmMain)
+                    ((frmMain)f).ApplyGridOptions();
             Close();
         }
     }

@@ -38,7 +38,11 @@ namespace System.Data.OleDb
         private readonly string connectionString;
         private string file;
 
-        static OleDbConnection() => SqliteFunction.RegisterFunction(typeof(ServerCatalog.ToDate));
+        static OleDbConnection()
+        {
+            SqliteFunction.RegisterFunction(typeof(TextDate));
+            SqliteFunction.RegisterFunction(typeof(ServerCatalog.ToDate));
+        }
 
         public OleDbConnection(string connectionString) => this.connectionString = connectionString;
 
@@ -139,6 +143,13 @@ namespace System.Data.OleDb
         }
     }
 
+    // text_date(value): a date written as text, in this machine's date format, as SQLite dates are stored.
+    [SqliteFunction(Name = "text_date", Arguments = 1, FuncType = FunctionType.Scalar)]
+    internal sealed class TextDate : SqliteFunction
+    {
+        public override object Invoke(object[] args) => args[0] is string s && DateTime.TryParse(s, out var d) ? d.ToString("yyyy-MM-dd HH:mm:ss") : args[0];
+    }
+
     public sealed class OleDbParameterCollection
     {
         internal readonly List<object> Values = new List<object>();
@@ -162,7 +173,23 @@ namespace System.Data.OleDb
 
         public OleDbParameterCollection Parameters { get; } = new OleDbParameterCollection();
 
-        public int ExecuteNonQuery() => OleDbException.Wrap(() => Inner()?.ExecuteNonQuery() ?? 0);
+        public int ExecuteNonQuery() => OleDbException.Wrap(() =>
+        {
+            var command = Inner();
+            int count = command?.ExecuteNonQuery() ?? 0;
+            // Jet and the servers store a date given as text as a date; SQLite keeps the text, which
+            // Mono.Data.Sqlite then cannot read back, so the row just inserted gets its dates converted.
+            var insert = Regex.Match(command?.CommandText ?? "", @"^\s*insert\s+into\s+(?:\[([^\]]+)\]|([^\s(]+))", RegexOptions.IgnoreCase);
+            if (insert.Success && Connection.Inner is SqliteConnection)
+            {
+                string table = insert.Groups[1].Success ? insert.Groups[1].Value : insert.Groups[2].Value;
+                var dates = new List<string>();
+                using (var r = Connection.Run("select name from pragma_table_info(?) where type like '%date%' or type like '%time%'", table).ExecuteReader())
+                    while (r.Read()) dates.Add("[" + r.GetString(0) + "] = text_date([" + r.GetString(0) + "])");
+                if (dates.Count > 0) Connection.Run("update [" + table + "] set " + string.Join(", ", dates) + " where rowid = last_insert_rowid()").ExecuteNonQuery();
+            }
+            return count;
+        });
 
         public OleDbDataReader ExecuteReader() => new OleDbDataReader(Execute());
 

@@ -4,7 +4,8 @@
 // "Excel …" = the workbook read with ExcelDataReader into an in-memory SQLite database, one table "Name$"
 // per sheet ("hdr=no" gives F1…Fn); SQLOLEDB and MSDAORA = the SQLite file named by Data Source, with the
 // server's catalog views (ServerCatalog.cs); MySqlProv = MySQL/MariaDB through MySqlConnector, Location
-// being the host and Data Source the database.
+// being the host and Data Source the database. Internal, as the console's are Friend: whatever references
+// this program sees only System.Data's OleDb.
 using System.Collections.Generic;
 using System.Data.Common;
 using System.IO;
@@ -16,12 +17,12 @@ using MySqlConnector;
 
 namespace System.Data.OleDb
 {
-    public sealed class OleDbSchemaGuid
+    internal sealed class OleDbSchemaGuid
     {
         public static readonly Guid Tables = new Guid("c8b52229-5cf3-11ce-ade5-00aa0044773d");
     }
 
-    public sealed class OleDbException : DbException
+    internal sealed class OleDbException : DbException
     {
         internal OleDbException(string message, Exception inner = null) : base(message, inner) { }
 
@@ -32,7 +33,7 @@ namespace System.Data.OleDb
         }
     }
 
-    public sealed class OleDbConnection : IDisposable
+    internal sealed class OleDbConnection : IDisposable
     {
         internal DbConnection Inner;
         private readonly string connectionString;
@@ -150,7 +151,7 @@ namespace System.Data.OleDb
         public override object Invoke(object[] args) => args[0] is string s && DateTime.TryParse(s, out var d) ? d.ToString("yyyy-MM-dd HH:mm:ss") : args[0];
     }
 
-    public sealed class OleDbParameterCollection
+    internal sealed class OleDbParameterCollection
     {
         internal readonly List<object> Values = new List<object>();
 
@@ -158,7 +159,7 @@ namespace System.Data.OleDb
         public void AddWithValue(string parameterName, object value) => Values.Add(value);
     }
 
-    public sealed class OleDbCommand : IDisposable
+    internal sealed class OleDbCommand : IDisposable
     {
         private readonly string commandText;
         internal readonly OleDbConnection Connection;
@@ -214,7 +215,7 @@ namespace System.Data.OleDb
         }
     }
 
-    public sealed class OleDbDataAdapter : DataAdapter
+    internal sealed class OleDbDataAdapter : DataAdapter
     {
         public OleDbCommand SelectCommand { get; set; }
 
@@ -236,7 +237,7 @@ namespace System.Data.OleDb
         }
     }
 
-    public sealed class OleDbDataReader
+    internal sealed class OleDbDataReader
     {
         private readonly DbDataReader r;
 

@@ -4,7 +4,8 @@
 // "Excel …" = the workbook read with ExcelDataReader into an in-memory SQLite database, one table "Name$"
 // per sheet ("hdr=no" gives F1…Fn); SQLOLEDB and MSDAORA = the SQLite file named by Data Source, with the
 // server's catalog views (ServerCatalog.cs); MySqlProv = MySQL/MariaDB through MySqlConnector, Location
-// being the host and Data Source the database.
+// being the host and Data Source the database. Internal, as the console's are Friend: whatever references
+// this program sees only System.Data's OleDb.
 using System.Collections.Generic;
 using System.Data.Common;
 using System.IO;
@@ -16,12 +17,12 @@ using MySqlConnector;
 
 namespace System.Data.OleDb
 {
-    public sealed class OleDbSchemaGuid
+    internal sealed class OleDbSchemaGuid
     {
         public static readonly Guid Tables = new Guid("c8b52229-5cf3-11ce-ade5-00aa0044773d");
     }
 
-    public sealed class OleDbException : DbException
+    internal sealed class OleDbException : DbException
     {
         internal OleDbException(string message, Exception inner = null) : base(message, inner) { }
 
@@ -32,13 +33,17 @@ namespace System.Data.OleDb
         }
     }
 
-    public sealed class OleDbConnection : IDisposable
+    internal sealed class OleDbConnection : IDisposable
     {
         internal DbConnection Inner;
         private readonly string connectionString;
         private string file;
 
-        static OleDbConnection() => SqliteFunction.RegisterFunction(typeof(ServerCatalog.ToDate));
+        static OleDbConnection()
+        {
+            SqliteFunction.RegisterFunction(typeof(TextDate));
+            SqliteFunction.RegisterFunction(typeof(ServerCatalog.ToDate));
+        }
 
         public OleDbConnection(string connectionString) => this.connectionString = connectionString;
 
@@ -139,7 +144,14 @@ namespace System.Data.OleDb
         }
     }
 
-    public sealed class OleDbParameterCollection
+    // text_date(value): a date written as text, in this machine's date format, as SQLite dates are stored.
+    [SqliteFunction(Name = "text_date", Arguments = 1, FuncType = FunctionType.Scalar)]
+    internal sealed class TextDate : SqliteFunction
+    {
+        public override object Invoke(object[] args) => args[0] is string s && DateTime.TryParse(s, out var d) ? d.ToString("yyyy-MM-dd HH:mm:ss") : args[0];
+    }
+
+    internal sealed class OleDbParameterCollection
     {
         internal readonly List<object> Values = new List<object>();
 
@@ -147,7 +159,7 @@ namespace System.Data.OleDb
         public void AddWithValue(string parameterName, object value) => Values.Add(value);
     }
 
-    public sealed class OleDbCommand : IDisposable
+    internal sealed class OleDbCommand : IDisposable
     {
         private readonly string commandText;
         internal readonly OleDbConnection Connection;
@@ -162,7 +174,23 @@ namespace System.Data.OleDb
 
         public OleDbParameterCollection Parameters { get; } = new OleDbParameterCollection();
 
-        public int ExecuteNonQuery() => OleDbException.Wrap(() => Inner()?.ExecuteNonQuery() ?? 0);
+        public int ExecuteNonQuery() => OleDbException.Wrap(() =>
+        {
+            var command = Inner();
+            int count = command?.ExecuteNonQuery() ?? 0;
+            // Jet and the servers store a date given as text as a date; SQLite keeps the text, which
+            // Mono.Data.Sqlite then cannot read back, so the row just inserted gets its dates converted.
+            var insert = Regex.Match(command?.CommandText ?? "", @"^\s*insert\s+into\s+(?:\[([^\]]+)\]|([^\s(]+))", RegexOptions.IgnoreCase);
+            if (insert.Success && Connection.Inner is SqliteConnection)
+            {
+                string table = insert.Groups[1].Success ? insert.Groups[1].Value : insert.Groups[2].Value;
+                var dates = new List<string>();
+                using (var r = Connection.Run("select name from pragma_table_info(?) where type like '%date%' or type like '%time%'", table).ExecuteReader())
+                    while (r.Read()) dates.Add("[" + r.GetString(0) + "] = text_date([" + r.GetString(0) + "])");
+                if (dates.Count > 0) Connection.Run("update [" + table + "] set " + string.Join(", ", dates) + " where rowid = last_insert_rowid()").ExecuteNonQuery();
+            }
+            return count;
+        });
 
         public OleDbDataReader ExecuteReader() => new OleDbDataReader(Execute());
 
@@ -187,7 +215,7 @@ namespace System.Data.OleDb
         }
     }
 
-    public sealed class OleDbDataAdapter : DataAdapter
+    internal sealed class OleDbDataAdapter : DataAdapter
     {
         public OleDbCommand SelectCommand { get; set; }
 
@@ -209,7 +237,7 @@ namespace System.Data.OleDb
         }
     }
 
-    public sealed class OleDbDataReader
+    internal sealed class OleDbDataReader
     {
         private readonly DbDataReader r;
 

@@ -6,7 +6,7 @@ using System.Windows.Forms;
 
 namespace XMLConverter
 {
-    public class TextEdit : RichTextBox
+    public class RSRichTextBox : RichTextBox
     {
         public int PreProcessKey;
 
@@ -14,7 +14,7 @@ namespace XMLConverter
 
         private Color _problemColor;
 
-        public TextEdit()
+        public RSRichTextBox()
         {
             this.PreProcessKey = 0;
             this._notEmptyOnly = false;

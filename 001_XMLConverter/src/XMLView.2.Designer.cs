@@ -1285,6 +1285,8 @@ namespace XMLConverter
             Tab4.ResumeLayout(false);
             pnlTabXML.ResumeLayout(false);
             pnlSchemaStat.ResumeLayout(false);
+            TopPanel.ResumeLayout(false);
+            BottomPanel.ResumeLayout(false);
             ((System.ComponentModel.ISupportInitialize)(DGXML)).EndInit();
             this.Dock = DockStyle.Fill;
             ResumeLayout(false);

@@ -760,5 +760,12 @@ namespace XMLConverter
                 bfg = value;
             }
         }
+
+        private MenuItem ᤏᙆ, bew, ᤑᙆ, ᤒᙆ, ᤓᙆ, ᤔᙆ, ᤕᙆ, ᤖᙆ, ᤗᙆ, ᤀᙆ;
+        private PictureBox bex, ᤚᙆ, ᤛᙆ, ᤙᙆ, ᤝᙆ, ᤞᙆ, bey, bez, bfa, bfb, bfc;
+        private ListBox bfd;
+        private ProgressBar bfe;
+        private ImageList bff;
+        private WebBrowser bfg;
     }
 }

@@ -979,5 +979,10 @@ namespace XMLConverter
                 }
             }
         }
+
+        private PictureBox _btnComplTag, _btnDecrIntd, _btnIncrIntd, _btnCut, _btnCopy, _btnPaste, _btnUndo, _btnFind, _btnReplace, _btnFont, _btnAssignFrom, _spltrCenter, _btnTreeCut, _btnTreeCopy, _btnTreePaste, _btnTreeEdit, _btnTreeFind, _btnTreeReplace, _btnTreeFont;
+        private Panel _pnlTabXML, _pnlSchemaStat, _TopPanel, _BottomPanel, _SeprtrA, _SeprtrB, _SeprtrC, _Seprtr1, _Seprtr2, _Seprtr3, _Seprtr4, _Seprtr5, _Seprtr6, _Seprtr7, _Seprtr8, _Seprtr9, _Seprtr0;
+        private ListBox _lstbxHints;
+        private MenuItem _MenuItemEdit, _MenuEditUndo, _MenuEdit_1, _MenuEditCut;
     }
 }

@@ -145,16 +145,22 @@ namespace XMLConverter
         }
 
         /// <summary>
-        /// Keeps the right pane and its toggle button against the right edge when the window is
-        /// resized, as spltrCenter_MouseUp lays them out. Resize is hooked before
-        /// InitializeComponent, so early calls meet missing controls and are skipped.
+        /// Lays the panes out between the Source/Target labels and the status bar, and the right
+        /// pane and its toggle button against the right edge, as spltrCenter_MouseUp lays them
+        /// out. Resize is hooked before InitializeComponent, so early calls meet missing controls
+        /// and are skipped.
         /// </summary>
         private void frmMain_Resize(object sender, EventArgs e)
         {
             try
             {
+                pnlLeft.Top = pnlRight.Top = spltrCenter.Top = lblSource.Bottom;
+                pnlLeft.Height = pnlRight.Height = spltrCenter.Height = checked(StatusStrip1.Top - lblSource.Bottom);
+                spltrCenter.Left = checked(pnlLeft.Width + 1);
                 pnlRight.Width = checked(Width - pnlLeft.Width - 11);
+                pnlRight.Left = checked(pnlLeft.Width + 3);
                 lblTarget.Width = pnlRight.Width;
+                lblTarget.Left = pnlRight.Left;
                 XMLVw.cSize = pnlRight.Size;
                 btnRght.Left = checked(Width - SystemInformation.BorderSize.Width * 2 - SystemInformation.FrameBorderSize.Width * 2 - 15);
             }

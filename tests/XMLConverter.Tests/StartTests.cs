@@ -35,7 +35,9 @@ public class StartTests
                 if (others.Count > 0 || main == null || !main.Visible || title != null) return;
                 title = main.Text;
                 width = main.Width;
-                main.Close();
+                // Closed from the message loop, as a click would, so that this handler has returned
+                // and can close the announcement the closing may show.
+                main.BeginInvoke(new Action(main.Close));
             };
             timer.Start();
             MyApplication.Main(new string[0]);

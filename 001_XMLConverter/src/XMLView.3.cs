@@ -563,13 +563,15 @@ namespace XMLConverter
             }
             TreeNode t = tvSchema.SelectedNode ?? tvSchema.Nodes[0];
             XmlElement el = SchemaDoc.CreateElement(SchemaDoc.DocumentElement.Prefix, Construct, XSDns);
-            if (AttrName != "")
+            // Only a global type has a name; one inside an element is anonymous.
+            if (AttrName != "" && !(t.Parent != null && Construct.EndsWith("Type")))
             {
                 el.SetAttribute(AttrName, AttrValue);
             }
             ((XmlNode)t.Tag).AppendChild(el);
             AddSchemaNode(el, t, "");
             t.Expand();
+            tvSchema.SelectedNode = t.LastNode;
             SchemaChanged();
         }
 

@@ -181,20 +181,7 @@ namespace XMLConverter
             // 
             SchmImgList.ColorDepth = ColorDepth.Depth8Bit;
             SchmImgList.ImageSize = new System.Drawing.Size(12, 12);
-            SchmImgList.Images.Add(Images.StringImage(Images.SchGif0));
-            SchmImgList.Images.Add(Images.StringImage(Images.SchGif1));
-            SchmImgList.Images.Add(Images.StringImage(Images.SchGif2));
-            SchmImgList.Images.Add(Images.StringImage(Images.SchGif3));
-            SchmImgList.Images.Add(Images.StringImage(Images.SchGif4));
-            SchmImgList.Images.Add(Images.StringImage(Images.SchGif5));
-            SchmImgList.Images.Add(Images.StringImage(Images.SchGif6));
-            SchmImgList.Images.Add(Images.StringImage(Images.SchGif7));
-            SchmImgList.Images.Add(Images.StringImage(Images.SchGif8));
-            SchmImgList.Images.Add(Images.StringImage(Images.SchGif9));
-            SchmImgList.Images.Add(Images.StringImage(Images.SchGif10));
-            SchmImgList.Images.Add(Images.StringImage(Images.SchGif11));
-            SchmImgList.Images.Add(Images.StringImage(Images.SchGif12));
-
+            // No art ships, so the SchGif0..SchGif12 images are not added (adding a null image throws).
             SchmImgList.TransparentColor = System.Drawing.Color.Transparent;
             // 
             // TabXML

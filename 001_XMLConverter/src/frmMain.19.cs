@@ -221,7 +221,7 @@ namespace XMLConverter
         private int ColumnDataType(string typeName) => throw new NotImplementedException();
         private void ToolStripMenuItem19_Click(object sender, EventArgs e) => throw new NotImplementedException();
         private void mnuCreateTable_Click(object sender, EventArgs e) => throw new NotImplementedException();
-        private void dlgSave_FileOk(object sender, CancelEventArgs e) => throw new NotImplementedException();
+        private void dlgSave_FileOk(object sender, CancelEventArgs e) => XMLVw.Save(dlgSave.FileName);
         private void btnPrint_Click(object sender, EventArgs e) => throw new NotImplementedException();
         private void PrintDocument2_PrintPage(object sender, PrintPageEventArgs e) => throw new NotImplementedException();
     }

@@ -8,16 +8,23 @@ using System.Windows.Forms;
 using XMLConverter;
 using Xunit;
 
+// Forms of one test must not meet the timers of another (StartTests closes every other form).
+[assembly: CollectionBehavior(DisableTestParallelization = true)]
+
 // The XML view as frmMain joins it: created with XMLView(true), put in a panel, sized through
 // cSize and filled through PopulateTabs; buttons and menu items are clicked through their wiring.
-public class XMLViewTests
+public class XMLViewTests : IDisposable
 {
-    const BindingFlags BF = BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public;
+    readonly List<Form> forms = new List<Form>();
+    public void Dispose() => forms.ForEach(f => f.Close());
+
+    const BindingFlags BF = BindingFlags.Instance | BindingFlags.NonPublic;
     const string Doc = "<?xml version=\"1.0\"?>\n<root>\n<item id=\"1\">alpha</item>\n<item id=\"2\">beta alpha</item>\n</root>";
 
-    static XMLView View(string text, string ext)
+    XMLView View(string text, string ext)
     {
         Form f = new Form { Size = new Size(900, 600) };
+        forms.Add(f);
         XMLView v = new XMLView(true);
         f.Controls.Add(v);
         v.cSize = f.ClientSize;
@@ -26,19 +33,10 @@ public class XMLViewTests
         return v;
     }
 
-    static T Get<T>(object o, string name)
-    {
-        FieldInfo fi = o.GetType().GetField(name, BF);
-        return (T)(fi != null ? fi.GetValue(o) : o.GetType().GetProperty(name, BF).GetValue(o));
-    }
+    static void Click(Control c) => typeof(Control).GetMethod("OnClick", BF).Invoke(c, new object[] { EventArgs.Empty });
+    static string[] Errors(XMLView v) => v.ErrorListBox.Items.Cast<object>().Select(o => o.ToString()).ToArray();
 
-    static FieldInfo Glob(string name) => typeof(XMLView).Assembly.GetType("XMLConverter.GlobModl").GetField(name);
-    static RichTextBox Text(XMLView v) => Get<RichTextBox>(v, "rchTextBox");
-    static void Click(XMLView v, string name) => typeof(Control).GetMethod("OnClick", BF).Invoke(Get<Control>(v, name), new object[] { EventArgs.Empty });
-    static void Menu(XMLView v, string name) => Get<MenuItem>(v, name).PerformClick();
-    static string[] Errors(XMLView v) => Get<ListBox>(v, "ErrorListBox").Items.Cast<object>().Select(o => o.ToString()).ToArray();
-
-    /// <summary>Answers the next modal dialogs: input boxes get the given texts, each is confirmed.</summary>
+    /// <summary>Answers the next modal dialogs: the text box (or file name box) of each gets the next reply, then it is confirmed.</summary>
     static Timer Answer(params string[] replies)
     {
         Queue<string> q = new Queue<string>(replies);
@@ -47,9 +45,9 @@ public class XMLViewTests
         {
             foreach (Form f in Application.OpenForms.Cast<Form>().Where(f => f.Modal).ToList())
             {
-                TextBox tb = f.Controls.OfType<TextBox>().FirstOrDefault();
-                if (tb != null && q.Count > 0) tb.Text = q.Dequeue();
-                ((Button)f.AcceptButton).PerformClick();
+                Control box = f.Controls.OfType<TextBox>().Cast<Control>().Concat(f.Controls.OfType<ComboBox>().Where(c => c.DropDownStyle == ComboBoxStyle.DropDown)).FirstOrDefault();
+                if (box != null && q.Count > 0) box.Text = q.Dequeue();
+                if (f.AcceptButton != null) f.AcceptButton.PerformClick(); else f.Close();
             }
         };
         t.Start();
@@ -60,23 +58,23 @@ public class XMLViewTests
     public void EditCutPasteIndentAndCompleteTag()
     {
         XMLView v = View(Doc, "xml");
-        RichTextBox r = Text(v);
+        RichTextBox r = v.rchTextBox;
         r.Select(r.Text.IndexOf("<item"), 5);
-        Menu(v, "MenuEditCut");
+        v.MenuEditCut.PerformClick();
         Assert.DoesNotContain("<item id=\"1\"", r.Text);
-        Click(v, "btnPaste");
+        Click(v.btnPaste);
         Assert.Equal(Doc, r.Text);
         r.Select(r.Text.IndexOf("<item"), 30);
-        Click(v, "btnIncrIntd");
+        Click(v.btnIncrIntd);
         Assert.Contains("\n  <item id=\"1\">alpha</item>\n  <item id=\"2\">", r.Text);
-        Click(v, "btnDecrIntd");
+        Click(v.btnDecrIntd);
         Assert.Equal(Doc, r.Text);
         r.Text = "<a><b x=\"1\"/><c>t</c><d>";
         r.Select(r.Text.Length, 0);
-        Click(v, "btnComplTag");
-        Click(v, "btnComplTag");
+        Click(v.btnComplTag);
+        Click(v.btnComplTag);
         Assert.Equal("<a><b x=\"1\"/><c>t</c><d></d></a>", r.Text);
-        Click(v, "btnComplTag");
+        Click(v.btnComplTag);
         Assert.EndsWith("</d></a>", r.Text);
     }
 
@@ -84,77 +82,93 @@ public class XMLViewTests
     public void FindNextWrapsAndReplaceChangesEveryMatch()
     {
         XMLView v = View(Doc, "xml");
-        RichTextBox r = Text(v);
-        Glob("FindString").SetValue(null, "ALPHA");
-        Glob("FindCase").SetValue(null, false);
+        RichTextBox r = v.rchTextBox;
+        GlobModl.FindString = "ALPHA";
+        GlobModl.FindCase = false;
         r.Select(0, 0);
-        Menu(v, "MenuEditFindNext");
-        int first = r.SelectionStart;
-        Assert.Equal(Doc.IndexOf("alpha"), first);
-        Menu(v, "MenuEditFindNext");
+        v.MenuEditFindNext.PerformClick();
+        Assert.Equal(Doc.IndexOf("alpha"), r.SelectionStart);
+        v.MenuEditFindNext.PerformClick();
         Assert.Equal(Doc.LastIndexOf("alpha"), r.SelectionStart);
-        Menu(v, "MenuEditFindNext");
-        Assert.Equal(first, r.SelectionStart);
+        v.MenuEditFindNext.PerformClick();
+        Assert.Equal(Doc.IndexOf("alpha"), r.SelectionStart);
         using (Answer("alpha", "gamma"))
-            Click(v, "btnReplace");
+            Click(v.btnReplace);
         Assert.Equal(Doc.Replace("alpha", "gamma"), r.Text);
-        Assert.StartsWith("gamma|", (string)Glob("FindReplaceList").GetValue(null));
+        Assert.StartsWith("gamma|", GlobModl.FindReplaceList);
     }
 
     [Fact]
     public void FindWithEmptyTextChangesNothing()
     {
         XMLView v = View(Doc, "xml");
-        RichTextBox r = Text(v);
-        Glob("FindString").SetValue(null, "");
-        r.Select(3, 2);
+        GlobModl.FindString = "";
+        v.rchTextBox.Select(3, 2);
         using (Answer(""))
-            Menu(v, "MenuEditFindNext");
-        Assert.Equal(3, r.SelectionStart);
-        Assert.Equal("", Glob("FindString").GetValue(null));
+            v.MenuEditFindNext.PerformClick();
+        Assert.Equal(3, v.rchTextBox.SelectionStart);
+        Assert.Equal("", GlobModl.FindString);
     }
 
     [Fact]
     public void TreeTabShowsTheDocument()
     {
-        XMLView v = View(Doc, "xml");
-        Assert.NotEmpty(Get<TreeView>(Get<object>(v, "XMLTrVw"), "DBtrVw").Nodes);
+        Assert.Contains("id = 1", View(Doc, "xml").XMLTrVw.DBtrVw.Nodes[0].Nodes.Cast<TreeNode>().Select(n => n.Text));
     }
 
     [Fact]
     public void ValidateListsTheErrorAndDoubleClickGoesToIt()
     {
         XMLView v = View(Doc, "xml");
-        Menu(v, "MenuEditValidate");
+        v.MenuEditValidate.PerformClick();
         Assert.Equal(new[] { "Validation passed: no errors." }, Errors(v));
-        Text(v).Text = "<root>\n<a>\n</root>";
-        Menu(v, "MenuEditValidate");
+        v.rchTextBox.Text = "<root>\n<a>\n</root>";
+        v.MenuEditValidate.PerformClick();
         Assert.StartsWith("Line 3, position 3:", Errors(v).Single());
-        ListBox lb = Get<ListBox>(v, "ErrorListBox");
-        lb.SelectedIndex = 0;
-        typeof(Control).GetMethod("OnDoubleClick", BF).Invoke(lb, new object[] { EventArgs.Empty });
-        Assert.Equal("<root>\n<a>\n</".Length, Text(v).SelectionStart);
+        v.ErrorListBox.SelectedIndex = 0;
+        typeof(Control).GetMethod("OnDoubleClick", BF).Invoke(v.ErrorListBox, new object[] { EventArgs.Empty });
+        Assert.Equal("<root>\n<a>\n</".Length, v.rchTextBox.SelectionStart);
     }
 
     [Fact]
     public void NewXsdWithElementAndAttributeSavesAndOpensAgain()
     {
         XMLView v = View(Doc, "xml");
-        Click(v, "btnNewXSD");
-        Menu(v, "MenuSchmAdd1");
-        Menu(v, "MenuSchmAdd3");
-        Menu(v, "MenuSchmAdd2");
+        Click(v.btnNewXSD);
+        v.MenuSchmAdd1.PerformClick();
+        v.MenuSchmAdd3.PerformClick();
+        v.MenuSchmAdd2.PerformClick();
         string path = Path.Combine(Path.GetTempPath(), "xmlview-test.xsd");
         v.Save(path);
         XMLView w = View(File.ReadAllText(path), "xsd");
-        TreeNode el = Get<TreeView>(w, "tvSchema").Nodes[0].Nodes[0];
+        TreeNode el = w.tvSchema.Nodes[0].Nodes[0];
         Assert.Equal("element NewElement", el.Text);
         Assert.Equal("complexType", el.Nodes[0].Text);
         Assert.Equal("attribute NewAttribute", el.Nodes[0].Nodes[0].Text);
         // The schema is assigned to an XML that breaks it: validation lists the schema error.
-        Click(w, "btnAssignTo");
-        Text(w).Text = "<NewElement NewAttribute=\"x\" other=\"y\"/>";
-        Menu(w, "MenuEditValidate");
+        Click(w.btnAssignTo);
+        w.rchTextBox.Text = "<NewElement NewAttribute=\"x\" other=\"y\"/>";
+        w.MenuEditValidate.PerformClick();
         Assert.Contains("other", Errors(w).Single());
+    }
+
+    [Fact]
+    public void SaveOutputWritesTheViewText()
+    {
+        string path = Path.Combine(Path.GetTempPath(), "xmlview-output.xml");
+        File.Delete(path);
+        frmMain m = new frmMain();
+        using (Answer(path))
+        {
+            m.Show();
+            XMLView v = (XMLView)typeof(frmMain).GetProperty("XMLVw", BF).GetValue(m);
+            v.PopulateTabs(Doc, 1, "xml");
+            typeof(frmMain).GetField("akh", BF).SetValue(m, "xml");
+            GlobModl.tableName = "t";
+            GlobModl.bConsoleAppExprd = false;
+            m.ToolStripMenuItem8.PerformClick();
+            m.Close();
+        }
+        Assert.Equal(Doc, File.ReadAllText(path));
     }
 }

@@ -140,7 +140,7 @@ namespace XMLConverter
                 else
                     editor = new TextBox { Text = Conversions.ToString(value), Width = 160 };
                 editors[fields[i, 0]] = editor;
-                table.Controls.Add(new Label { Text = fields[i, 1], AutoSize = true, Anchor = AnchorStyles.Left });
+                table.Controls.Add(new Label { Text = fields[i, 1], AutoSize = true, Anchor = AnchorStyles.Left | AnchorStyles.Top, Margin = new Padding(3, 6, 3, 0) });
                 table.Controls.Add(editor);
             }
             page.Controls.Add(table);

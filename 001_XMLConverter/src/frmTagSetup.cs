@@ -31,12 +31,12 @@ namespace XMLConverter
         {
             Text = "XML tags Setup";
             var table = new TableLayoutPanel { Dock = DockStyle.Fill, ColumnCount = 2, AutoScroll = true };
-            table.Controls.Add(new Label { Text = "Schema", AutoSize = true, Anchor = AnchorStyles.Left });
+            table.Controls.Add(new Label { Text = "Schema", AutoSize = true, Anchor = AnchorStyles.Left | AnchorStyles.Top, Margin = new Padding(3, 6, 3, 0) });
             table.Controls.Add(cboSchema);
             for (int i = 0; i < 10; i++)
             {
                 boxes[i] = new TextBox { Width = 200, Text = Conversions.ToString(typeof(GlobModl).GetField(names[i]).GetValue(null)) };
-                table.Controls.Add(new Label { Text = labels[i], AutoSize = true, Anchor = AnchorStyles.Left });
+                table.Controls.Add(new Label { Text = labels[i], AutoSize = true, Anchor = AnchorStyles.Left | AnchorStyles.Top, Margin = new Padding(3, 6, 3, 0) });
                 table.Controls.Add(boxes[i]);
             }
             try

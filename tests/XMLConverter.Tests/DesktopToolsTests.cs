@@ -1,0 +1,254 @@
+using System;
+using System.Collections.Generic;
+using System.Data;
+using System.IO;
+using System.Linq;
+using System.Reflection;
+using System.Threading;
+using System.Windows.Forms;
+using Microsoft.VisualBasic;
+using XMLConverter;
+using XMLConverter.My;
+using Xunit;
+
+// Every test drives the one program state (GlobModl, the settings): none may run beside another.
+[assembly: CollectionBehavior(DisableTestParallelization = true)]
+
+/// <summary>
+/// Grid tools, filters, options, tag setup, micros and the XMLFox call, each done on the running
+/// program as a user does it: the program starts as it does for a user, the action is taken on its
+/// main window, and every dialog it opens is answered by the test's answer function (a dialog it
+/// does not answer is closed).
+/// </summary>
+public class DesktopToolsTests
+{
+    private static readonly string ProgramDir = Path.GetDirectoryName(typeof(frmMain).Assembly.Location) + Path.DirectorySeparatorChar;
+    private const BindingFlags Any = BindingFlags.Instance | BindingFlags.Static | BindingFlags.Public | BindingFlags.NonPublic;
+
+    private static object Get(object o, string name) =>
+        (object)o.GetType().GetField(name, Any)?.GetValue(o) ?? o.GetType().GetProperty(name, Any).GetValue(o);
+
+    private static void Call(object o, string name) =>
+        o.GetType().GetMethod(name, Any).Invoke(o, new object[] { null, EventArgs.Empty });
+
+    private static void Click(Form f, string text) =>
+        Controls(f).OfType<Button>().First(b => b.Text == text || b.Name == text).PerformClick();
+
+    private static IEnumerable<Control> Controls(Control c) =>
+        c.Controls.Cast<Control>().SelectMany(x => new[] { x }.Concat(Controls(x)));
+
+    /// <summary>
+    /// Starts the program, runs act on its main window once it shows, then closes it (which saves
+    /// the settings). answer gets every other window as it appears and returns false for those it
+    /// leaves to be closed.
+    /// </summary>
+    private static void RunProgram(Action<frmMain> act, Func<Form, bool> answer)
+    {
+        GlobModl.AppPath = ProgramDir;
+        Exception error = null;
+        var thread = new Thread(() =>
+        {
+            var seen = new HashSet<Form>();
+            bool started = false;
+            var timer = new System.Windows.Forms.Timer { Interval = 200 };
+            // The action and the answers run from the message loop, not inside the timer's tick
+            // (Mono does not fire a timer again while its tick runs), so that the dialogs they open
+            // are answered too.
+            timer.Tick += (s, e) =>
+            {
+                var forms = Application.OpenForms.Cast<Form>().Where(f => f.Visible).ToList();
+                var main = forms.OfType<frmMain>().FirstOrDefault();
+                foreach (Form f in forms.Where(f => f != main && seen.Add(f)))
+                    f.BeginInvoke((Action)(() =>
+                    {
+                        try { if (!answer(f)) f.Close(); }
+                        catch (Exception ex) { error = error ?? ex; f.Close(); }
+                    }));
+                if (started || main == null || forms.Count > 1) return;
+                started = true;
+                main.BeginInvoke((Action)(() =>
+                {
+                    try { act(main); }
+                    catch (Exception ex) { error = error ?? ex; }
+                    main.Close();
+                }));
+            };
+            timer.Start();
+            MyApplication.Main(new string[0]);
+        });
+        thread.SetApartmentState(ApartmentState.STA);
+        thread.Start();
+        Assert.True(thread.Join(TimeSpan.FromMinutes(2)), "the program did not end");
+        if (error != null) throw new Exception("in the program: " + error.Message, error);
+    }
+
+    /// <summary>Lets the program run until no window of type T is open (a modeless dialog).</summary>
+    private static void WaitClosed<T>()
+    {
+        for (int i = 0; i < 200 && Application.OpenForms.OfType<T>().Any(); i++)
+        {
+            Application.DoEvents();
+            Thread.Sleep(25);
+        }
+    }
+
+    private static List<DataGridViewRow> Rows(frmMain main) =>
+        main.DataGridView1.Rows.Cast<DataGridViewRow>().Where(r => !r.IsNewRow).ToList();
+
+    private static DataTable Prices()
+    {
+        var t = new DataTable("Prices");
+        t.Columns.Add("Name");
+        t.Columns.Add("Price", typeof(double));
+        t.Columns.Add("Day", typeof(DateTime));
+        for (int i = 0; i < 30; i++)
+            t.Rows.Add("n" + i % 5, i * 1.5, new DateTime(2020, 1, 1).AddDays(i));
+        return t;
+    }
+
+    /// <summary>
+    /// Shows a table in the grid as picking it in the tree does (tvwData_AfterSelect). Under Mono
+    /// this binding throws while the grid sizes its columns by their cells (AutoSizeColumnsMode
+    /// AllCells*/DisplayedCells*, the default setting being AllCellsExceptHeader); setting the
+    /// mode after binding works.
+    /// </summary>
+    private static void ShowTable(frmMain main)
+    {
+        var ds = new DataSet();
+        ds.Tables.Add(Prices());
+        main.GetType().GetField("akp", Any).SetValue(main, ds);
+        GlobModl.tableName = "Prices";
+        main.BindingSource1.DataSource = ds.Tables["Prices"];
+        main.DataGridView1.DataSource = main.BindingSource1;
+        main.btnFilter.Enabled = true;
+    }
+
+    [Fact]
+    public void UniqueRowsOnlyShowsOneRowPerValueAndBack()
+    {
+        int unique = 0, back = 0;
+        string header = null;
+        RunProgram(main =>
+        {
+            ShowTable(main);
+            GlobModl.bConsoleAppExprd = false;
+            main.GetType().GetMethod("DataGridView1_CellMouseEnter", Any).Invoke(main, new object[] { null, new DataGridViewCellEventArgs(0, -1) });
+            main.menuColumn5.PerformClick();
+            unique = Rows(main).Count;
+            header = main.DataGridView1.Columns[0].HeaderText;
+            main.menuColumn5.PerformClick();
+            back = Rows(main).Count;
+        }, f => false);
+        Assert.Equal(5, unique);
+        Assert.Equal("Name\n[Unique]", header);
+        Assert.Equal(30, back);
+    }
+
+    [Fact]
+    public void FilterByDateAndNumberRangeLeavesMatchingRows()
+    {
+        var days = new List<DateTime>();
+        RunProgram(main =>
+        {
+            ShowTable(main);
+            main.btnFilter.PerformClick();
+            days = Rows(main).Select(r => (DateTime)r.Cells["Day"].Value).ToList();
+        }, f =>
+        {
+            if (f is frmFilter filter)
+            {
+                var gridX = (DataGridView)Get(filter, "gridX");
+                gridX.CurrentCell = gridX.Rows[0].Cells["Day"];
+                Click(filter, "Condition...");
+                gridX.CurrentCell = gridX.Rows[0].Cells["Price"];
+                Click(filter, "Condition...");
+                Click(filter, "Filter");
+                return true;
+            }
+            // The range dialogs: from day 10 to before day 20, price above 5 up to 30.
+            bool date = f is frmFilterDate;
+            if (!date && !(f is frmFilterNumeric)) return false;
+            ((ComboBox)Get(f, "ComboBox1")).Text = date ? ">=" : ">";
+            ((TextBox)Get(f, "TextBox1")).Text = date ? "01/10/2020" : "5";
+            ((ComboBox)Get(f, "ComboBox2")).Text = date ? "<" : "<=";
+            ((TextBox)Get(f, "TextBox2")).Text = date ? "01/20/2020" : "30";
+            Click(f, "btnFilter");
+            return true;
+        });
+        Assert.Equal(Enumerable.Range(9, 10).Select(i => new DateTime(2020, 1, 1).AddDays(i)), days);
+    }
+
+    [Fact]
+    public void OptionsAndGridPreferencesAreAppliedAndKeptAfterRestart()
+    {
+        var mode = DataGridViewSelectionMode.FullRowSelect;
+        RunProgram(main =>
+        {
+            main.ToolStripMenuItem18.PerformClick();
+            WaitClosed<frmOptions>();
+            mode = main.DataGridView1.SelectionMode;
+        }, f =>
+        {
+            if (!(f is frmOptions)) return false;
+            var editors = (Dictionary<string, Control>)Get(f, "editors");
+            ((ComboBox)editors["WritMeth"]).SelectedIndex = 1;
+            editors["DelimitedChr"].Text = "|";
+            ((ComboBox)editors["DGVSelectionMode"]).SelectedItem = "CellSelect";
+            Click(f, "OK");
+            return true;
+        });
+        Assert.Equal(DataGridViewSelectionMode.CellSelect, mode);
+        GlobModl.WritMeth = 1;
+        GlobModl.DelimitedChr = ";";
+        RunProgram(main => mode = main.DataGridView1.SelectionMode, f => false);
+        Assert.Equal(2, GlobModl.WritMeth);
+        Assert.Equal("|", GlobModl.DelimitedChr);
+        Assert.Equal(DataGridViewSelectionMode.CellSelect, mode);
+    }
+
+    [Fact]
+    public void TagSchemaChosenInTagSetupIsKeptAfterRestart()
+    {
+        RunProgram(main => { main.ToolStripMenuItem16.PerformClick(); WaitClosed<frmTagSetup>(); }, f =>
+        {
+            if (!(f is frmTagSetup)) return false;
+            ((ComboBox)Get(f, "cboSchema")).SelectedItem = "TransX tags Schema";
+            Click(f, "OK");
+            return true;
+        });
+        GlobModl.tag1Record = "";
+        GlobModl.tagEndField = "";
+        RunProgram(main => { }, f => false);
+        Assert.Equal("row", GlobModl.tag1Record);
+        Assert.Equal("row", GlobModl.tagEndRecord);
+        Assert.Equal("col name=", GlobModl.tag1Field);
+        Assert.Equal("col", GlobModl.tagEndField);
+    }
+
+    [Fact]
+    public void MicroIsStoredAsTheConsoleRunsIt()
+    {
+        try { Interaction.DeleteSetting("XMLConverter", "Micros"); } catch (ArgumentException) { }
+        RunProgram(main =>
+        {
+            ((ToolStripMenuItem)Get(main, "ToolStripMenuItem20")).PerformClick();
+            WaitClosed<frmMicros>();
+        }, f =>
+        {
+            if (!(f is frmMicros)) return false;
+            var grid = (DataGridView)Get(f, "grid");
+            grid.Rows.Add(false, "old", "echo old");
+            grid.Rows.Add(true, "Copy it", "cp -f /tmp/x");
+            Click(f, "OK");
+            return true;
+        });
+        // The console's reading (Module1.3.vb): the first key starting with "1", "*" read as a
+        // space, the command after " | ".
+        string[,] micros = Interaction.GetAllSettings("XMLConverter", "Micros");
+        string command = null;
+        for (int j = 0; j <= micros.GetUpperBound(0) && command == null; j++)
+            if (micros[j, 0].StartsWith("1"))
+                command = Strings.Mid(Strings.Replace(micros[j, 1], "*", " "), Strings.InStr(Strings.Replace(micros[j, 1], "*", " "), " | ") + 3);
+        Assert.Equal("cp -f /tmp/x", command);
+    }
+}

@@ -56,16 +56,74 @@ Partial Module Module1
         Return 0
     End Function
 
+    ''' <summary>
+    ''' The OLE DB connection string of the source. A database server is reached directly; an
+    ''' Access file and (FastXls=YES) a workbook directly; other workbooks, Word documents and text
+    ''' files are first copied into TEMP_XLS.mdb by Xls2Mdb, Doc2Mdb or Txt2Mdb. Returns "" when that
+    ''' copy fails (Returned and ErrStr then tell why).
+    ''' </summary>
     Public Function ConnectionString() As String
-        Throw New NotImplementedException("ConnectionString")
+        Dim src As String = Parameters.SourceFileName
+        If Parameters.UseDbConnection = "YES" Then
+            Select Case Parameters.DatabaseType
+                Case Common.BaseType.BASE_ORACLE
+                    Return "Provider=MSDAORA; Data Source=" & Parameters.db_Name & "; User ID=" & Parameters.db_UserName & "; Password=" & Parameters.db_Password & ";"
+                Case Common.BaseType.BASE_MSSQL
+                    Return "Provider=SQLOLEDB.1;Password=" & Parameters.db_Password & ";Persist Security Info=True;User ID=" & Parameters.db_UserName & ";Initial Catalog=" & Parameters.db_InitCtlg & ";Data Source=" & Parameters.db_Name & ";"
+                Case Common.BaseType.BASE_MYSQL
+                    Return "Provider=MySqlProv;Data Source=" & Parameters.db_Name & ";Integrated Security=;Password=" & Parameters.db_Password & ";User ID=" & Parameters.db_UserName & ";Location=" & Parameters.db_InitCtlg & ";Extended Properties="
+            End Select
+        End If
+        Select Case Parameters.SourceTypeName
+            Case "MDB"
+                Return "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & src
+            Case "ACCDB"
+                Return "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & src
+            Case "XLS", "XLSX"
+                If Parameters.FastXls = "YES" Then Return "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & src & ";Extended Properties=""Excel 8.0;IMEX=1" & IIf(allowHdr, "", ";hdr=no") & """"
+                If Not Xls2Mdb() Then Return ""
+            Case "DOC"
+                If Not Doc2Mdb() Then Return ""
+            Case Else
+                If Not Txt2Mdb(bUseDbConnection) Then Return ""
+        End Select
+        Return "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & AppPath & "TEMP_XLS.mdb"
     End Function
 
+    ''' <summary>Loads table SheetName of the source into dsAll (a DataSet and table of that name).</summary>
     Public Function GetATable() As Boolean
-        Throw New NotImplementedException("GetATable")
+        Try
+            If SourceConnectionString = "" Then SourceConnectionString = ConnectionString()
+            If SourceConnectionString = "" Then Return False
+            dsAll = New DataSet(SheetName)
+            Dim con As New OleDbConnection(SourceConnectionString)
+            Dim da As New OleDbDataAdapter("SELECT * FROM [" & SheetName & "]", con)
+            da.Fill(dsAll, SheetName)
+            con.Close()
+            Return True
+        Catch ex As Exception
+            If bWarnings Then Console.WriteLine("error 3: Source Table doesnt exist" & vbLf & ex.Message)
+            ErrStr &= vbLf & ex.Message
+            Returned = 3
+            Return False
+        End Try
     End Function
 
+    ''' <summary>Fills arrSheetsList with the workbook's sheet names (no "$", no quotes) and returns their count.</summary>
     Public Function SheetsList() As Integer
-        Throw New NotImplementedException("SheetsList")
+        Dim con As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Parameters.SourceFileName & ";Extended Properties=""Excel 8.0;hdr=no""")
+        Dim n As Integer = 0
+        con.Open()
+        For Each dr As DataRow In con.GetOleDbSchemaTable(OleDbSchemaGuid.Tables, New Object() {Nothing, Nothing, Nothing, "TABLE"}).Rows
+            Dim nm As String = Replace(dr("TABLE_NAME"), "'", "")
+            If Right(nm, 1) = "$" Then
+                ReDim Preserve arrSheetsList(n)
+                arrSheetsList(n) = Left(nm, Len(nm) - 1)
+                n += 1
+            End If
+        Next
+        con.Close()
+        Return n
     End Function
 
     Public Function ToDtd() As Boolean

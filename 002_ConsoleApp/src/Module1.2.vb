@@ -216,6 +216,7 @@ Partial Module Module1
                                 End If
 
                             Case "W"
+                                ErFlag = False
                                 If commandArgs(i).Length >= 2 Then
                                     Parameters.WritingMethod = commandArgs(i).Substring(2, commandArgs(i).Length - 2)
                                 Else
@@ -236,6 +237,7 @@ Partial Module Module1
                                 End If
 
                             Case "L"
+                                ErFlag = False
                                 If commandArgs(i).Length >= 2 Then
                                     Parameters.NeedXSLtemplate = commandArgs(i).Substring(2, commandArgs(i).Length - 2)
                                 Else
@@ -256,6 +258,7 @@ Partial Module Module1
                                 End If
 
                             Case "H"
+                                ErFlag = False
                                 If commandArgs(i).Length >= 2 Then
                                     Parameters.NeedXLSheader = commandArgs(i).Substring(2, commandArgs(i).Length - 2)
                                 Else

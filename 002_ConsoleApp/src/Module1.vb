@@ -235,7 +235,7 @@ Partial Module Module1
                 commandArgs(i) = args(i)
             Next i
 
-            If useSourceTableList = False AndAlso Prm.SourceTblName_Num <> "¤¤¤¤¤" Then commandArgs(args.Length) = "-n" & Prm.SourceTblName_Num
+            If useSourceTableList = False AndAlso Prm.SourceTblName_Num <> "¤¤¤¤¤" Then commandArgs(args.Length) = "-n" & Prm.SourceTblName_Num : useSourceTableList = True
         Else
             If useSourceTableList = False AndAlso Prm.SourceTblName_Num <> "¤¤¤¤¤" Then
                 ReDim commandArgs(0)

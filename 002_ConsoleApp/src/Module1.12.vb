@@ -97,8 +97,11 @@ Partial Module Module1
             If SourceConnectionString = "" Then Return False
             dsAll = New DataSet(SheetName)
             Dim con As New OleDbConnection(SourceConnectionString)
-            Dim da As New OleDbDataAdapter("SELECT * FROM [" & SheetName & "]", con)
-            da.Fill(dsAll, SheetName)
+            Dim da As New OleDbDataAdapter
+            con.Open()
+            da.TableMappings.Add("Table", SheetName)
+            da.SelectCommand = New OleDbCommand("SELECT * FROM [" & SheetName & "]", con)
+            da.Fill(dsAll)
             con.Close()
             Return True
         Catch ex As Exception

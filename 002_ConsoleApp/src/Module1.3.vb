@@ -190,6 +190,8 @@ Partial Module Module1
                 FileOpen(iFileNum, strApp, OpenMode.Binary)
                 FileGet(iFileNum, strTmp)
                 FileClose(iFileNum)
+                ' Mono writes LF line ends; the cuts below count on the CR LF that .NET writes.
+                If InStr(strTmp, vbCr) = 0 Then strTmp = Replace(strTmp, vbLf, vbCrLf)
                 Try
                     Kill(strApp)
                 Catch ex3
@@ -197,9 +199,9 @@ Partial Module Module1
                 If Parameters.Clear13 = "YES" Then
                     strTmp = Replace(strTmp, Chr(13), "")
                 End If
-                ' Text before position 40 is discarded. The first ">" found after it is taken as
-                ' the end of the DataSet root start tag.
-                strTmp = Mid(strTmp, 40)
+                ' The declaration line is discarded up to its line feed. The first ">" found after it
+                ' is taken as the end of the DataSet root start tag.
+                strTmp = Mid(strTmp, InStr(strTmp, vbLf))
                 iTmpFound = InStr(strTmp, ">")
                 If iTmpFound > 0 Then
                     ' A root tag ending in " />" means the DataSet wrote no rows.

@@ -44,7 +44,7 @@ Partial Module Module1
             bSpaces = False
             SheetsCount = SheetsList()
             For i = 0 To SheetsCount - 1
-                If Not bSpaces Then bSpaces = (InStr(arrSheetsList(i), " ") > 0)
+                If Not bSpaces Then bSpaces = (InStr(arrSheetsList(i), " ") > 0) And Parameters.SourceTypeName = "XLS"
             Next
             If bSpaces Then
                 Src = AppPath & "temp.xls"
@@ -126,12 +126,12 @@ Partial Module Module1
             "Data Source=" & Src & ";" & _
             "Extended Properties=""Excel 8.0;hdr=no"""
 
-        adp = New OleDb.OleDbDataAdapter
         ccnSRC = New OleDb.OleDbConnection(strSource)
         ccnSRC.Open()
         ds = ccnSRC.GetOleDbSchemaTable(OleDb.OleDbSchemaGuid.Tables, New Object() {Nothing, Nothing, Nothing, "TABLE"})
         Try
             For K = 0 To N - 1
+            adp = New OleDb.OleDbDataAdapter
 
                 TableName = ArraySheetDef(K + 1, 4)
                 cmd = New OleDb.OleDbCommand("SELECT * FROM [" & TableName & "]", ccnSRC)

@@ -32,7 +32,7 @@ Namespace Global.Common
         Private m_EncodeLow As String = "NO"
         Private m_EmptyTags As String = "YES"
         Private m_UTF8 As String = "YES"
-        Private m_SetTransX As String = "YES"
+        Private m_SetTransX As String = "NO"
         Private m_RidDBtags As String = "YES"
         Private m_ReplaceChrMnemCode As String = "NO"
         Private m_UseDbConnection As String = "NO"

@@ -37,7 +37,6 @@ Partial Module Module1
 
         Try
             strTarget = AppPath & "Temp.xml"
-            bHasPfxSfx = False
             Dim strPfxSfx(1, 2), strD(1, 2) As String
             Dim dCol As DataColumn
             Dim r2 As Integer
@@ -53,6 +52,7 @@ Partial Module Module1
             ' NeedXSLtemplate is YES.
             bFirstLine = IIf(Not ((Parameters.tag1Field = "") And (Parameters.tag2Field = "SourceColName")), False, Parameters.NeedXSLtemplate = "YES")
             For iTmp = 0 To iAllLast - 1
+                bHasPfxSfx = False
                 strApp = AppPath & "TempXML.xml"
                 SheetName = tblNames(iTmp)
                 ' The table names are collected for the DTD root element declaration.
@@ -211,7 +211,7 @@ Partial Module Module1
                     Else
                         iTmpFound = InStr(strTmp, ">")
                         If iTmpFound > 0 Then
-                            SourceTableName = Mid(strTmp, 3, iTmpFound - 3)
+                            SourceTableName = Split(Mid(strTmp, 3, iTmpFound - 3), " ")(0)
                             strTmpTag = "<" & BuildTagOpen(2, iTmp + 1, "") & ">"
                             ' TX puts the table's DTD inside the table tag and wraps the rows in
                             ' <dataset>. That wrapper is closed below and after the row rewrite.

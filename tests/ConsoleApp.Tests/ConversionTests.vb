@@ -1,0 +1,103 @@
+Imports System.Xml
+
+''' <summary>Conversions to XML: each source kind, table choice, mapping and writing methods, XSL, scenario.</summary>
+Public Class ConversionTests
+    Private ReadOnly p As New Program
+
+    Private Function Xml(Optional name As String = "out.xml") As String
+        Dim text = File.ReadAllText(p.Src(name))
+        Dim d As New XmlDocument
+        d.LoadXml(text)
+        Return text
+    End Function
+
+    <Fact>
+    Public Sub WorkbookXlsxReadDirectlyGivesAllSheets()
+        p.WriteCfg("FastXls=yes")
+        Assert.Equal(0, p.Run("-s" & p.Src("book.xlsx"), "-t" & p.Src("out.xml")))
+        Dim x = Xml()
+        Assert.Contains("<table name=""'My Items$'"">", x)
+        Assert.Contains("<Item>Bolt</Item>", x)
+        Assert.Contains("<table name=""Orders$"">", x)
+        Assert.Contains("<Amount>5.5</Amount>", x)
+        Assert.Contains("<Day>", x)
+    End Sub
+
+    <Fact>
+    Public Sub WorkbookXlsGoesThroughTempDatabase()
+        Assert.Equal(0, p.Run("-s" & p.Src("book.xls"), "-t" & p.Src("out.xml")))
+        Dim x = Xml()
+        Assert.Contains("<Name>Pear</Name>", x)
+        Assert.Contains("<Count>20</Count>", x)
+        Assert.Equal(CLng(2), p.Sql("TEMP_XLS.mdb", "SELECT COUNT(*) FROM Orders"))
+    End Sub
+
+    <Fact>
+    Public Sub AccessFileTablesByNumberNameAndBracketedName()
+        Assert.Equal(0, p.RunUnlicensed("-s" & p.Src("book.mdb"), "-n2", "-t" & p.Src("out.xml")))
+        Assert.Contains("<Name>Apple</Name>", Xml())
+        Assert.Equal(0, p.RunUnlicensed("-s" & p.Src("book.mdb"), "-nOrders", "-t" & p.Src("out.xml")))
+        Assert.Contains("<Amount>5.5</Amount>", Xml())
+        Assert.Equal(0, p.RunUnlicensed("-s" & p.Src("book.mdb"), "-n[My", "Items]", "-t" & p.Src("out.xml")))
+        Assert.Contains("<Item>Nut</Item>", Xml())
+        Assert.DoesNotContain("Orders", Xml())
+        Assert.Equal(3, p.RunUnlicensed("-s" & p.Src("book.mdb"), "-n3", "-t" & p.Src("out.xml")))
+    End Sub
+
+    <Fact>
+    Public Sub DelimitedCsvAndFixedTextAndWordDocument()
+        p.WriteCfg("Delimited=YES", "DelimitedChr=,")
+        Assert.Equal(0, p.Run("-s" & p.Src("book.csv"), "-t" & p.Src("out.xml")))
+        Assert.Contains("<Name>Apple</Name>", Xml())
+        Assert.Contains("<Amount>5</Amount>", Xml())
+        Assert.Equal("Text(5)|Double|Date", String.Join("|", From c In {"Name", "Amount", "Day"}
+                                                              Select p.Sql("TEMP_XLS.mdb", "SELECT type FROM pragma_table_info('book') WHERE name='" & c & "'")))
+        p.WriteCfg("WordWdth=40")
+        Assert.Equal(0, p.Run("-s" & p.Src("fixed.txt"), "-t" & p.Src("out.xml")))
+        Assert.Contains("<fixed>Pear 5 2024-02-20</fixed>", Xml())
+        Assert.Equal(0, p.Run("-s" & p.Src("memo.doc"), "-t" & p.Src("out.xml")))
+        Assert.Contains("<memo>Apple 3 2024-01-15</memo>", Xml())
+    End Sub
+
+    <Fact>
+    Public Sub MappingMethods()
+        Assert.Equal(0, p.Run("-s" & p.Src("book.mdb"), "-n1", "-t" & p.Src("out.xml"), "-ma"))
+        Assert.Contains("<My_Items Item=""Bolt"" Count=""10""", Xml())
+        Assert.Equal(0, p.Run("-s" & p.Src("memo.doc"), "-t" & p.Src("out.xml"), "-mr"))
+        Assert.Contains("<table name=""memo"">", Xml())
+        Assert.Contains("<memo>Pear 5 2024-02-20</memo>", Xml())
+        Assert.Equal(0, p.Run("-s" & p.Src("book.mdb"), "-n1", "-t" & p.Src("out.xml"), "-mh"))
+        Assert.DoesNotContain("Bolt", Xml())
+    End Sub
+
+    <Fact>
+    Public Sub WritingMethodsAndHeaderSwitch()
+        Assert.Equal(0, p.Run("-s" & p.Src("book.mdb"), "-n1", "-t" & p.Src("out.xml"), "-wws"))
+        Assert.Contains("<xs:element name=""Item""", Xml())
+        Assert.Equal(0, p.Run("-s" & p.Src("book.mdb"), "-n1", "-t" & p.Src("out.xml"), "-wdg"))
+        Assert.Contains("msdata:rowOrder=""1""", File.ReadAllText(p.Src("out.xml")))
+        Assert.Equal(0, p.Run("-s" & p.Src("book.mdb"), "-n1", "-t" & p.Src("out.xml"), "-wtx"))
+        Assert.Contains("<column name=""Item"" type=""string"" />", Xml())
+        Assert.Contains("<dataset>", Xml())
+        Assert.Equal(0, p.Run("-s" & p.Src("book.xls"), "-t" & p.Src("out.xml"), "-hno"))
+        Assert.Contains("<F1>Item</F1>", Xml())
+    End Sub
+
+    <Fact>
+    Public Sub XslTemplateBesideTarget()
+        Assert.Equal(0, p.Run("-s" & p.Src("book.mdb"), "-n1", "-t" & p.Src("out.xml"), "-lyes"))
+        Assert.Contains("<?xml-stylesheet type=""text/xsl"" href=""out.xsl""?>", Xml())
+        Dim xsl As New XmlDocument
+        xsl.Load(p.Src("out.xsl"))
+        Assert.Contains("Item", xsl.OuterXml)
+    End Sub
+
+    <Fact>
+    Public Sub ScenarioNestsColumnsFromTableSettings()
+        p.Sql("sets.mdb", "CREATE TABLE ScnrSets (fileName Text(255), tableName Text(255), ColIdx Long, Lvl Text(10), Prefix Text(50), Suffix Text(50), ColumnName Text(64), TagName Text(64), SubTagName Text(64), RowsTagName Text(64), RowFlag YesNo, ColDataType Text(20));" &
+              "INSERT INTO ScnrSets VALUES ('" & p.Src("book.mdb") & "', 'My Items', 1, '1', '', '', 'Item', 'Part', '', '', 0, 'String'), ('" & p.Src("book.mdb") & "', 'My Items', 2, '2', '', ' pcs', 'Count', 'Qty', 'detail', '', 0, 'Double')")
+        p.WriteCfg("Scenario=YES", "TableSettings=" & p.Src("sets.mdb"))
+        Assert.Equal(0, p.Run("-s" & p.Src("book.mdb"), "-n1", "-t" & p.Src("out.xml")))
+        Assert.Matches("<Part>Bolt</Part>\s*<detail>\s*<Qty>10 pcs</Qty>", Xml())
+    End Sub
+End Class

@@ -2,7 +2,7 @@
 ' console program: only the classes and members the console calls. A Jet database file (.mdb,
 ' TEMP_XLS, TableSettings) is a SQLite database through Mono.Data.Sqlite; a workbook
 ' (Extended Properties="Excel ...") is read through ExcelDataReader, each sheet as table "Name$",
-' ranges such as [Sheet1$A5:IV5], hdr=no giving columns F1...Fn, mixed columns read as text.
+' ranges such as [Sheet1$A5:IV5], hdr=no giving columns F1...Fn, types guessed from the first rows.
 Imports System.IO
 Imports System.Linq
 Imports System.Text.RegularExpressions
@@ -26,7 +26,7 @@ Namespace Global.System.Data.OleDb
         Public Property ConnectionString As String
         Friend Db As SqliteConnection
         Friend Book As DataSet
-        Friend Hdr As Boolean
+        Friend Hdr, Imex As Boolean
 
         Sub New(connectionString As String)
             Me.ConnectionString = connectionString
@@ -49,6 +49,7 @@ Namespace Global.System.Data.OleDb
                 Return
             End If
             Hdr = Not Regex.IsMatch(ext, "hdr\s*=\s*no", RegexOptions.IgnoreCase)
+            Imex = Regex.IsMatch(ext, "imex\s*=\s*1", RegexOptions.IgnoreCase)
             Book = New DataSet
             Using s = File.Open(src, FileMode.Open, FileAccess.Read, FileShare.ReadWrite), r = ExcelDataReader.ExcelReaderFactory.CreateReader(s)
                 Do
@@ -159,7 +160,8 @@ Namespace Global.System.Data.OleDb
         End Function
 
         ' "SELECT * FROM [Sheet$]" or "[Sheet$A1:IV1]": the used cells of the sheet or range; the first
-        ' row names the columns unless hdr=no. A column of one type keeps it, a mixed one is text.
+        ' row names the columns unless hdr=no. A column takes the type most of its first 8 values have,
+        ' text when they are mixed and IMEX=1; a value of another type reads as null (as text with IMEX=1).
         Private Function Sheet() As DataTable
             Dim m = Regex.Match(CommandText, "^\s*SELECT\s+\*\s+FROM\s+\['?(.+?)'?\$'?(?:([A-Z]+)(\d+):([A-Z]+)(\d+))?'?\]\s*$", RegexOptions.IgnoreCase)
             If Not m.Success OrElse Not Connection.Book.Tables.Contains(m.Groups(1).Value) Then
@@ -182,13 +184,15 @@ Namespace Global.System.Data.OleDb
             For c = c0 To c1
                 Dim n As String = If(Connection.Hdr, s.Rows(r0 - 1)(c).ToString, "")
                 If n = "" Or t.Columns.Contains(n) Then n = "F" & (c - c0 + 1)
-                Dim ty = (From i In Enumerable.Range(r0, Math.Max(0, r1 - r0 + 1)) Where Not IsDBNull(s.Rows(i)(c)) Select x = s.Rows(i)(c).GetType()).Distinct().ToList()
-                t.Columns.Add(n, If(ty.Count = 1, ty(0), GetType(String)))
+                Dim ty = (From i In Enumerable.Range(r0, Math.Max(0, Math.Min(8, r1 - r0 + 1))) Where Not IsDBNull(s.Rows(i)(c))
+                          Group By x = s.Rows(i)(c).GetType() Into k = Count() Order By k Descending, x Is GetType(String) Select x).ToList()
+                t.Columns.Add(n, If(ty.Count = 0 Or (ty.Count > 1 And Connection.Imex), GetType(String), ty(0)))
             Next
             For i = r0 To r1
                 Dim v(c1 - c0) As Object
                 For c = c0 To c1
-                    v(c - c0) = If(IsDBNull(s.Rows(i)(c)), DBNull.Value, If(t.Columns(c - c0).DataType Is GetType(String), s.Rows(i)(c).ToString, s.Rows(i)(c)))
+                    Dim x = s.Rows(i)(c), ct = t.Columns(c - c0).DataType
+                    v(c - c0) = If(IsDBNull(x) OrElse x.GetType() Is ct, x, If(ct Is GetType(String) And Connection.Imex, x.ToString, DBNull.Value))
                 Next
                 t.Rows.Add(v)
             Next

@@ -133,8 +133,8 @@ Namespace Global.System.Data.OleDb
             Return New OleDbDataReader(Run())
         End Function
 
-        ' The whole result as a table. SQLite keeps Jet's date columns as the text they were
-        ' given; they are read back as dates.
+        ' The whole result as a table. Where Jet turns the text given to a date column into a date,
+        ' SQLite keeps the text (as a number when it looks like one): it is read back as a date.
         Friend Function Run() As DataTable
             Dim t As New DataTable
             If Connection.Book IsNot Nothing Then Return Sheet()
@@ -148,7 +148,15 @@ Namespace Global.System.Data.OleDb
                     While r.Read()
                         Dim v(r.FieldCount - 1) As Object
                         For i = 0 To r.FieldCount - 1
-                            v(i) = If(r.IsDBNull(i) OrElse t.Columns(i).DataType IsNot GetType(Date), r.GetValue(i), CDate(r.GetString(i)))
+                            If r.IsDBNull(i) OrElse t.Columns(i).DataType IsNot GetType(Date) Then
+                                v(i) = r.GetValue(i)
+                            Else
+                                Try
+                                    v(i) = CDate(r.GetString(i))
+                                Catch ex As InvalidCastException
+                                    v(i) = CDate(CStr(r.GetDouble(i)))
+                                End Try
+                            End If
                         Next
                         t.Rows.Add(v)
                     End While

@@ -1,3 +1,5 @@
+Imports System.Xml
+Imports System.Text.RegularExpressions
 Imports System.Data.OleDb
 
 Partial Module Module1
@@ -129,16 +131,104 @@ Partial Module Module1
         Return n
     End Function
 
+    ''' <summary>-gdtd: the DTD of the XML that the same source and settings give, written to TargetFileName.</summary>
     Public Function ToDtd() As Boolean
-        Throw New NotImplementedException("ToDtd")
+        Dim tags As String = ""
+        DTDfileWrite()
+        If Returned > 0 Then Return False
+        For i As Integer = 0 To iAllLast - 1
+            SheetName = tblNames(i)
+            tags &= TableTag(i + 1) & ", "
+        Next
+        If Not (Parameters.RidDBtags = "YES" AndAlso iAllLast = 1) Then DTDString = "<!ELEMENT " & BuildTagClose(1, 0) & " ((" & Left(tags, Len(tags) - 2) & ")*)>" & vbLf & DTDString
+        IO.File.WriteAllText(Parameters.TargetFileName, DTDString)
+        Return True
     End Function
 
+    ''' <summary>-gxsd: the XML schema of the source's tables (as the desktop's CreateXsdSchema makes it), written to TargetFileName.</summary>
     Public Function ToXsd() As Boolean
-        Throw New NotImplementedException("ToXsd")
+        Dim ds As DataSet = Nothing, s As String
+        For i As Integer = 0 To iAllLast - 1
+            SheetName = tblNames(i)
+            If Not GetATable() Then Return False
+            If ds Is Nothing Then ds = dsAll.Clone Else ds.Merge(dsAll.Clone)
+        Next
+        s = Replace(ds.GetXmlSchema(), "<?xml version=""1.0"" encoding=""utf-16""?>", "<?xml version=""1.0""?>")
+        For i As Integer = 0 To iAllLast - 1
+            s = Replace(s, XmlConvert.EncodeName(tblNames(i)), XmlConvert.EncodeName(Replace(Replace(tblNames(i), "$", ""), "'", "")))
+        Next
+        IO.File.WriteAllText(Parameters.TargetFileName, s)
+        Return True
     End Function
 
+    ''' <summary>The table tag of table i (1-based) as the XML carries it.</summary>
+    Private Function TableTag(ByVal i As Integer) As String
+        SourceTableName = XmlConvert.EncodeName(SheetName)
+        Return FixedName(BuildTagClose(2, i))
+    End Function
+
+    ''' <summary>A built tag after ExportXmlToFile's renames of SheetName's text: no "$" or "'", no "_fielD_", spaces as "_", no "?".</summary>
+    Private Function FixedName(ByVal s As String) As String
+        s = Replace(s, XmlConvert.EncodeName(SheetName), XmlConvert.EncodeName(Replace(Replace(SheetName, "$", ""), "'", "")))
+        If Parameters.FastXls <> "YES" AndAlso bNeedRevised Then s = Replace(s, "_fielD_", "")
+        Return Replace(Replace(s, "_x0020_", "_"), "_x003F_", "")
+    End Function
+
+    ''' <summary>The attribute declarations of a built open tag (its name="…" pairs).</summary>
+    Private Function AttList(ByVal elem As String, ByVal openTag As String) As String
+        Dim s As String = ""
+        For Each m As Match In Regex.Matches(openTag, "\s([^\s=""]+)=""")
+            s &= " " & FixedName(m.Groups(1).Value) & " CDATA #IMPLIED"
+        Next
+        Return If(s = "", "", "<!ATTLIST " & elem & s & ">" & vbLf)
+    End Function
+
+    ''' <summary>
+    ''' Fills DTDString with the declarations of the table, record and field elements (and the root's
+    ''' attributes) of the XML, named as BuildTagOpen/BuildTagClose name them. The root's own
+    ''' ELEMENT declaration is left to the caller.
+    ''' </summary>
     Public Sub DTDfileWrite()
-        Throw New NotImplementedException("DTDfileWrite")
+        Dim seen As New Collections.Generic.HashSet(Of String)
+        Dim tables As New Collections.Generic.Dictionary(Of String, String)
+        Dim rec, fld, cols, atts As String
+        DTDString = ""
+        If Not (Parameters.RidDBtags = "YES" AndAlso iAllLast = 1) Then DTDString = AttList(BuildTagClose(1, 0), BuildTagOpen(1, 0, ""))
+        For t As Integer = 0 To iAllLast - 1
+            SheetName = tblNames(t)
+            If Not GetATable() Then Exit Sub
+            Dim tblTag As String = TableTag(t + 1)
+            If Not tables.ContainsKey(tblTag) Then tables(tblTag) = "" : DTDString &= AttList(tblTag, BuildTagOpen(2, t + 1, ""))
+            SourceTableName = XmlConvert.EncodeName(Replace(Replace(SheetName, "$", ""), "'", ""))
+            For r As Integer = 1 To Math.Max(1, dsAll.Tables(SheetName).Rows.Count)
+                rec = FixedName(BuildTagClose(3, r))
+                If InStr(" " & tables(tblTag), " " & rec & " |") = 0 Then tables(tblTag) &= rec & " | "
+                If Not seen.Add(rec) Then Continue For
+                cols = ""
+                atts = ""
+                For c As Integer = 1 To dsAll.Tables(SheetName).Columns.Count
+                    Dim col As DataColumn = dsAll.Tables(SheetName).Columns(c - 1)
+                    SourceColumnName = XmlConvert.EncodeName(col.ColumnName)
+                    fld = FixedName(BuildTagClose(4, c))
+                    cols &= fld & "?, "
+                    atts &= " " & FixedName(Replace(Replace(Replace(BuildTagOpen(4, c, col.DataType.ToString), """", ""), " ", "_"), "=", "_")) & " CDATA #IMPLIED"
+                    If Parameters.MappingMethod = "E" AndAlso seen.Add(fld) Then DTDString &= "<!ELEMENT " & fld & " (#PCDATA)>" & vbLf & AttList(fld, BuildTagOpen(4, c, col.DataType.ToString))
+                Next
+                Select Case Parameters.MappingMethod
+                    Case "E"
+                        DTDString &= "<!ELEMENT " & rec & " (" & Left(cols, Len(cols) - 2) & ")>" & vbLf & AttList(rec, BuildTagOpen(3, r, ""))
+                    Case "A"
+                        DTDString &= "<!ELEMENT " & rec & " EMPTY>" & vbLf & "<!ATTLIST " & rec & atts & ">" & vbLf
+                    Case "R"
+                        DTDString &= "<!ELEMENT " & rec & " (#PCDATA)>" & vbLf
+                    Case Else
+                        DTDString &= "<!ELEMENT " & rec & " EMPTY>" & vbLf
+                End Select
+            Next
+        Next
+        For Each kv In tables
+            DTDString &= "<!ELEMENT " & kv.Key & " (" & Left(kv.Value, Len(kv.Value) - 3) & ")*>" & vbLf
+        Next
     End Sub
 
     Public Function GetOdbcPath() As String

@@ -55,8 +55,8 @@ Partial Module Module1
                 bHasPfxSfx = False
                 strApp = AppPath & "TempXML.xml"
                 SheetName = tblNames(iTmp)
-                ' The table names are collected for the DTD root element declaration.
-                strTmpTblAll = strTmpTblAll & SheetName & ", "
+                ' The table tags are collected for the DTD root element declaration.
+                strTmpTblAll = strTmpTblAll & TableTag(iTmp + 1) & ", "
                 If Not GetATable() Then
                     ExportXmlToFile = False
                     Exit Function
@@ -555,7 +555,7 @@ nothing1:
                 End Try
                 iHaveNode = InStr(sFileContent, vbLf)
                 If iHaveNode > 0 Then
-                    strNew2 = Mid(sFileContent, 1, iHaveNode) & "<!DOCTYPE DTDSchema ["
+                    strNew2 = Mid(sFileContent, 1, iHaveNode) & "<!DOCTYPE " & If((Parameters.RidDBtags = "YES") AndAlso (iAllLast = 1), TableTag(1), BuildTagClose(1, 0)) & " ["
                     strNew2 = strNew2 & vbLf
                     iNodeNameLen = If((Parameters.RidDBtags = "YES") AndAlso (iAllLast = 1), 1, 0)
                     ' The trailing ", " is removed from the name list, so "A, B, " becomes "A, B".

@@ -231,7 +231,21 @@ Partial Module Module1
         Next
     End Sub
 
+    ''' <summary>
+    ''' The name of DSN number db_ODBCidx (from 1) in this machine's ODBC configuration: the file
+    ''' ODBCINI names, else ~/.odbc.ini, else odbc.ini in ODBCSYSINI or /etc; unixODBC's own sections
+    ''' [ODBC Data Sources] and [ODBC] are no DSNs.
+    ''' </summary>
     Public Function GetOdbcPath() As String
-        Throw New NotImplementedException("GetOdbcPath")
+        Dim ini As String = Environ("ODBCINI"), n As Integer = 0
+        If ini = "" Then ini = Environment.GetFolderPath(Environment.SpecialFolder.UserProfile) & "/.odbc.ini"
+        If Not IO.File.Exists(ini) Then ini = If(Environ("ODBCSYSINI") = "", "/etc", Environ("ODBCSYSINI")) & "/odbc.ini"
+        For Each m As Match In Regex.Matches(IO.File.ReadAllText(ini), "^\s*\[([^\]]+)\]", RegexOptions.Multiline)
+            If m.Groups(1).Value <> "ODBC Data Sources" AndAlso m.Groups(1).Value <> "ODBC" Then
+                n += 1
+                If n = Parameters.db_ODBCidx Then Return m.Groups(1).Value
+            End If
+        Next
+        Return ""
     End Function
 End Module

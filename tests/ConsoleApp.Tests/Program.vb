@@ -6,12 +6,14 @@ Imports System.Windows.Forms
 Public Class Program
     Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "cmdtest_" & Guid.NewGuid().ToString("N"))
     Public Output As String
+    Public ReadOnly Env As New Collections.Generic.Dictionary(Of String, String)
 
     Public Sub New()
         Directory.CreateDirectory(Folder)
         Dim bin = Path.GetDirectoryName(GetType(Program).Assembly.Location)
-        For Each f In Directory.GetFiles(bin).Concat(Directory.GetFiles(Path.Combine(bin, "data")))
-            File.Copy(f, Path.Combine(Folder, Path.GetFileName(f)))
+        Dim out = Path.Combine(bin, "..", "..", "..", "..", "..", "out")
+        For Each f In Directory.GetFiles(out, "*.dll").Concat(Directory.GetFiles(out, "*.exe*")).Concat(Directory.GetFiles(bin)).Concat(Directory.GetFiles(Path.Combine(bin, "data")))
+            If Not File.Exists(Src(Path.GetFileName(f))) Then File.Copy(f, Src(Path.GetFileName(f)))
         Next
         File.WriteAllText(Src("book.csv"), "Name,Amount,Day" & vbLf & "Apple,3,2024-01-15" & vbLf & "Pear,5,2024-02-20" & vbLf)
         File.WriteAllText(Src("fixed.txt"), "Apple 3 2024-01-15" & vbLf & "Pear 5 2024-02-20" & vbLf)
@@ -45,6 +47,9 @@ Public Class Program
         psi.UseShellExecute = False
         psi.RedirectStandardOutput = True
         psi.EnvironmentVariables("MONO_IOMAP") = "all"
+        For Each kv In Env
+            psi.EnvironmentVariables(kv.Key) = kv.Value
+        Next
         Using p = System.Diagnostics.Process.Start(psi)
             Output = p.StandardOutput.ReadToEnd()
             p.WaitForExit()

@@ -10,6 +10,7 @@ Public Class Program
 
     Public Sub New()
         Directory.CreateDirectory(Folder)
+        AddHandler AppDomain.CurrentDomain.DomainUnload, Sub() If Directory.Exists(Folder) Then Directory.Delete(Folder, True)
         Dim bin = Path.GetDirectoryName(GetType(Program).Assembly.Location)
         Dim out = Path.Combine(bin, "..", "..", "..", "..", "..", "out")
         For Each f In Directory.GetFiles(out, "*.dll").Concat(Directory.GetFiles(out, "*.exe*")).Concat(Directory.GetFiles(bin)).Concat(Directory.GetFiles(Path.Combine(bin, "data")))
@@ -105,6 +106,7 @@ Public Class Unlicensed
     Public Function Run(args() As String) As Integer
         Dim m = GetType(ConsoleApp.Module1), flags = BindingFlags.NonPublic Or BindingFlags.Static
         ConsoleApp.Module1.Parameters = ConsoleApp.Module1.Prm
+        m.GetField("startTime", flags).SetValue(Nothing, DateAndTime.Timer)
         m.GetMethod("LoadOrCreateConfig", flags).Invoke(Nothing, Nothing)
         m.GetField("TagSuffix", flags).SetValue(Nothing, If(ConsoleApp.Module1.Prm.Clear13 = "YES", "", vbCr))
         m.GetField("commandArgs", flags).SetValue(Nothing, args)

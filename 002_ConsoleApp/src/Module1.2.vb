@@ -330,9 +330,9 @@ Partial Module Module1
                 If Parameters.UseDbConnection = "YES" Then
                     Parameters.TargetFileName = Parameters.db_Name & "." & LCase(Parameters.TargetTypeName)
                 Else
-                    ' The last three characters of the source name are replaced with the target
-                    ' type, e.g. "book.xls" with xml gives "book.xml".
-                    Parameters.TargetFileName = Mid(Trim(Parameters.SourceFileName), 1, Len(Trim(Parameters.SourceFileName)) - 3) & LCase(Parameters.TargetTypeName)
+                    ' The source name's extension is replaced with the target type, e.g.
+                    ' "book.xlsx" with xml gives "book.xml".
+                    Parameters.TargetFileName = Mid(Trim(Parameters.SourceFileName), 1, InStrRev(Trim(Parameters.SourceFileName), ".")) & LCase(Parameters.TargetTypeName)
                 End If
             End If
 

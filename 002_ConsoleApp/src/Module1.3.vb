@@ -217,6 +217,7 @@ Partial Module Module1
                             ' <dataset>. That wrapper is closed below and after the row rewrite.
                             If Parameters.WritingMethod = "TX" Then
                                 '*** DTD schema here ******
+                                DTDString = ""
                                 BuildTableDtd(SheetName)
                                 strTmpTag = strTmpTag & vbLf & DTDString & vbLf & "<dataset>" & vbLf
                             End If

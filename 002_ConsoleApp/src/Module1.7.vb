@@ -169,14 +169,14 @@ Partial Module Module1
                     Replace(SheetName, "$", "") & " file." & vbLf & _
                     "Please open that file in MS Excel and eliminate unnecessary OR EMPTY fields. " & _
                     "XML Converter can open data source with maximum 256 columns only. Probably your Excel file contents empty tail columns. Just select them and delete." _
-                    , "Excel Source file Error")
+                    & vbLf & "Excel Source file Error")
                 ErrStr = ErrStr & vbLf & ex.Message & vbLf & _
                     "You have defined too many columns in your Excel Source " & _
                     Replace(SheetName, "$", "") & " file." & vbLf & _
                     "Please open that file in MS Excel and eliminate unnecessary OR EMPTY fields. " & _
                     "XML Converter can open data source with maximum 256 columns only. Probably your Excel file contents empty tail columns. Just select them and delete."
             Else
-                Console.WriteLine(ex.Message, "Excel Source file Error")
+                Console.WriteLine(ex.Message & vbLf & "Excel Source file Error")
                 ErrStr = ErrStr & vbLf & ex.Message & vbLf & "Excel Source file Error"
             End If
             adp.Dispose()

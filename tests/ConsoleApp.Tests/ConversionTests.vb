@@ -21,6 +21,8 @@ Public Class ConversionTests
         Assert.Contains("<table name=""Orders$"">", x)
         Assert.Contains("<Amount>5.5</Amount>", x)
         Assert.Contains("<Day>", x)
+        Assert.Equal(0, p.Run("-s" & p.Src("book.xlsx")))
+        Assert.Contains("<Item>Bolt</Item>", File.ReadAllText(p.Src("book.xml")))
     End Sub
 
     <Fact>
@@ -79,6 +81,8 @@ Public Class ConversionTests
         Assert.Equal(0, p.Run("-s" & p.Src("book.mdb"), "-n1", "-t" & p.Src("out.xml"), "-wtx"))
         Assert.Contains("<column name=""Item"" type=""string"" />", Xml())
         Assert.Contains("<dataset>", Xml())
+        Assert.Equal(0, p.Run("-s" & p.Src("book.mdb"), "-t" & p.Src("out.xml"), "-wtx"))
+        Assert.Equal(6, Text.RegularExpressions.Regex.Matches(Xml(), "<column ").Count)
         Assert.Equal(0, p.Run("-s" & p.Src("book.xls"), "-t" & p.Src("out.xml"), "-hno"))
         Assert.Contains("<F1>Item</F1>", Xml())
     End Sub

@@ -212,7 +212,7 @@ Partial Module Module1
                         iTmpFound = InStr(strTmp, ">")
                         If iTmpFound > 0 Then
                             SourceTableName = Split(Mid(strTmp, 3, iTmpFound - 3), " ")(0)
-                            strTmpTag = "<" & BuildTagOpen(2, iTmp + 1, "") & ">"
+                            strTmpTag = "<" & BuildTagOpen(2, iTmp + 1, "") & Mid(strTmp, 3 + Len(SourceTableName), iTmpFound - 3 - Len(SourceTableName)) & ">"
                             ' TX puts the table's DTD inside the table tag and wraps the rows in
                             ' <dataset>. That wrapper is closed below and after the row rewrite.
                             If Parameters.WritingMethod = "TX" Then

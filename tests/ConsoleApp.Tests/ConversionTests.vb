@@ -35,7 +35,7 @@ Public Class ConversionTests
     End Sub
 
     <Fact>
-    Public Sub AccessFileTablesByNumberNameAndBracketedName()
+    Public Sub AccessFileTablesByNumberNameAndBracketedNameDemoTakesTheFirst()
         Assert.Equal(0, p.RunUnlicensed("-s" & p.Src("book.mdb"), "-n2", "-t" & p.Src("out.xml")))
         Assert.Contains("<Name>Apple</Name>", Xml())
         Assert.Equal(0, p.RunUnlicensed("-s" & p.Src("book.mdb"), "-nOrders", "-t" & p.Src("out.xml")))
@@ -44,6 +44,9 @@ Public Class ConversionTests
         Assert.Contains("<Item>Nut</Item>", Xml())
         Assert.DoesNotContain("Orders", Xml())
         Assert.Equal(3, p.RunUnlicensed("-s" & p.Src("book.mdb"), "-n3", "-t" & p.Src("out.xml")))
+        Assert.Equal(0, p.Run("-s" & p.Src("book.mdb"), "-n2", "-t" & p.Src("out.xml")))
+        Assert.Contains("<Item>Bolt</Item>", Xml())
+        Assert.DoesNotContain("Apple", Xml())
     End Sub
 
     <Fact>

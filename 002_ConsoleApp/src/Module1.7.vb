@@ -131,7 +131,7 @@ Partial Module Module1
         ds = ccnSRC.GetOleDbSchemaTable(OleDb.OleDbSchemaGuid.Tables, New Object() {Nothing, Nothing, Nothing, "TABLE"})
         Try
             For K = 0 To N - 1
-            adp = New OleDb.OleDbDataAdapter
+                adp = New OleDb.OleDbDataAdapter
 
                 TableName = ArraySheetDef(K + 1, 4)
                 cmd = New OleDb.OleDbCommand("SELECT * FROM [" & TableName & "]", ccnSRC)

@@ -105,5 +105,13 @@ namespace XMLConverter
         public byte[] gifFilter;
         public byte[] gifPreferences;
         public byte[] gifConvert;
+
+        /// <summary>
+        /// Turns one of the byte arrays above into an image; a field left null gives no image.
+        /// </summary>
+        public System.Drawing.Image StringImage(byte[] data)
+        {
+            return data == null ? null : System.Drawing.Image.FromStream(new System.IO.MemoryStream(data));
+        }
     }//public class ImagingVariables
 }

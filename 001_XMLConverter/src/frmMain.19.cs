@@ -202,9 +202,22 @@ namespace XMLConverter
             grid.AllowUserToResizeRows = GlobModl.DGVAllowUserToResizeRows;
             grid.SelectionMode = (DataGridViewSelectionMode)Enum.Parse(typeof(DataGridViewSelectionMode), GlobModl.DGVSelectionMode);
             grid.DefaultCellStyle.WrapMode = GlobModl.DGVRowsWrapMode ? DataGridViewTriState.True : DataGridViewTriState.False;
-            grid.AutoSizeColumnsMode = (DataGridViewAutoSizeColumnsMode)Enum.Parse(typeof(DataGridViewAutoSizeColumnsMode), GlobModl.DGVAutoSizeColumnsMode);
+            // Mono sizes columns by their cells while a binding is still adding them, and fails
+            // there; so the grid binds unsized and each binding's columns are sized once bound.
+            grid.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None;
+            grid.DataBindingComplete -= SizeGridColumns;
+            grid.DataBindingComplete += SizeGridColumns;
             grid.AllowUserToResizeColumns = GlobModl.DGVAllowUserToResizeColumns;
             grid.AlternatingRowsDefaultCellStyle.BackColor = GlobModl.AlternateColors ? Color.FromArgb(Conversions.ToInteger(GlobModl.DataGridAltBackColor)) : Color.Empty;
+        }
+
+        private void SizeGridColumns(object sender, DataGridViewBindingCompleteEventArgs e)
+        {
+            var mode = (DataGridViewAutoSizeColumnsMode)Enum.Parse(typeof(DataGridViewAutoSizeColumnsMode), GlobModl.DGVAutoSizeColumnsMode);
+            if (mode == DataGridViewAutoSizeColumnsMode.None || mode == DataGridViewAutoSizeColumnsMode.Fill)
+                DataGridView1.AutoSizeColumnsMode = mode;
+            else
+                DataGridView1.AutoResizeColumns(mode);
         }
 
         // Jobs of later issues: the generators, table loading and the readers of each source kind.

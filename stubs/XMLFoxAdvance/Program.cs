@@ -10,7 +10,9 @@ static class Program
     static void Main(string[] args)
     {
         string file = string.Join(" ", args);
-        File.AppendAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "received.log"),
+        // The program may be started by a Windows-style path ("...\XMLFox\XMLFoxAdvance.exe").
+        string dir = Path.GetDirectoryName(typeof(Program).Assembly.Location.Replace('\\', Path.DirectorySeparatorChar));
+        File.AppendAllText(Path.Combine(dir, "received.log"),
             DateTime.Now.ToString("s") + "\t" + file + Environment.NewLine);
         MessageBox.Show(file == "" ? "Started without a file." : "Received: " + file,
             "XMLFoxAdvance stand-in");

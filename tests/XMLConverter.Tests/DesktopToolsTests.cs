@@ -25,8 +25,13 @@ public class DesktopToolsTests
     private static readonly string ProgramDir = Path.GetDirectoryName(typeof(frmMain).Assembly.Location) + Path.DirectorySeparatorChar;
     private const BindingFlags Any = BindingFlags.Instance | BindingFlags.Static | BindingFlags.Public | BindingFlags.NonPublic;
 
-    private static object Get(object o, string name) =>
-        (object)o.GetType().GetField(name, Any)?.GetValue(o) ?? o.GetType().GetProperty(name, Any).GetValue(o);
+    private static object Get(object o, string name)
+    {
+        for (Type t = o.GetType(); t != null; t = t.BaseType)
+            if (t.GetField(name, Any) != null)
+                return t.GetField(name, Any).GetValue(o);
+        return o.GetType().GetProperty(name, Any).GetValue(o);
+    }
 
     private static void Call(object o, string name) =>
         o.GetType().GetMethod(name, Any).Invoke(o, new object[] { null, EventArgs.Empty });
@@ -250,5 +255,31 @@ public class DesktopToolsTests
             if (micros[j, 0].StartsWith("1"))
                 command = Strings.Mid(Strings.Replace(micros[j, 1], "*", " "), Strings.InStr(Strings.Replace(micros[j, 1], "*", " "), " | ") + 3);
         Assert.Equal("cp -f /tmp/x", command);
+    }
+
+    [Fact]
+    public void ConvertXmlToHandsTheFileToXMLFoxAdvance()
+    {
+        // Where LoadSettings finds the editor: the stand-in built beside the program in out/.
+        string fox = Path.GetFullPath(ProgramDir + "../../../../../out/XMLFox/XMLFoxAdvance.exe");
+        string log = Path.GetDirectoryName(fox) + "/received.log";
+        Microsoft.Win32.Registry.LocalMachine.CreateSubKey(@"SOFTWARE\DrareRen\XMLFoxAdvance").SetValue("rootDir", fox);
+        string xml = Path.Combine(Path.GetTempPath(), "convert me " + Guid.NewGuid().ToString("N") + ".xml");
+        File.WriteAllText(xml, "<a/>");
+        frmMain program = null;
+        RunProgram(main => { program = main; main.tsmnConvertXML.PerformClick(); }, f =>
+        {
+            if (program == null || !f.GetType().FullName.Contains("CommonDialog")) return false;
+            ((ComboBox)Get(program.dlgOpen, "fileNameComboBox")).Text = xml;
+            ((Button)Get(program.dlgOpen, "openSaveButton")).PerformClick();
+            return true;
+        });
+        for (int i = 0; i < 100 && !(File.Exists(log) && File.ReadAllText(log).Contains(xml)); i++)
+            Thread.Sleep(100);
+        // The stand-in shows the file name and waits: it is ended here, by its process id.
+        foreach (string dir in Directory.GetDirectories("/proc"))
+            if (int.TryParse(Path.GetFileName(dir), out int id) && File.Exists(dir + "/cmdline") && File.ReadAllText(dir + "/cmdline").Contains(xml))
+                System.Diagnostics.Process.GetProcessById(id).Kill();
+        Assert.Contains("\t" + xml, File.ReadAllText(log));
     }
 }

@@ -70,6 +70,9 @@ public class XMLViewTests : IDisposable
         Click(v.btnDecrIntd);
         Assert.Equal(Doc, r.Text);
         r.Text = "<a><b x=\"1\"/><c>t</c><d>";
+        r.Select(4, 1);
+        Click(v.btnCut);
+        Click(v.btnUndo);
         r.Select(r.Text.Length, 0);
         Click(v.btnComplTag);
         Click(v.btnComplTag);

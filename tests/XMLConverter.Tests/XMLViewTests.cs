@@ -79,6 +79,10 @@ public class XMLViewTests : IDisposable
         Assert.Equal("<a><b x=\"1\"/><c>t</c><d></d></a>", r.Text);
         Click(v.btnComplTag);
         Assert.EndsWith("</d></a>", r.Text);
+        r.Font = new Font(FontFamily.GenericMonospace, 11, FontStyle.Bold);
+        using (Answer())
+            Click(v.btnFont);
+        Assert.Equal(new[] { r.Font.Name, "11", "Bold" }, new[] { GlobModl.EditFont, GlobModl.EditSize, GlobModl.EditStyle });
     }
 
     [Fact]

@@ -8,9 +8,6 @@ using System.Windows.Forms;
 using XMLConverter;
 using Xunit;
 
-// Forms of one test must not meet the timers of another (StartTests closes every other form).
-[assembly: CollectionBehavior(DisableTestParallelization = true)]
-
 // The XML view as frmMain joins it: created with XMLView(true), put in a panel, sized through
 // cSize and filled through PopulateTabs; buttons and menu items are clicked through their wiring.
 public class XMLViewTests : IDisposable

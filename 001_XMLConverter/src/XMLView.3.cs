@@ -41,6 +41,7 @@ namespace XMLConverter
         private List<Point> ErrPlaces = new List<Point>();
         private bool bSplitting;
         private const string XSDns = "http://www.w3.org/2001/XMLSchema";
+        private const string NewXSD = "<?xml version=\"1.0\" encoding=\"utf-8\"?>\n<xs:schema xmlns:xs=\"" + XSDns + "\">\n</xs:schema>";
 
         public XMLView(bool bShowSchema)
         {
@@ -559,7 +560,7 @@ namespace XMLConverter
         {
             if (SchemaDoc == null)
             {
-                btnNewXSDF_Click(null, null);
+                LoadSchema(NewXSD, "");
             }
             TreeNode t = tvSchema.SelectedNode ?? tvSchema.Nodes[0];
             XmlElement el = SchemaDoc.CreateElement(SchemaDoc.DocumentElement.Prefix, Construct, XSDns);
@@ -680,14 +681,11 @@ namespace XMLConverter
             try
             {
                 XmlDocument d = new XmlDocument();
-                d.LoadXml("<p xmlns:xs=\"" + XSDns + "\" " + a + "/>");
+                d.LoadXml("<p " + a + "/>");
                 el.Attributes.RemoveAll();
                 foreach (XmlAttribute at in d.DocumentElement.Attributes)
                 {
-                    if (at.Name != "xmlns:xs" || t.Parent == null)
-                    {
-                        el.SetAttribute(at.LocalName, at.NamespaceURI, at.Value);
-                    }
+                    el.Attributes.Append((XmlAttribute)SchemaDoc.ImportNode(at, true));
                 }
                 t.Text = SchemaLabel(el);
                 SchemaChanged();
@@ -707,7 +705,7 @@ namespace XMLConverter
 
         private void btnNewXSDF_Click(object sender, EventArgs e)
         {
-            PopulateTabs("<?xml version=\"1.0\" encoding=\"utf-8\"?>\n<xs:schema xmlns:xs=\"" + XSDns + "\">\n</xs:schema>", 1, "xsd");
+            PopulateTabs(NewXSD, 1, "xsd");
         }
 
         private void btnOpenF_Click(object sender, EventArgs e)

@@ -143,8 +143,12 @@ public class XMLViewTests : IDisposable
         v.MenuSchmAdd3.PerformClick();
         v.MenuSchmAdd2.PerformClick();
         string path = Path.Combine(Path.GetTempPath(), "xmlview-test.xsd");
-        v.Save(path);
-        XMLView w = View(File.ReadAllText(path), "xsd");
+        File.Delete(path);
+        using (Answer(path))
+            Click(v.btnSave);
+        XMLView w = View(Doc, "xml");
+        using (Answer(path))
+            Click(w.btnOpen);
         TreeNode el = w.tvSchema.Nodes[0].Nodes[0];
         Assert.Equal("element NewElement", el.Text);
         Assert.Equal("complexType", el.Nodes[0].Text);

@@ -67,12 +67,19 @@ public class XMLViewTests : IDisposable
         Click(v.btnDecrIntd);
         Assert.Equal(Doc, r.Text);
         r.Text = "<a><b x=\"1\"/><c>t</c><d>";
+        r.Select(4, 1);
+        Click(v.btnCut);
+        Click(v.btnUndo);
         r.Select(r.Text.Length, 0);
         Click(v.btnComplTag);
         Click(v.btnComplTag);
         Assert.Equal("<a><b x=\"1\"/><c>t</c><d></d></a>", r.Text);
         Click(v.btnComplTag);
         Assert.EndsWith("</d></a>", r.Text);
+        r.Font = new Font(FontFamily.GenericMonospace, 11, FontStyle.Bold);
+        using (Answer())
+            Click(v.btnFont);
+        Assert.Equal(new[] { r.Font.Name, "11", "Bold" }, new[] { GlobModl.EditFont, GlobModl.EditSize, GlobModl.EditStyle });
     }
 
     [Fact]
@@ -136,8 +143,12 @@ public class XMLViewTests : IDisposable
         v.MenuSchmAdd3.PerformClick();
         v.MenuSchmAdd2.PerformClick();
         string path = Path.Combine(Path.GetTempPath(), "xmlview-test.xsd");
-        v.Save(path);
-        XMLView w = View(File.ReadAllText(path), "xsd");
+        File.Delete(path);
+        using (Answer(path))
+            Click(v.btnSave);
+        XMLView w = View(Doc, "xml");
+        using (Answer(path))
+            Click(w.btnOpen);
         TreeNode el = w.tvSchema.Nodes[0].Nodes[0];
         Assert.Equal("element NewElement", el.Text);
         Assert.Equal("complexType", el.Nodes[0].Text);

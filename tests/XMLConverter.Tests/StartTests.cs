@@ -17,7 +17,8 @@ public class StartTests
     [Fact]
     public void StartShowsWelcomeThenDemoTitledMainWindowAndSavesSettings()
     {
-        try { Interaction.DeleteSetting("XMLConverter"); } catch (ArgumentException) { }
+        foreach (var setting in new[] { new[] { "Options", "ShowWelcome" }, new[] { "Positions", "frmWidth" } })
+            try { Interaction.DeleteSetting("XMLConverter", setting[0], setting[1]); } catch (ArgumentException) { }
         GlobModl.AppPath = ProgramDir;
         string title = null;
         int width = 0;

@@ -5,9 +5,10 @@ using Microsoft.VisualBasic.CompilerServices;
 namespace XMLConverter
 {
     /// <summary>
-    /// Opens the help document (GlobModl.HelpDoc beside the program) in the system's viewer, and
-    /// closes the viewers it opened. The document has no topic anchors, so every topic opens it
-    /// at its start.
+    /// Opens the help document (GlobModl.HelpDoc beside the program) in the system's viewer
+    /// (through xdg-open on Linux, where Mono cannot start a document itself); Close ends the
+    /// process it started (on Linux xdg-open, whose viewer stays open). The document has no
+    /// topic anchors, so every topic opens it at its start.
     /// </summary>
     public class HelpSystem
     {
@@ -17,7 +18,10 @@ namespace XMLConverter
         {
             try
             {
-                viewer = Process.Start(GlobModl.AppPath + GlobModl.HelpDoc);
+                if (Environment.OSVersion.Platform == PlatformID.Unix)
+                    viewer = Process.Start("xdg-open", "\"" + GlobModl.AppPath + GlobModl.HelpDoc + "\"");
+                else
+                    viewer = Process.Start(GlobModl.AppPath + GlobModl.HelpDoc);
             }
             catch (Exception ex)
             {
@@ -30,7 +34,7 @@ namespace XMLConverter
         public void Close()
         {
             if (viewer != null && !viewer.HasExited)
-                viewer.CloseMainWindow();
+                viewer.Kill();
             viewer = null;
         }
     }

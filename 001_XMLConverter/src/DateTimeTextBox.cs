@@ -66,12 +66,12 @@ namespace XMLConverter
         public string DelimiterChar { get; set; }
         public object DefaultValue { get; set; }
         public bool ErrMessageVisible { get; set; }
-        public string ErrMessageNumericOnly;
-        public string ErrMessageMaxMonths;
-        public string ErrMessageMaxMinutes;
-        public string ErrMessageMaxHours;
-        public string ErrMessageRightDay;
-        public string ErrMessageYearsStart;
+        public string ErrMessageNumericOnly = "";
+        public string ErrMessageMaxMonths = "";
+        public string ErrMessageMaxMinutes = "";
+        public string ErrMessageMaxHours = "";
+        public string ErrMessageRightDay = "";
+        public string ErrMessageYearsStart = "";
         public bool notEmptyOnly { get; set; }
         public Color ProblemColor { get; set; }
         private CountLabel GetProps;

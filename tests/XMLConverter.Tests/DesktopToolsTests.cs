@@ -184,6 +184,40 @@ public class DesktopToolsTests
     }
 
     [Fact]
+    public void FilterBoxesWarnOfWhatTheyCannotTake()
+    {
+        var warnings = new List<string>();
+        RunProgram(main =>
+        {
+            ShowTable(main);
+            main.btnFilter.PerformClick();
+        }, f =>
+        {
+            if (f is frmFilter filter)
+            {
+                var gridX = (DataGridView)Get(filter, "gridX");
+                foreach (string column in new[] { "Day", "Price" })
+                {
+                    gridX.CurrentCell = gridX.Rows[0].Cells[column];
+                    Click(filter, "Condition...");
+                }
+                filter.Close();
+                return true;
+            }
+            if (!(f is frmFilterDate) && !(f is frmFilterNumeric)) return false;
+            // A letter typed into the range's first box.
+            var box = (TextBox)Get(f, "TextBox1");
+            box.Focus();
+            var key = new KeyPressEventArgs('x');
+            box.GetType().GetMethod("OnKeyPress", Any).Invoke(box, new object[] { key });
+            warnings.Add((key.Handled ? "refused: " : "taken: ") + ((ToolTip)Get(box, "toolTip1")).GetToolTip(box));
+            f.Close();
+            return true;
+        });
+        Assert.Equal(new[] { "refused: Please enter numbers and '/' only", "refused: Please enter numbers and '.' only" }, warnings);
+    }
+
+    [Fact]
     public void OptionsAndGridPreferencesAreAppliedAndKeptAfterRestart()
     {
         var mode = DataGridViewSelectionMode.FullRowSelect;

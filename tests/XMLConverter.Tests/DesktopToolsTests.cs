@@ -106,8 +106,9 @@ public class DesktopToolsTests
         t.Columns.Add("Name");
         t.Columns.Add("Price", typeof(double));
         t.Columns.Add("Day", typeof(DateTime));
+        t.Columns.Add("Code");
         for (int i = 0; i < 30; i++)
-            t.Rows.Add("n" + i % 5, i * 1.5, new DateTime(2020, 1, 1).AddDays(i));
+            t.Rows.Add("n" + i % 5, i * 1.5, new DateTime(2020, 1, 1).AddDays(i), "c" + i);
         return t;
     }
 
@@ -181,6 +182,31 @@ public class DesktopToolsTests
             return true;
         });
         Assert.Equal(Enumerable.Range(9, 10).Select(i => new DateTime(2020, 1, 1).AddDays(i)), days);
+    }
+
+    [Fact]
+    public void FilterByValueLeavesMatchingRows()
+    {
+        var rows = new List<string>();
+        RunProgram(main =>
+        {
+            ShowTable(main);
+            main.btnFilter.PerformClick();
+            rows = Rows(main).Select(r => r.Cells["Name"].Value + " " + r.Cells["Code"].Value).ToList();
+        }, f =>
+        {
+            if (!(f is frmFilter filter)) return false;
+            // Name equal to n1, and a code ending with 1.
+            filter.tbl.Rows[0]["Name"] = "n1";
+            ((ComboBox)Get(filter, "cboOp")).SelectedItem = "ends with";
+            ((TextBox)Get(filter, "txtText")).Text = "1";
+            var gridX = (DataGridView)Get(filter, "gridX");
+            gridX.CurrentCell = gridX.Rows[0].Cells["Code"];
+            Click(filter, "Condition...");
+            Click(filter, "Filter");
+            return true;
+        });
+        Assert.Equal(new[] { "n1 c1", "n1 c11", "n1 c21" }, rows);
     }
 
     [Fact]

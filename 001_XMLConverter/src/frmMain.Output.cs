@@ -198,7 +198,7 @@ namespace XMLConverter
                 ds.WriteXml(sw, writMeth == 3 ? XmlWriteMode.DiffGram : XmlWriteMode.IgnoreSchema);
                 sb.Append("<" + this.BuildStartTag(2, i + 1) + ">\n");
                 if (writMeth == 5) sb.Append(TransXColumns(src) + "<dataset>\n");
-                sb.Append(writMeth == 3 ? sw.ToString() + "\n" : this.RenameRows(sw.ToString(), src));
+                sb.Append(writMeth == 3 ? NoDecl(sw.ToString()) + "\n" : this.RenameRows(sw.ToString(), src));
                 if (writMeth == 5) sb.Append("</dataset>\n");
                 sb.Append("</" + this.BuildEndTag(2, i + 1) + ">\n");
             }
@@ -220,7 +220,7 @@ namespace XMLConverter
                 back.ReadXml(new StringReader(body));
                 var sw = new StringWriter();
                 back.WriteXml(sw, XmlWriteMode.WriteSchema);
-                return decl + sw.ToString();
+                return decl + NoDecl(sw.ToString());
             }
             if (writMeth == 4)
             {
@@ -278,6 +278,11 @@ namespace XMLConverter
         {
             this.akj = XmlConvert.DecodeName(writtenName);
             return src.Columns[XmlConvert.DecodeName(writtenName)];
+        }
+
+        private static string NoDecl(string xml)
+        {
+            return System.Text.RegularExpressions.Regex.Replace(xml, @"^\s*<\?xml[^>]*\?>\s*", "");
         }
 
         private static string Flat(string tag)
@@ -468,7 +473,7 @@ namespace XMLConverter
             }
             var sw = new StringWriter();
             ds.WriteXml(sw, XmlWriteMode.IgnoreSchema);
-            return "<?xml version=\"1.0\" encoding=\"UTF-8\" standalone=\"yes\" ?>\n" + sw.ToString();
+            return "<?xml version=\"1.0\" encoding=\"UTF-8\" standalone=\"yes\" ?>\n" + NoDecl(sw.ToString());
         }
     }
 }

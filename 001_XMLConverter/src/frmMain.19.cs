@@ -202,9 +202,6 @@ namespace XMLConverter
         }
 
         // Jobs of later issues: the generators, table loading and the readers of each source kind.
-        private void alt() => throw new NotImplementedException();
-        private void alu(string tableName) => throw new NotImplementedException();
-        private void alv() => throw new NotImplementedException();
         private void amb(int mode) => throw new NotImplementedException();
         private void amc() => throw new NotImplementedException();
         private int amd(string level) => throw new NotImplementedException();
@@ -219,7 +216,6 @@ namespace XMLConverter
         private string CellColName(int column) => throw new NotImplementedException();
         private string RightFieldName(string name) => throw new NotImplementedException();
         private int ColumnDataType(string typeName) => throw new NotImplementedException();
-        private void ToolStripMenuItem19_Click(object sender, EventArgs e) => throw new NotImplementedException();
         private void mnuCreateTable_Click(object sender, EventArgs e) => throw new NotImplementedException();
         private void dlgSave_FileOk(object sender, CancelEventArgs e) => throw new NotImplementedException();
         private void btnPrint_Click(object sender, EventArgs e) => throw new NotImplementedException();

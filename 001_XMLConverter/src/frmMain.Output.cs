@@ -19,9 +19,6 @@ namespace XMLConverter
     // order of the console's Select Case lists; 1 is the default of both.
     public partial class frmMain
     {
-        private void ToolStripMenuItem9_Click(object sender, EventArgs e) { this.CreateDtdItem_Click(sender, e); }
-        private void ToolStripMenuItem10_Click(object sender, EventArgs e) { this.CreateXsdItem_Click(sender, e); }
-        private void ToolStripMenuItem11_Click(object sender, EventArgs e) { this.CreateXmlItem_Click(sender, e); }
 
         /// <summary>Create TransX Schema: the XML in TransX form (table, lookup-key, columns, dataset)
         /// under the "TransX tags Schema" tag settings; the user's tags and writing method come back after.</summary>

@@ -353,7 +353,9 @@ namespace XMLConverter
                         var cmd = new OleDbCommand("Select * from Sets where fileName=? and tableName=?", con);
                         cmd.Parameters.AddWithValue("fileName", GlobModl.strPath ?? "");
                         cmd.Parameters.AddWithValue("tableName", "\"" + src.TableName + (src.TableName.EndsWith("$") ? "" : "$") + "\"");
-                        new OleDbDataAdapter(cmd).Fill(sets);
+                        var set = new DataSet();
+                        new OleDbDataAdapter { SelectCommand = cmd }.Fill(set);
+                        sets = set.Tables[0];
                     }
                 }
                 catch (Exception exception1)

@@ -99,7 +99,7 @@ namespace XMLConverter
             try
             {
                 this.ShowBar(10, "Create DTD");
-                this.ShowOutput(DtdOf(this.BuildXml(tables, 1)), "dtd");
+                this.ShowOutput(DtdOf(this.BuildXml(tables, GlobModl.WritMeth == 5 ? 5 : 1)), "dtd");
             }
             catch (Exception exception1)
             {
@@ -195,7 +195,8 @@ namespace XMLConverter
                 ds.WriteXml(sw, writMeth == 3 ? XmlWriteMode.DiffGram : XmlWriteMode.IgnoreSchema);
                 sb.Append("<" + this.BuildStartTag(2, i + 1) + ">\n");
                 if (writMeth == 5) sb.Append(TransXColumns(src) + "<dataset>\n");
-                sb.Append(writMeth == 3 ? NoDecl(sw.ToString()) + "\n" : this.RenameRows(sw.ToString(), src));
+                // As in the console, the encoded table name becomes the one without $ and ' wherever it occurs.
+                sb.Append(Strings.Replace(writMeth == 3 ? NoDecl(sw.ToString()) + "\n" : this.RenameRows(sw.ToString(), src), XmlConvert.EncodeName(src.TableName), XmlConvert.EncodeName(Conversions.ToString(this.aki))));
                 if (writMeth == 5) sb.Append("</dataset>\n");
                 sb.Append("</" + this.BuildEndTag(2, i + 1) + ">\n");
             }
@@ -203,7 +204,9 @@ namespace XMLConverter
             if (root) body = "<" + this.BuildStartTag(1) + ">\n" + body + "</" + this.BuildEndTag(1) + ">\n";
             // XmlConvert writes a space as _x0020_ and a question mark as _x003F_ (as in the console).
             body = Strings.Replace(Strings.Replace(body, "_x0020_", "_"), "_x003F_", "");
-            string decl = "<?xml version=\"1.0\" encoding=\"UTF-8\" standalone=\"yes\" ?>\n";
+            // A date whose time part is midnight is cut down to the date.
+            body = Strings.Replace(Strings.Replace(body, " 12:00:00 AM<", "<"), " 12:00:00 AM\"", "\"");
+            string decl = "<?xml version=\"1.0\" encoding=\"UTF-8\" ?>\n";
             if (GlobModl.allowXSL && writMeth <= 2 && GlobModl.MappMeth <= 2 && Conversions.ToString(this.akh) == "xml")
             {
                 // The stylesheet goes to TempDir (removed at exit) and is referenced from the XML.
@@ -472,7 +475,7 @@ namespace XMLConverter
             }
             var sw = new StringWriter();
             ds.WriteXml(sw, XmlWriteMode.IgnoreSchema);
-            return "<?xml version=\"1.0\" encoding=\"UTF-8\" standalone=\"yes\" ?>\n" + NoDecl(sw.ToString());
+            return "<?xml version=\"1.0\" encoding=\"UTF-8\" ?>\n" + NoDecl(sw.ToString());
         }
     }
 }

@@ -204,7 +204,6 @@ namespace XMLConverter
         // Jobs of later issues: the generators, table loading and the readers of each source kind.
         private void amb(int mode) => throw new NotImplementedException();
         private void amc() => throw new NotImplementedException();
-        private int amd(string level) => throw new NotImplementedException();
         private void ឲᙆ() => throw new NotImplementedException();
         private void ធᙆ() => throw new NotImplementedException();
         private void Table_Load() => throw new NotImplementedException();

@@ -196,7 +196,9 @@ namespace XMLConverter
                 sb.Append("<" + this.BuildStartTag(2, i + 1) + ">\n");
                 if (writMeth == 5) sb.Append(TransXColumns(src) + "<dataset>\n");
                 // As in the console, the encoded table name becomes the one without $ and ' wherever it occurs.
-                sb.Append(Strings.Replace(writMeth == 3 ? NoDecl(sw.ToString()) + "\n" : this.RenameRows(sw.ToString(), src), XmlConvert.EncodeName(src.TableName), XmlConvert.EncodeName(Conversions.ToString(this.aki))));
+                DataTable scenario = GlobModl.Scenario && GlobModl.MappMeth == 1 && writMeth != 3 ? ScenarioRows(src) : null;
+                string rows = scenario != null ? this.ScenarioRecords(t, scenario) : writMeth == 3 ? NoDecl(sw.ToString()) + "\n" : this.RenameRows(sw.ToString(), src);
+                sb.Append(Strings.Replace(rows, XmlConvert.EncodeName(src.TableName), XmlConvert.EncodeName(Conversions.ToString(this.aki))));
                 if (writMeth == 5) sb.Append("</dataset>\n");
                 sb.Append("</" + this.BuildEndTag(2, i + 1) + ">\n");
             }
@@ -268,6 +270,85 @@ namespace XMLConverter
                     string tag = this.BuildStartTag(4, c.Ordinal + 1, c.DataType.ToString());
                     sb.Append("    <" + tag + (col.InnerText == "" ? " />\n" : ">" + Esc(col.InnerText, false) + "</" + this.BuildEndTag(4, c.Ordinal + 1) + ">\n"));
                 }
+                sb.Append("  </" + this.BuildEndTag(3, rowNo) + ">\n");
+            }
+            return sb.ToString();
+        }
+
+        private int amd(string level)
+        {
+            return Math.Max(1, (int)Conversion.Val(level));
+        }
+
+        /// <summary>The table's scenario (the console's ScnrSets, here in the program's TableSet.accdb), or
+        /// null when it has none.</summary>
+        private static DataTable ScenarioRows(DataTable src)
+        {
+            try
+            {
+                using (var con = new OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" + GlobModl.AppPath + "TableSet.accdb"))
+                {
+                    var cmd = new OleDbCommand("Select * from ScnrSets where fileName=? and tableName=? order by ColIdx", con);
+                    cmd.Parameters.AddWithValue("@fileName", GlobModl.strPath ?? "");
+                    cmd.Parameters.AddWithValue("@tableName", Strings.Replace(src.TableName, "'", "\""));
+                    var set = new DataSet();
+                    new OleDbDataAdapter { SelectCommand = cmd }.Fill(set);
+                    return set.Tables[0].Rows.Count > 0 ? set.Tables[0] : null;
+                }
+            }
+            catch (Exception exception1)
+            {
+                ProjectData.SetProjectError(exception1);
+                ProjectData.ClearProjectError();
+                return null;
+            }
+        }
+
+        /// <summary>Records nested by the scenario, as the console does: a column whose level rises opens its
+        /// rows tag and sub tag, one whose level falls closes the deeper ones, and a new sub tag at the same
+        /// level replaces the open one. Columns are renamed to TagName, with Prefix and Suffix around the value;
+        /// a sub tag whose columns are all empty in a record is left out (HasSubTagData).</summary>
+        private string ScenarioRecords(DataTable t, DataTable scenario)
+        {
+            var sb = new StringBuilder();
+            Func<string, string> enc = n => XmlConvert.EncodeName(Strings.Replace(Strings.Replace(Strings.Replace(Strings.Replace(Strings.Replace(n, "$", ""), "'", ""), "&", " AND "), "#", "No"), "@", " at "));
+            int rowNo = 0;
+            foreach (DataRow r in t.Rows)
+            {
+                rowNo++;
+                sb.Append("  <" + this.BuildStartTag(3, rowNo) + ">\n");
+                // Open groups: sub tag, rows tag ("" for none), and whether the group is written.
+                var open = new List<Tuple<string, string, bool>>();
+                Action close = () =>
+                {
+                    var g = open[open.Count - 1];
+                    open.RemoveAt(open.Count - 1);
+                    string pad = new string(' ', open.Count * 2 + 4);
+                    if (g.Item3) sb.Append(pad + "</" + g.Item1 + ">\n" + (g.Item2 != "" ? pad + "</" + g.Item2 + ">\n" : ""));
+                };
+                int col = 0;
+                foreach (DataRow s in scenario.Rows)
+                {
+                    col++;
+                    int lvl = amd(s["Lvl"].ToString());
+                    string sub = s["SubTagName"].ToString() == "" ? "SubTag" + lvl : enc(s["SubTagName"].ToString());
+                    string rows = Conversions.ToBoolean(s["RowFlag"]) ? enc(Strings.Replace(s["RowsTagName"].ToString(), " ", "_")) : "";
+                    while (open.Count + 1 > lvl || (lvl > 1 && open.Count + 1 == lvl && open[open.Count - 1].Item1 != sub)) close();
+                    while (open.Count + 1 < lvl)
+                    {
+                        string name = open.Count + 2 == lvl ? sub : "SubTag" + (open.Count + 2);
+                        bool written = (open.Count == 0 || open[open.Count - 1].Item3) && this.HasSubTagData(scenario.Rows, name, r);
+                        string pad = new string(' ', open.Count * 2 + 4);
+                        if (written) sb.Append((open.Count + 2 == lvl && rows != "" ? pad + "<" + rows + ">\n" : "") + pad + "<" + name + ">\n");
+                        open.Add(Tuple.Create(name, open.Count + 2 == lvl ? rows : "", written));
+                    }
+                    if ((open.Count > 0 && !open[open.Count - 1].Item3) || !t.Columns.Contains(s["ColumnName"].ToString())) continue;
+                    this.akj = s["TagName"].ToString();
+                    string v = Convert.ToString(r[s["ColumnName"].ToString()]);
+                    string tag = this.BuildStartTag(4, col, s["ColDataType"].ToString());
+                    sb.Append(new string(' ', open.Count * 2 + 4) + "<" + tag + (v == "" ? " />\n" : ">" + Esc(s["Prefix"] + v + s["Suffix"], false) + "</" + this.BuildEndTag(4, col) + ">\n"));
+                }
+                while (open.Count > 0) close();
                 sb.Append("  </" + this.BuildEndTag(3, rowNo) + ">\n");
             }
             return sb.ToString();

@@ -180,7 +180,8 @@ namespace XMLConverter
                 {
                     foreach (DataRow r in src.Rows) t.ImportRow(r);
                 }
-                foreach (DataColumn c in t.Columns)
+                // Columns hidden in the grid (DataGridView1_DataTable) stay hidden.
+                foreach (DataColumn c in t.Columns.Cast<DataColumn>().Where(c => c.ColumnMapping != MappingType.Hidden))
                 {
                     switch (GlobModl.MappMeth)
                     {
@@ -452,7 +453,7 @@ namespace XMLConverter
             if (sets.Rows.Count == 0)
             {
                 sb.Append("<lookup-key/>\n<columns>\n");
-                foreach (DataColumn c in src.Columns)
+                foreach (DataColumn c in src.Columns.Cast<DataColumn>().Where(c => c.ColumnMapping != MappingType.Hidden))
                     sb.Append("    <column name=\"" + c.ColumnName + "\" type=\"" + TransXType(c.DataType) + "\" />\n");
                 return sb.Append("</columns>\n").ToString();
             }
@@ -496,14 +497,15 @@ namespace XMLConverter
             {
                 this.aki = Strings.Replace(Strings.Replace(tables[n].TableName, "$", ""), "'", "");
                 sb.Append("<xsl:for-each select=\"" + (writMeth == 2 ? "/NewDataSet" : "") + (root ? "/" + this.BuildEndTag(1) : "") + "/" + this.BuildEndTag(2, n + 1) + "/" + this.BuildEndTag(3) + "\">\n\t<tr>\n\t<xsl:variable name=\"RowPos\" select=\"position() mod 2\"/>\n\t<xsl:choose>\n\t\t<xsl:when test=\"position() = 1\">\n\t<tr>\n");
-                foreach (DataColumn c in tables[n].Columns)
+                var shown = tables[n].Columns.Cast<DataColumn>().Where(c => c.ColumnMapping != MappingType.Hidden).ToList();
+                foreach (DataColumn c in shown)
                     sb.Append("\t\t<td vAlign=\"top\" align=\"left\" STYLE=\"font-family: " + GlobModl.TitleFont + "; font-size: " + GlobModl.TitleSize + "pt; background-color: " + GlobModl.TitleBClr + "; color: " + GlobModl.TitleFClr + "\">\n" + style(GlobModl.TitleStyle, "<B>", "<I>") + c.ColumnName + style(GlobModl.TitleStyle, "", "</I>") + style(GlobModl.TitleStyle, "</B>", "") + "\t\t</td>\n");
                 sb.Append("\t</tr>\n\t</xsl:when>\n\t</xsl:choose>\n<xsl:choose>\n");
                 for (int i = 1; i <= 2; i++)
                 {
                     string st = i == 1 ? GlobModl.OddStyle : GlobModl.EvenStyle;
                     sb.Append("\t<xsl:when test=\"$RowPos = " + (i == 1 ? "1" : "0") + "\">\n");
-                    foreach (DataColumn c in tables[n].Columns)
+                    foreach (DataColumn c in shown)
                     {
                         string path = (GlobModl.MappMeth == 2 ? "@" : "") + XmlConvert.EncodeName(c.ColumnName);
                         string value = "\t\t<xsl:value-of select=\"" + path + "\"/>\n";

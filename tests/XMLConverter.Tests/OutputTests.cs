@@ -1,0 +1,205 @@
+using System;
+using System.Data;
+using System.IO;
+using System.Linq;
+using System.Reflection;
+using System.Windows.Forms;
+using System.Xml;
+using XMLConverter;
+using Xunit;
+
+// Create XML / DTD / XSD / TransX through frmMain's own handlers on a loaded source.
+[Collection("GlobModl")]
+public class OutputTests : IDisposable
+{
+    const BindingFlags Any = BindingFlags.Instance | BindingFlags.Static | BindingFlags.NonPublic | BindingFlags.Public;
+    readonly frmMain f = new frmMain();
+    readonly Form host = new Form();
+    readonly string dir = Path.Combine(Path.GetTempPath(), "out" + Guid.NewGuid().ToString("N")) + "/";
+
+    static object Call(object o, string name, params object[] a) => typeof(frmMain).GetMethod(name, Any).Invoke(o, a);
+    static object Get(object o, string name) => (object)typeof(frmMain).GetField(name, Any)?.GetValue(o) ?? typeof(frmMain).GetProperty(name, Any).GetValue(o);
+    static void Set(object o, string name, object v)
+    {
+        var fi = typeof(frmMain).GetField(name, Any);
+        if (fi != null) fi.SetValue(o, v); else typeof(frmMain).GetProperty(name, Any).SetValue(o, v);
+    }
+
+    public OutputTests()
+    {
+        Directory.CreateDirectory(dir);
+        GlobModl.TempDir = dir;
+        GlobModl.MappMeth = GlobModl.WritMeth = 1;
+        GlobModl.MultipleTables = GlobModl.EmptyTags = GlobModl.EncodeLow = GlobModl.allowXSL = GlobModl.XSD = GlobModl.Scenario = false;
+        GlobModl.RidDBtags = GlobModl.UTF8 = true;
+        GlobModl.fType = 2;
+        frmMain.ApplyTagsSchema("database name=\u0001SourceDBName\u0002table name=\u0003SourceTableName\u0004\u0005SourceTableName\u0006\u0007SourceColName\u0008\t\n");
+    }
+
+    public void Dispose()
+    {
+        host.Dispose();
+        f.Dispose();
+        Directory.Delete(dir, true);
+    }
+
+    static DataTable Sheet(string name)
+    {
+        var t = new DataTable(name);
+        t.Columns.Add("Name");
+        t.Columns.Add("Qty", typeof(double));
+        t.Rows.Add("a & b-c", 1.5);
+        t.Rows.Add(null, 2);
+        return t;
+    }
+
+    // A source as Load_Data leaves it: the tree's root with a node per table, the tables in akp, the
+    // first one in the grid; the grid sits on a shown form so that it counts as visible.
+    void Open(params DataTable[] tables)
+    {
+        Set(f, "akg", "book.xlsx");
+        var ds = new DataSet();
+        foreach (var t in tables) ds.Tables.Add(t);
+        Set(f, "akp", ds);
+        var tree = (TreeView)Get(f, "tvwData");
+        var root = tree.Nodes.Add("book.xlsx");
+        root.Nodes.Add("PROPERTIES");
+        foreach (var t in tables) root.Nodes.Add(t.TableName);
+        GlobModl.tableName = tables[0].TableName;
+        var grid = (DataGridView)Get(f, "DataGridView1");
+        grid.DataSource = tables[0];
+        host.Controls.Add(grid);
+        host.Show();
+    }
+
+    string Click(string handler, string ext)
+    {
+        Call(f, handler, f, EventArgs.Empty);
+        return File.ReadAllText(dir + "Temp." + ext);
+    }
+
+    [Fact]
+    public void CreateXml_WritesEveryRowUnderTheConfiguredTags()
+    {
+        Open(Sheet("Sheet1$"));
+        string xml = Click("ToolStripMenuItem11_Click", "xml");
+        Assert.Contains("<table name=\"Sheet1\">", xml);
+        Assert.Contains("<Name>a &amp; b-c</Name>", xml);
+        var doc = new XmlDocument();
+        doc.LoadXml(xml);
+        Assert.Equal(2, doc.SelectNodes("/table/Sheet1").Count);
+        Assert.Contains("<Qty>2</Qty>", xml);
+    }
+
+    [Theory]
+    [InlineData(1, "<Sheet1>\n    <Name>a &amp; b-c</Name>")]
+    [InlineData(2, "<Sheet1 Name=\"a &amp; b-c\" Qty=\"1.5\" />")]
+    [InlineData(3, "<Sheet1>a &amp; b-c</Sheet1>")]
+    [InlineData(4, "<Sheet1 />")]
+    public void MappingMethods(int mapp, string expected)
+    {
+        var t = Sheet("Sheet1$");
+        if (mapp == 3) t.Columns.Remove("Qty");
+        GlobModl.MappMeth = mapp;
+        Set(f, "akg", "book.xlsx");
+        Assert.Contains(expected, (string)Call(f, "BuildXml", new[] { t }, 1));
+    }
+
+    [Theory]
+    [InlineData(1, "<table name=\"Sheet1\">")]
+    [InlineData(2, "<xs:element name=\"Sheet1\"")]
+    [InlineData(3, "<diffgr:diffgram")]
+    [InlineData(4, "<!DOCTYPE table [")]
+    [InlineData(5, "<dataset>\n  <Sheet1>")]
+    public void WritingMethods(int writ, string expected)
+    {
+        Set(f, "akg", "book.xlsx");
+        string xml = (string)Call(f, "BuildXml", new[] { Sheet("Sheet1$") }, writ);
+        Assert.Contains(expected, xml);
+        if (writ == 4) Validate(xml);
+    }
+
+    [Fact]
+    public void MultipleTables_OnlyTheCheckedOnes()
+    {
+        GlobModl.MultipleTables = true;
+        Open(Sheet("Sheet1$"), Sheet("Sheet2$"), Sheet("Sheet3$"));
+        var root = ((TreeView)Get(f, "tvwData")).Nodes[0];
+        root.Nodes[1].Checked = root.Nodes[3].Checked = true;
+        string xml = Click("ToolStripMenuItem11_Click", "xml");
+        Assert.Contains("<database name=\"book.xlsx\">", xml);
+        Assert.Contains("<table name=\"Sheet1\">", xml);
+        Assert.Contains("<table name=\"Sheet3\">", xml);
+        Assert.DoesNotContain("Sheet2", xml);
+    }
+
+    [Theory]
+    [InlineData(1)]
+    [InlineData(2)]
+    public void CreateDtd_ValidatesTheXmlOfTheSameSettings(int mapp)
+    {
+        GlobModl.MappMeth = mapp;
+        GlobModl.EmptyTags = true;
+        Open(Sheet("Sheet1$"));
+        string xml = Click("ToolStripMenuItem11_Click", "xml");
+        string dtd = Click("ToolStripMenuItem9_Click", "dtd");
+        Validate(xml.Replace("<table name", "<!DOCTYPE table [\n" + dtd + "]>\n<table name"));
+    }
+
+    [Fact]
+    public void CreateTransXSchema_TableColumnsAndRowsUnderTheTransXTags()
+    {
+        Interaction("TransX tags Schema", "database name=\u0001SourceDBName\u0002table name=\u0003SourceTableName\u0004row\u0005\u0006col name=\u0007SourceColName\u0008\t\n");
+        Open(Sheet("Sheet1$"));
+        string xml = Click("ToolStripMenuItem19_Click", "xml");
+        Assert.Contains("<lookup-key/>\n<columns>\n    <column name=\"Name\" type=\"string\" />\n    <column name=\"Qty\" type=\"number\" />\n</columns>\n<dataset>\n  <row>\n    <col name=\"Name\">a &amp; b-c</col>", xml);
+        Assert.Equal("table", GlobModl.tagEndTable);
+        Assert.Equal(1, GlobModl.WritMeth);
+    }
+
+    [Fact]
+    public void Tags_FromTheSettings()
+    {
+        frmMain.ApplyTagsSchema("workbook name=\u0001SourceDBName\u0002worksheet name=\u0003SourceTableName\u0004\u0005SourceTableName\u0006\u0007SourceColName\u0008type=ColumnDataType\t\n");
+        GlobModl.EmptyTags = GlobModl.EncodeLow = true;
+        GlobModl.RidDBtags = false;
+        Set(f, "akg", "book.xlsx");
+        string xml = (string)Call(f, "BuildXml", new[] { Sheet("Sheet 1$") }, 1);
+        Assert.Contains("<workbook name=\"book.xlsx\">\n<worksheet name=\"Sheet 1\">\n  <Sheet_1>\n    <Name type=\"String\">a &amp; b&#45;c</Name>", xml);
+        Assert.Contains("<Name type=\"String\" />", xml);
+        Assert.Contains("</Sheet_1>\n</worksheet>\n</workbook>", xml);
+    }
+
+    [Fact]
+    public void XsdMapped_FollowsTheSchemaNames()
+    {
+        GlobModl.XSD = true;
+        Open(Sheet("Sheet1$"));
+        var map = new DataSet("Inventory");
+        var item = map.Tables.Add("Item");
+        item.Columns.Add("Name");
+        item.Columns.Add("Note");
+        item.Rows.Add("", "none");
+        EventHandler ok = null;
+        ok = (s, e) =>
+        {
+            var dlg = Application.OpenForms.OfType<frmXSD>().FirstOrDefault();
+            if (dlg == null) return;
+            Application.Idle -= ok;
+            dlg.XMLTrVw.DataSet = map;
+            typeof(frmXSD).GetMethod("btnOk_Click", Any).Invoke(dlg, new object[] { dlg, EventArgs.Empty });
+        };
+        Application.Idle += ok;
+        string xml = Click("ToolStripMenuItem11_Click", "xml");
+        Assert.Contains("<Inventory>\n  <Item>\n    <Name>a &amp; b-c</Name>\n    <Note>none</Note>\n  </Item>", xml.Replace("\r", ""));
+    }
+
+    static void Interaction(string key, string value) => Microsoft.VisualBasic.Interaction.SaveSetting("XMLConverter", "XMLtagsSchemas", key, value);
+
+    static void Validate(string xml)
+    {
+        var settings = new XmlReaderSettings { DtdProcessing = DtdProcessing.Parse, ValidationType = ValidationType.DTD };
+        settings.ValidationEventHandler += (s, e) => throw e.Exception;
+        using (var r = XmlReader.Create(new StringReader(xml), settings)) while (r.Read()) { }
+    }
+}

@@ -50,7 +50,7 @@ namespace XMLConverter
         internal PageSetupDialog PageSetupDialog1;
 
         // State. akg is the source file or database name, akh the output extension.
-        private int akd, akf, akn, akt, aku, akv, akw, akz, ᠲᙆ, editState, headerHeight, splitStart, objectCount, SheetsInWBk;
+        private int akd, akn, akt, aku, akv, akw, akz, ᠲᙆ, editState, headerHeight, splitStart, objectCount, SheetsInWBk;
         private bool ake, akk, akl, akm, aky, isBusy, isModified;
         private string akg, akh, aki, akj, akx, dbName, DB_FileName;
         private string[] akq;

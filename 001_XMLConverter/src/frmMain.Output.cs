@@ -145,11 +145,9 @@ namespace XMLConverter
             this.Refresh();
         }
 
-        /// <summary>Shows an output in the XML view as CreateXsdSchema does, and keeps it as TempDir Temp.ext
-        /// for the browser view.</summary>
+        /// <summary>Shows an output in the XML view as CreateXsdSchema does.</summary>
         private void ShowOutput(string text, string ext)
         {
-            File.WriteAllText(GlobModl.TempDir + "Temp." + ext, text);
             this.XMLVw.rchTextBox.Font = new Font(GlobModl.EditFont, (float)Conversions.ToInteger(GlobModl.EditSize), this.XMLVw.XMLTrVw.FontValue(GlobModl.EditStyle));
             this.XMLVw.Visible = true;
             this.XMLVw.XMLfileName = Conversions.ToString(this.akg);
@@ -244,11 +242,13 @@ namespace XMLConverter
             foreach (XmlElement row in doc.DocumentElement.ChildNodes.OfType<XmlElement>())
             {
                 rowNo++;
-                bool attr = row.Attributes.Count > 0;
+                // Namespaced attributes (xsi:nil of a null simple content) are WriteXml's own, not columns.
+                var atts = row.Attributes.Cast<XmlAttribute>().Where(a => a.NamespaceURI == "").ToList();
+                bool attr = atts.Count > 0;
                 string rowTag = this.BuildStartTag(3, rowNo);
                 // With attribute mapping the record and column tags are flattened into names (as in the console).
                 sb.Append("  <" + (attr ? Flat(rowTag) : rowTag));
-                foreach (XmlAttribute a in row.Attributes)
+                foreach (XmlAttribute a in atts)
                 {
                     DataColumn c = this.FieldOf(src, a.LocalName);
                     sb.Append(" " + Flat(this.BuildStartTag(4, c.Ordinal + 1, c.DataType.ToString())) + "=\"" + Esc(a.Value, true) + "\"");
@@ -275,6 +275,10 @@ namespace XMLConverter
             }
             return sb.ToString();
         }
+
+        // The count of tables CollectCheckedTables sizes akq by: the file's tables (Load_Data) or the
+        // database's tables and views (OpenDatabase).
+        private int akf => GlobModl.fType < 5 ? this.intSheets : this.objectCount;
 
         private int amd(string level)
         {

@@ -66,6 +66,7 @@ public class OutputTests : IDisposable
         root.Nodes.Add("PROPERTIES");
         foreach (var t in tables) root.Nodes.Add(t.TableName);
         GlobModl.tableName = tables[0].TableName;
+        Set(f, "intSheets", tables.Length);
         var grid = (DataGridView)Get(f, "DataGridView1");
         grid.DataSource = tables[0];
         host.Controls.Add(grid);
@@ -144,6 +145,16 @@ public class OutputTests : IDisposable
         string xml = Click("ToolStripMenuItem11_Click", "xml");
         string dtd = Click("ToolStripMenuItem9_Click", "dtd");
         Validate(xml.Replace("<table name", "<!DOCTYPE table [\n" + dtd + "]>\n<table name"));
+    }
+
+    [Fact]
+    public void CreateXsd_OneElementPerColumnWithItsType()
+    {
+        Open(Sheet("Sheet1$"));
+        string xsd = Click("ToolStripMenuItem10_Click", "xsd");
+        Assert.Contains("<xs:element name=\"Sheet1\"", xsd);
+        Assert.Contains("<xs:element name=\"Name\" type=\"xs:string\" minOccurs=\"0\" />", xsd);
+        Assert.Contains("<xs:element name=\"Qty\" type=\"xs:double\" minOccurs=\"0\" />", xsd);
     }
 
     [Fact]

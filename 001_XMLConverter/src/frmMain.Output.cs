@@ -577,4 +577,40 @@ namespace XMLConverter
             return "<?xml version=\"1.0\" encoding=\"UTF-8\" ?>\n" + NoDecl(sw.ToString());
         }
     }
+    public partial class frmXSD
+    {
+        /// <summary>A field of the mapping opens Field Properties (frmColumns): its name, mapping type and
+        /// default value go back into the mapping's data set.</summary>
+        private void XMLTrVw_NodeMouseDoubleClick(object sender, TreeNodeMouseClickEventArgs e)
+        {
+            var col = e.Node.Tag as DataColumn;
+            if (col == null) return;
+            var frm = new frmColumns();
+            frm.Label1.Text = col.Table.TableName;
+            frm.TextBox1.Text = col.ColumnName;
+            frm.ComboBox1.Items.AddRange(new object[] { MappingType.Element, MappingType.Attribute, MappingType.SimpleContent, MappingType.Hidden });
+            frm.ComboBox1.SelectedItem = col.ColumnMapping;
+            frm.txbxValue.Text = col.Table.Rows.Count > 0 ? col.Table.Rows[0][col].ToString() : "";
+            frm.ShowDialog();
+            try
+            {
+                if (frm.Result)
+                {
+                    col.ColumnName = frm.TextBox1.Text;
+                    col.ColumnMapping = (MappingType)Enum.Parse(typeof(MappingType), frm.ComboBox1.Text);
+                    if (col.Table.Rows.Count == 0) col.Table.Rows.Add(col.Table.NewRow());
+                    col.Table.Rows[0][col] = frm.txbxValue.Text;
+                    this.XMLTrVw.DataSet = this.XMLTrVw.DataSet;
+                    this.XMLTrVw.Modified = true;
+                }
+            }
+            catch (Exception exception1)
+            {
+                ProjectData.SetProjectError(exception1);
+                MessageBox.Show(exception1.Message, "Field Properties");
+                ProjectData.ClearProjectError();
+            }
+            frm.Dispose();
+        }
+    }
 }

@@ -54,6 +54,7 @@ namespace XMLConverter
             XMLTrVw.DBtrVw.Height = XMLTrVw.Height;
             XMLTrVw.Visible = false;
             XMLTrVw.BottomPanel.Hide();
+            XMLTrVw.DBtrVw.NodeMouseDoubleClick += XMLTrVw_NodeMouseDoubleClick;
             // The stored mapping's name depends on TempDir, DatabaseXMLName and tableName.
             // DatabaseXMLName must be set before the form loads, or the name lacks that part.
             StoredXSD_XMLname = GlobModl.TempDir + "_" + DatabaseXMLName + "_" + GlobModl.tableName + ".xml";

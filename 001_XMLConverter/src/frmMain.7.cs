@@ -404,7 +404,14 @@ namespace XMLConverter
                 string xmlFileText = string.Empty;
                 if (GlobModl.MultipleTables)
                 {
-                    xmlFileText = this.akp.GetXmlSchema();
+                    // The checked tables, named as in the XML (Excel's $ and ' dropped).
+                    DataSet set = new DataSet();
+                    foreach (DataTable table in this.CheckedTables(num))
+                    {
+                        set.Tables.Add(table.Clone());
+                        set.Tables[set.Tables.Count - 1].TableName = GlobModl.fType == 2 ? Strings.Replace(Strings.Replace(table.TableName, "$", "", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary), "'", "", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary) : table.TableName;
+                    }
+                    xmlFileText = set.GetXmlSchema();
                 }
                 else
                 {

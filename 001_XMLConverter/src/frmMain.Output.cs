@@ -132,22 +132,28 @@ namespace XMLConverter
                     MessageBox.Show("Please check some table(s) in left pane!", "XML Converter", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
                     return null;
                 }
-                // A checked table the grid has not loaded is read by FillTable, as a click on it would.
-                DataSet shown = this.akp;
-                string name = GlobModl.tableName;
-                var tables = new List<DataTable>();
-                foreach (string n in this.akq.Take(num))
-                {
-                    GlobModl.tableName = n;
-                    if (shown == null || !shown.Tables.Contains(n)) this.FillTable();
-                    tables.Add(shown != null && shown.Tables.Contains(n) ? shown.Tables[n] : this.akp.Tables[n]);
-                }
-                this.akp = shown;
-                GlobModl.tableName = name;
-                return tables.ToArray();
+                return this.CheckedTables(num);
             }
             DataTable table = this.DataGridView1_DataTable() ?? this.akp.Tables[GlobModl.tableName];
             return table == null ? null : new[] { table };
+        }
+
+        /// <summary>The first num tables CollectCheckedTables put in akq; one the grid has not loaded is read by
+        /// FillTable, as a click on it would.</summary>
+        private DataTable[] CheckedTables(int num)
+        {
+            DataSet shown = this.akp;
+            string name = GlobModl.tableName;
+            var tables = new List<DataTable>();
+            foreach (string n in this.akq.Take(num))
+            {
+                GlobModl.tableName = n;
+                if (shown == null || !shown.Tables.Contains(n)) this.FillTable();
+                tables.Add(shown != null && shown.Tables.Contains(n) ? shown.Tables[n] : this.akp.Tables[n]);
+            }
+            this.akp = shown;
+            GlobModl.tableName = name;
+            return tables.ToArray();
         }
 
         private void ShowBar(int percent, string status = "")

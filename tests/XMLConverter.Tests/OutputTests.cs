@@ -8,8 +8,10 @@ using System.Xml;
 using XMLConverter;
 using Xunit;
 
+// The forms share GlobModl's static settings, so no two test classes run at once.
+[assembly: CollectionBehavior(DisableTestParallelization = true)]
+
 // Create XML / DTD / XSD / TransX through frmMain's own handlers on a loaded source.
-[Collection("GlobModl")]
 public class OutputTests : IDisposable
 {
     const BindingFlags Any = BindingFlags.Instance | BindingFlags.Static | BindingFlags.NonPublic | BindingFlags.Public;
@@ -25,6 +27,8 @@ public class OutputTests : IDisposable
         if (fi != null) fi.SetValue(o, v); else typeof(frmMain).GetProperty(name, Any).SetValue(o, v);
     }
 
+    readonly object[] saved = typeof(GlobModl).GetFields(Any).Select(x => x.GetValue(null)).ToArray();
+
     public OutputTests()
     {
         Directory.CreateDirectory(dir);
@@ -38,6 +42,7 @@ public class OutputTests : IDisposable
 
     public void Dispose()
     {
+        foreach (var x in typeof(GlobModl).GetFields(Any).Zip(saved, (fi, v) => new { fi, v })) if (!x.fi.IsLiteral && !x.fi.IsInitOnly) x.fi.SetValue(null, x.v);
         host.Dispose();
         f.Dispose();
         Directory.Delete(dir, true);
@@ -132,6 +137,9 @@ public class OutputTests : IDisposable
         Assert.Contains("<table name=\"Sheet1\">", xml);
         Assert.Contains("<table name=\"Sheet3\">", xml);
         Assert.DoesNotContain("Sheet2", xml);
+        string xsd = Click("ToolStripMenuItem10_Click", "xsd");
+        Assert.Contains("<xs:element name=\"Sheet3\">", xsd);
+        Assert.DoesNotContain("Sheet2", xsd);
     }
 
     [Theory]

@@ -19,7 +19,6 @@ namespace XMLConverter
     // order of the console's Select Case lists; 1 is the default of both.
     public partial class frmMain
     {
-
         /// <summary>Create TransX Schema: the XML in TransX form (table, lookup-key, columns, dataset)
         /// under the "TransX tags Schema" tag settings; the user's tags and writing method come back after.</summary>
         private void ToolStripMenuItem19_Click(object sender, EventArgs e)
@@ -57,10 +56,10 @@ namespace XMLConverter
 
         private void alv()
         {
-            DataTable[] tables = this.OutputTables();
-            if (tables == null) return;
             try
             {
+                DataTable[] tables = this.OutputTables();
+                if (tables == null) return;
                 this.ShowBar(10, "Create XML");
                 string xml;
                 if (GlobModl.XSD)
@@ -73,7 +72,8 @@ namespace XMLConverter
                     xml = this.BuildXml(tables, GlobModl.WritMeth);
                 }
                 this.ShowBar(70, "Create XML");
-                if (!GlobModl.UTF8) xml = this.DecodeUTF8(xml);
+                // DecodeUTF8 reads UTF-8 bytes held one per character, as the console's file read gives them.
+                if (!GlobModl.UTF8) xml = this.DecodeUTF8(Encoding.GetEncoding(28591).GetString(Encoding.UTF8.GetBytes(xml)));
                 this.ShowOutput(xml, "xml");
             }
             catch (Exception exception1)
@@ -94,10 +94,10 @@ namespace XMLConverter
         /// means the open table, or the checked ones in multi-table mode.</summary>
         private void alu(string tableName)
         {
-            DataTable[] tables = tableName == "" ? this.OutputTables() : new[] { this.akp.Tables[tableName] };
-            if (tables == null) return;
             try
             {
+                DataTable[] tables = tableName == "" ? this.OutputTables() : new[] { this.akp.Tables[tableName] };
+                if (tables == null) return;
                 this.ShowBar(10, "Create DTD");
                 this.ShowOutput(DtdOf(this.BuildXml(tables, GlobModl.WritMeth == 5 ? 5 : 1)), "dtd");
             }
@@ -134,8 +134,7 @@ namespace XMLConverter
                 }
                 return this.CheckedTables(num);
             }
-            DataTable table = this.DataGridView1_DataTable() ?? this.akp.Tables[GlobModl.tableName];
-            return table == null ? null : new[] { table };
+            return new[] { this.DataGridView1_DataTable() ?? this.akp.Tables[GlobModl.tableName] };
         }
 
         /// <summary>The first num tables CollectCheckedTables put in akq; one the grid has not loaded is read by
@@ -145,14 +144,20 @@ namespace XMLConverter
             DataSet shown = this.akp;
             string name = GlobModl.tableName;
             var tables = new List<DataTable>();
-            foreach (string n in this.akq.Take(num))
+            try
             {
-                GlobModl.tableName = n;
-                if (shown == null || !shown.Tables.Contains(n)) this.FillTable();
-                tables.Add(shown != null && shown.Tables.Contains(n) ? shown.Tables[n] : this.akp.Tables[n]);
+                foreach (string n in this.akq.Take(num))
+                {
+                    GlobModl.tableName = n;
+                    if (shown == null || !shown.Tables.Contains(n)) this.FillTable();
+                    tables.Add(shown != null && shown.Tables.Contains(n) ? shown.Tables[n] : this.akp.Tables[n]);
+                }
             }
-            this.akp = shown;
-            GlobModl.tableName = name;
+            finally
+            {
+                this.akp = shown;
+                GlobModl.tableName = name;
+            }
             return tables.ToArray();
         }
 

@@ -217,9 +217,9 @@ namespace XMLConverter
                 ds.WriteXml(sw, writMeth == 3 ? XmlWriteMode.DiffGram : XmlWriteMode.IgnoreSchema);
                 sb.Append("<" + this.BuildStartTag(2, i + 1) + ">\n");
                 if (writMeth == 5) sb.Append(TransXColumns(src) + "<dataset>\n");
-                // As in the console, the encoded table name becomes the one without $ and ' wherever it occurs.
                 DataTable scenario = GlobModl.Scenario && GlobModl.MappMeth == 1 && writMeth != 3 ? ScenarioRows(src) : null;
                 string rows = scenario != null ? this.ScenarioRecords(t, scenario) : writMeth == 3 ? NoDecl(sw.ToString()) + "\n" : this.RenameRows(sw.ToString(), src);
+                // As in the console, the encoded table name becomes the one without $ and ' wherever it occurs.
                 sb.Append(Strings.Replace(rows, XmlConvert.EncodeName(src.TableName), XmlConvert.EncodeName(Conversions.ToString(this.aki))));
                 if (writMeth == 5) sb.Append("</dataset>\n");
                 sb.Append("</" + this.BuildEndTag(2, i + 1) + ">\n");

@@ -213,6 +213,31 @@ public class OutputTests : IDisposable
         Assert.Contains("<Inventory>\n  <Item>\n    <Name>a &amp; b-c</Name>\n    <Note>none</Note>\n  </Item>", xml.Replace("\r", ""));
     }
 
+    [Fact]
+    public void Scenario_NestsTheColumnsAsItsSettingsSay()
+    {
+        // The scenario settings (ScnrSets) in the program's TableSet.accdb, written through its own OleDb.
+        GlobModl.AppPath = dir;
+        GlobModl.strPath = "/data/book.xlsx";
+        File.WriteAllBytes(dir + "TableSet.accdb", new byte[0]);
+        var asm = typeof(frmMain).Assembly;
+        var con = Activator.CreateInstance(asm.GetType("System.Data.OleDb.OleDbConnection"), "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" + dir + "TableSet.accdb");
+        con.GetType().GetMethod("Open").Invoke(con, null);
+        foreach (string sql in new[] {
+            "create table ScnrSets (fileName Text, tableName Text, ColIdx Long, Lvl Text, ColumnName Text, TagName Text, SubTagName Text, RowFlag YesNo, RowsTagName Text, ColDataType Text, Prefix Text, Suffix Text)",
+            "insert into ScnrSets values ('/data/book.xlsx', 'Sheet1$', 1, '1', 'Name', 'Person', '', 0, '', 'String', '', '')",
+            "insert into ScnrSets values ('/data/book.xlsx', 'Sheet1$', 2, '2', 'Qty', 'Amount', 'Stock', 1, 'Stocks', 'Double', '', ' kg')" })
+        {
+            var cmd = Activator.CreateInstance(asm.GetType("System.Data.OleDb.OleDbCommand"), sql, con);
+            cmd.GetType().GetMethod("ExecuteNonQuery").Invoke(cmd, null);
+        }
+        con.GetType().GetMethod("Close").Invoke(con, null);
+        GlobModl.Scenario = true;
+        Open(Sheet("Sheet1$"));
+        string xml = Click("ToolStripMenuItem11_Click", "xml");
+        Assert.Contains("<Sheet1>\n    <Person>a &amp; b-c</Person>\n    <Stocks>\n    <Stock>\n      <Amount>1.5 kg</Amount>\n    </Stock>\n    </Stocks>\n  </Sheet1>\n  <Sheet1>\n    <Person />", xml);
+    }
+
     static void Interaction(string key, string value) => Microsoft.VisualBasic.Interaction.SaveSetting("XMLConverter", "XMLtagsSchemas", key, value);
 
     static void Validate(string xml)

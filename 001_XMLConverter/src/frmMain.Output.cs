@@ -80,7 +80,7 @@ namespace XMLConverter
             {
                 ProjectData.SetProjectError(exception1);
                 this.ShowBar(-1);
-                MessageBox.Show(exception1.Message + "\nPlease adjust your XML tags schema.", "Error");
+                MessageBox.Show(exception1.Message, "Error");
                 ProjectData.ClearProjectError();
             }
         }

@@ -17,7 +17,8 @@ public class StartTests
     [Fact]
     public void StartShowsWelcomeThenDemoTitledMainWindowAndSavesSettings()
     {
-        try { Interaction.DeleteSetting("XMLConverter"); } catch (ArgumentException) { }
+        foreach (var setting in new[] { new[] { "Options", "ShowWelcome" }, new[] { "Positions", "frmWidth" } })
+            try { Interaction.DeleteSetting("XMLConverter", setting[0], setting[1]); } catch (ArgumentException) { }
         GlobModl.AppPath = ProgramDir;
         string title = null;
         int width = 0;
@@ -35,7 +36,9 @@ public class StartTests
                 if (others.Count > 0 || main == null || !main.Visible || title != null) return;
                 title = main.Text;
                 width = main.Width;
-                main.Close();
+                // Closed from the message loop, as a click would, so that this handler has returned
+                // and can close the announcement the closing may show.
+                main.BeginInvoke(new Action(main.Close));
             };
             timer.Start();
             MyApplication.Main(new string[0]);

@@ -8,9 +8,6 @@ using System.Xml;
 using XMLConverter;
 using Xunit;
 
-// The forms share GlobModl's static settings, so no two test classes run at once.
-[assembly: CollectionBehavior(DisableTestParallelization = true)]
-
 // Create XML / DTD / XSD / TransX through frmMain's own handlers on a loaded source.
 public class OutputTests : IDisposable
 {

@@ -233,9 +233,11 @@ namespace XMLConverter
             string decl = "<?xml version=\"1.0\" encoding=\"UTF-8\" ?>\n";
             if (GlobModl.allowXSL && writMeth <= 2 && GlobModl.MappMeth <= 2 && Conversions.ToString(this.akh) == "xml")
             {
-                // The stylesheet goes to TempDir (removed at exit) and is referenced from the XML.
-                File.WriteAllText(GlobModl.TempDir + "Temp.xsl", this.BuildXsl(tables, root, writMeth));
-                decl += "<?xml-stylesheet type=\"text/xsl\" href=\"Temp.xsl\"?>\n";
+                // The stylesheet goes to TempDir (removed at exit) and is referenced by its file name from the
+                // XML, which the view keeps beside it (TempDir + "Temp.xml").
+                string xslPath = GlobModl.TempDir + "Temp.xsl";
+                File.WriteAllText(xslPath, this.BuildXsl(tables, root, writMeth));
+                decl += "<?xml-stylesheet type=\"text/xsl\" href=\"" + Strings.Mid(xslPath, Math.Max(Strings.InStrRev(xslPath, "\\"), Strings.InStrRev(xslPath, "/")) + 1) + "\"?>\n";
             }
             if (writMeth == 2)
             {

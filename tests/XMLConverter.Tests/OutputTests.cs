@@ -211,6 +211,20 @@ public class OutputTests : IDisposable
     }
 
     [Fact]
+    public void AllowXsl_StylesheetBesideTheXmlShowsEveryValue()
+    {
+        GlobModl.allowXSL = true;
+        Open(Sheet("Sheet1$"));
+        Assert.Contains("<?xml-stylesheet type=\"text/xsl\" href=\"Temp.xsl\"?>", Click("ToolStripMenuItem11_Click", "xml"));
+        var xslt = new System.Xml.Xsl.XslCompiledTransform();
+        xslt.Load(dir + "Temp.xsl");
+        var html = new StringWriter();
+        xslt.Transform(dir + "Temp.xml", null, html);
+        Assert.Contains("a &amp; b-c</td>", html.ToString());
+        Assert.Contains(">2</td>", html.ToString());
+    }
+
+    [Fact]
     public void Scenario_NestsTheColumnsAsItsSettingsSay()
     {
         // The scenario settings (ScnrSets) in the program's TableSet.accdb, written through its own OleDb.

@@ -22,7 +22,7 @@ namespace XMLConverter
 	/// is a static field shared by the whole process.
 	/// </summary>
 	[Microsoft.VisualBasic.CompilerServices.StandardModule]
-	internal sealed class GlobModl
+	internal sealed partial class GlobModl
 	{
 
 

@@ -77,7 +77,7 @@ namespace XMLConverter
 				FileSystem.FileOpen(iFile, strLine, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1);
 				FileSystem.FileGet(iFile, ref Buff, -1L, false);
 				FileSystem.FileClose(checked( new int[] {iFile}));
-				if (StringType.StrCmp(Strings.Right(Buff, 1), Constants.vbCr, false) != 0)
+				if (StringType.StrCmp(Strings.Right(Buff, 1), Constants.vbLf, false) != 0)
 				{
 					Buff += Constants.vbCrLf;
 				}
@@ -458,10 +458,10 @@ namespace XMLConverter
 									strFldx = GlobModl.AccessQuote + strFldx + GlobModl.AccessQuote;
 									if (StringType.StrCmp(strFldx, GlobModl.AccessQuote + GlobModl.AccessQuote, false) == 0)
 									{
-										strFldx = " ";
+										strFldx = "Null";
 									}
 
-									RowArr[iRow - 1] = RowArr[iRow - 1] + ", " + strFldx; // For each Row, appends each Field.
+									RowArr[iRow - 1] = RowArr[iRow - 1] + "$^´@%" + strFldx + ", "; // For each Row, appends each Field.
 								}
 							}
 						}

@@ -371,7 +371,7 @@ namespace XMLConverter
                     FileSystem.FileClose(numArray);
                 }
                 this.Refresh();
-                XmlNode xmlNode = DrareRen.sxml.JsonConvert.DeserializeXmlNode(buffer, this.akg);
+                XmlNode xmlNode = Newtonsoft.Json.JsonConvert.DeserializeXmlNode(buffer, this.akg);
                 XmlTextReader xmlReader = new XmlTextReader(xmlNode.OuterXml, XmlNodeType.Element, null);
                 xmlReader.XmlResolver = null;
                 this.akp = new DataSet();

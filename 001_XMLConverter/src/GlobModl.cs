@@ -25,16 +25,6 @@ namespace XMLConverter
 	{
 
 
-		// Texts, markers and SQL pieces of the text import (Txt2Mdb), declared for the import's issue to fill.
-		public static string strGLOBAL_NO_OASIS_EXE_FOUND = "", strGLOBAL_CANT_OPEN_OUTPUT_FILE = "", strGLOBAL_CANT_OPEN_OUTPUT_FILE_TITLE = "", strGLOBAL_TAB = "", strComma = "";
-		public static string strGLOBAL_CSV = "", strGLOBAL_TDF = "", strGLOBAL_DELETE_EXISTING_FILES = "", JRO_MDB_NAME = "", strGLOBAL_TWO_WILD_CARDS = "";
-		public static string JRO_ZIP_STUB_NAME = "", strGLOBAL_NO_MDB_FILE = "", strGLOBAL_NO_MDB_FILE_TITLE = "", JRO_MIN_SIZE_NAME = "", strGLOBAL_TEXT_TO_FIND = "";
-		public static string strGLOBAL_TEXT_TO_FIND_END = "", strGLOBAL_WARNING = "", strGLOBAL_ADO_REFERENCE = "", ACCESS_OPENSTR = "", strGLOBAL_CREATE_TABLE = "";
-		public static string strCRT_TBL = "", strGLOBAL_OPEN_PAREN = "", strGLOBAL_2ND_SQTBL = "", strGLOBAL_DOUBLE_SINGLE_QUOTES = "", strGLOBAL_END_OLE = "";
-		public static string strGLOBAL_START_OLE = "", strGLOBAL_SPLIT_MARKER = "", strGLOBAL_UNDERSCORE = "", strGLOBAL_DATEFLG = "", strGLOBAL_INTFLG = "";
-		public static string strGLOBAL_TEXTFLG = "", AccessQuote = "", strCRT_TAB = "", strGLOBAL_REPLACE_TEXT = "", strGLOBAL_NO_CREATE_TABLE_TITLE = "";
-		public static string EOF_Marker = "", strGLOBAL_END_INSERT = "", strGLOBAL_INSERT_INTO = "", strGLOBAL_MID_INSERT = "", strGLOBAL_IMPORT_DATA_TITLE = "";
-		public static string strGLOBAL_INSERT_MID_BATCH = "", strGLOBAL_IMPORT_DATA_BATCH_TITLE = "", strAC = "";
 		public static int fType;
 		public static string strConn;
 		public static string strPath;

@@ -52,7 +52,7 @@ namespace XMLConverter
         // State. akg is the source file or database name, akh the output extension.
         private int akd, akf, akn, akt, aku, akv, akw, akz, ᠲᙆ, editState, headerHeight, splitStart, objectCount, SheetsInWBk;
         private bool ake, akk, akl, akm, aky, isBusy, isModified;
-        private string akg, akh, aki, akj, akx, dbName, DB_FileName;
+        private string akh, aki, akj, akx, dbName;
         private string[] akq;
         private bool[] ᠵᙆ;
         private DataSet akp, scriptData;
@@ -210,14 +210,8 @@ namespace XMLConverter
         private int amd(string level) => throw new NotImplementedException();
         private void ឲᙆ() => throw new NotImplementedException();
         private void ធᙆ() => throw new NotImplementedException();
-        private void Table_Load() => throw new NotImplementedException();
-        private void FillTable() => throw new NotImplementedException();
-        private void FillTableForEdit() => throw new NotImplementedException();
-        private int SheetsList() => throw new NotImplementedException();
-        private bool DocX2XML() => throw new NotImplementedException();
         private void OpenCsvFile(string path) => throw new NotImplementedException();
         private string CellColName(int column) => throw new NotImplementedException();
-        private string RightFieldName(string name) => throw new NotImplementedException();
         private int ColumnDataType(string typeName) => throw new NotImplementedException();
         private void ToolStripMenuItem19_Click(object sender, EventArgs e) => throw new NotImplementedException();
         private void mnuCreateTable_Click(object sender, EventArgs e) => throw new NotImplementedException();

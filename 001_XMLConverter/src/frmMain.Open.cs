@@ -3,7 +3,6 @@ using System.Data;
 using System.Data.OleDb;
 using System.IO;
 using System.IO.Compression;
-using System.Windows.Forms;
 using System.Xml;
 using ExcelDataReader;
 using Microsoft.VisualBasic;
@@ -15,29 +14,6 @@ namespace XMLConverter
 	// Txt2Mdb and tvwData_AfterSelect call.
 	public partial class frmMain
 	{
-		private XPButton _tlBtnFileOpen;
-
-		internal virtual XPButton tlBtnFileOpen
-		{
-			get { return _tlBtnFileOpen; }
-			set
-			{
-				if (_tlBtnFileOpen != null)
-				{
-					_tlBtnFileOpen.Click -= OpenItem_Click;
-				}
-				_tlBtnFileOpen = value;
-				if (_tlBtnFileOpen != null)
-				{
-					_tlBtnFileOpen.Click += OpenItem_Click;
-				}
-			}
-		}
-
-		private void ToolStripMenuItem7_Click(object sender, EventArgs e) => OpenItem_Click(sender, e);
-
-		private void ᝫᙆ(string strFName) => Load_Data(strFName);
-
 		// The file name picked in Load_Data names the Word/text table and the JSON root.
 		private string akg { get => strFname; set => strFname = value; }
 

@@ -22,20 +22,13 @@ namespace XMLConverter
 		// Loads the table being added to the tree, so Load_Data can count its columns and rows.
 		private void Table_Load()
 		{
-			DataTable table = new DataTable(GlobModl.tableName);
-			new OleDbDataAdapter("SELECT * FROM " + ((GlobModl.fType == 5) ? "" : "[") + GlobModl.tableName + ((GlobModl.fType == 5) ? "" : "]"), objConn).Fill(table);
-			dset = new DataSet();
-			dset.Tables.Add(table);
+			dset = ReadTable("SELECT * FROM " + ((GlobModl.fType == 5) ? "" : "[") + GlobModl.tableName + ((GlobModl.fType == 5) ? "" : "]"), objConn);
 		}
 
 		// Reads the clicked table into dsSource for the grid.
 		private void FillTable()
 		{
-			OleDbConnection connection = new OleDbConnection(GlobModl.strConn);
-			OleDbDataAdapter adapter = new OleDbDataAdapter("SELECT * FROM " + ((GlobModl.fType == 5) ? "" : "[") + GlobModl.tableName + ((GlobModl.fType == 5) ? "" : "]"), connection);
-			dsSource = new DataSet();
-			adapter.Fill(dsSource, GlobModl.tableName);
-			connection.Close();
+			dsSource = ReadTable("SELECT * FROM " + ((GlobModl.fType == 5) ? "" : "[") + GlobModl.tableName + ((GlobModl.fType == 5) ? "" : "]"), new OleDbConnection(GlobModl.strConn));
 		}
 
 		// An Oracle table opened for editing: ROWID comes last, akr stays open for the writes and
@@ -53,10 +46,19 @@ namespace XMLConverter
 			}
 			akr = new OleDbConnection(GlobModl.strConn);
 			akr.Open();
-			OleDbDataAdapter adapter = new OleDbDataAdapter("SELECT " + GlobModl.tableName + ".*, ROWID FROM " + GlobModl.tableName, akr);
-			dsSource = new DataSet();
-			adapter.Fill(dsSource, GlobModl.tableName);
+			dsSource = ReadTable("SELECT " + GlobModl.tableName + ".*, ROWID FROM " + GlobModl.tableName, akr);
 			dsSource.Tables[GlobModl.tableName].Prefix = "Table";
+		}
+
+		// The query's rows as table tableName of a new DataSet.
+		private DataSet ReadTable(string sql, OleDbConnection connection)
+		{
+			OleDbDataAdapter adapter = new OleDbDataAdapter();
+			adapter.TableMappings.Add("Table", GlobModl.tableName);
+			adapter.SelectCommand = new OleDbCommand(sql, connection);
+			DataSet dataSet = new DataSet();
+			adapter.Fill(dataSet);
+			return dataSet;
 		}
 
 		// The workbook's sheet names into arrSheetsList; returns their count.

@@ -502,6 +502,7 @@ namespace XMLConverter
 				// load does not leave the wait message showing.
 				prgrBar.Visible = false;
 				lblPrg.Visible = false;
+				lblSource.Text = "Source";
 				lblSource.ForeColor = SystemColors.ActiveCaption;
 				lblSource.BackColor = SystemColors.Control;
 				Refresh();

@@ -61,22 +61,32 @@ namespace XMLConverter
 			return dataSet;
 		}
 
-		// The workbook's sheet names into arrSheetsList; returns their count.
+		// The workbook's sheet names into arrSheetsList; returns their count, 0 when the file cannot
+		// be read as a workbook (the connection then tells why).
 		public int SheetsList()
 		{
-			using (FileStream stream = File.OpenRead(GlobModl.strPath))
-			using (IExcelDataReader reader = ExcelReaderFactory.CreateReader(stream))
+			int count = 0;
+			try
 			{
-				int count = 0;
-				do
+				using (FileStream stream = File.OpenRead(GlobModl.strPath))
+				using (IExcelDataReader reader = ExcelReaderFactory.CreateReader(stream))
 				{
-					GlobModl.arrSheetsList = (string[])Utils.CopyArray(GlobModl.arrSheetsList, new string[count + 1]);
-					GlobModl.arrSheetsList[count] = reader.Name;
-					count = count + 1;
+					do
+					{
+						GlobModl.arrSheetsList = (string[])Utils.CopyArray(GlobModl.arrSheetsList, new string[count + 1]);
+						GlobModl.arrSheetsList[count] = reader.Name;
+						count = count + 1;
+					}
+					while (reader.NextResult());
 				}
-				while (reader.NextResult());
-				return count;
 			}
+			catch (Exception ex)
+			{
+				ProjectData.SetProjectError(ex);
+				count = 0;
+				ProjectData.ClearProjectError();
+			}
+			return count;
 		}
 
 		// A file or header name as a Jet table or column name: letters, digits and "_", not

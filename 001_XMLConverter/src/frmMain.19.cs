@@ -145,16 +145,22 @@ namespace XMLConverter
         }
 
         /// <summary>
-        /// Keeps the right pane and its toggle button against the right edge when the window is
-        /// resized, as spltrCenter_MouseUp lays them out. Resize is hooked before
-        /// InitializeComponent, so early calls meet missing controls and are skipped.
+        /// Lays the panes out between the Source/Target labels and the status bar, and the right
+        /// pane and its toggle button against the right edge, as spltrCenter_MouseUp lays them
+        /// out. Resize is hooked before InitializeComponent, so early calls meet missing controls
+        /// and are skipped.
         /// </summary>
         private void frmMain_Resize(object sender, EventArgs e)
         {
             try
             {
+                pnlLeft.Top = pnlRight.Top = spltrCenter.Top = lblSource.Bottom;
+                pnlLeft.Height = pnlRight.Height = spltrCenter.Height = checked(StatusStrip1.Top - lblSource.Bottom);
+                spltrCenter.Left = checked(pnlLeft.Width + 1);
                 pnlRight.Width = checked(Width - pnlLeft.Width - 11);
+                pnlRight.Left = checked(pnlLeft.Width + 3);
                 lblTarget.Width = pnlRight.Width;
+                lblTarget.Left = pnlRight.Left;
                 XMLVw.cSize = pnlRight.Size;
                 btnRght.Left = checked(Width - SystemInformation.BorderSize.Width * 2 - SystemInformation.FrameBorderSize.Width * 2 - 15);
             }
@@ -196,9 +202,22 @@ namespace XMLConverter
             grid.AllowUserToResizeRows = GlobModl.DGVAllowUserToResizeRows;
             grid.SelectionMode = (DataGridViewSelectionMode)Enum.Parse(typeof(DataGridViewSelectionMode), GlobModl.DGVSelectionMode);
             grid.DefaultCellStyle.WrapMode = GlobModl.DGVRowsWrapMode ? DataGridViewTriState.True : DataGridViewTriState.False;
-            grid.AutoSizeColumnsMode = (DataGridViewAutoSizeColumnsMode)Enum.Parse(typeof(DataGridViewAutoSizeColumnsMode), GlobModl.DGVAutoSizeColumnsMode);
+            // Mono sizes columns by their cells while a binding is still adding them, and fails
+            // there; so the grid binds unsized and each binding's columns are sized once bound.
+            grid.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None;
+            grid.DataBindingComplete -= SizeGridColumns;
+            grid.DataBindingComplete += SizeGridColumns;
             grid.AllowUserToResizeColumns = GlobModl.DGVAllowUserToResizeColumns;
             grid.AlternatingRowsDefaultCellStyle.BackColor = GlobModl.AlternateColors ? Color.FromArgb(Conversions.ToInteger(GlobModl.DataGridAltBackColor)) : Color.Empty;
+        }
+
+        private void SizeGridColumns(object sender, DataGridViewBindingCompleteEventArgs e)
+        {
+            var mode = (DataGridViewAutoSizeColumnsMode)Enum.Parse(typeof(DataGridViewAutoSizeColumnsMode), GlobModl.DGVAutoSizeColumnsMode);
+            if (mode == DataGridViewAutoSizeColumnsMode.None || mode == DataGridViewAutoSizeColumnsMode.Fill)
+                DataGridView1.AutoSizeColumnsMode = mode;
+            else
+                DataGridView1.AutoResizeColumns(mode);
         }
 
         // Jobs of later issues: the generators, table loading and the readers of each source kind.
@@ -215,7 +234,7 @@ namespace XMLConverter
         private int ColumnDataType(string typeName) => throw new NotImplementedException();
         private void ToolStripMenuItem19_Click(object sender, EventArgs e) => throw new NotImplementedException();
         private void mnuCreateTable_Click(object sender, EventArgs e) => throw new NotImplementedException();
-        private void dlgSave_FileOk(object sender, CancelEventArgs e) => throw new NotImplementedException();
+        private void dlgSave_FileOk(object sender, CancelEventArgs e) => XMLVw.Save(dlgSave.FileName);
         private void btnPrint_Click(object sender, EventArgs e) => throw new NotImplementedException();
         private void PrintDocument2_PrintPage(object sender, PrintPageEventArgs e) => throw new NotImplementedException();
     }

@@ -298,6 +298,7 @@ namespace XMLConverter
 						trv.ImageList = null;
 						trv.BeginUpdate();
 						trv.Nodes.Clear();
+						akk = false;
 						if (strFName != "")
 						{
 							strFname = GlobModl.ODBCDSName;

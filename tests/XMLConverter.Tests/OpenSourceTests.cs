@@ -36,10 +36,9 @@ public class OpenSourceTests : IDisposable
     public void Dispose() => forms.ForEach(f => f.Dispose());
 
     // Opens the file through the open dialog; answers the dialog and any message box on the way.
-    frmMain Open(string path)
+    frmMain Open(string path, frmMain form = null)
     {
-        var form = new frmMain();
-        forms.Add(form);
+        if (form == null) forms.Add(form = new frmMain());
         var dialog = (OpenFileDialog)M(form, "dlgOpen");
         dialog.FileName = path;
         var timer = new Timer { Interval = 200 };
@@ -135,6 +134,17 @@ public class OpenSourceTests : IDisposable
         GlobModl.MultipleTables = true;
         Assert.Equal("Bob", Click(form, "Customers").Rows[1]["Name"]);
         Assert.Equal("Customers", ((DataGrid)M(form, "DataGrid1")).DataMember);
+    }
+
+    [Fact]
+    public void CheckingTheRootChecksEveryTableOfTheNextSourceToo()
+    {
+        GlobModl.MultipleTables = true;
+        var form = Open(Workbook("first.xlsx", "A"));
+        Root(form).Checked = true;
+        Open(Workbook("second.xlsx", "B", "C"), form);
+        Root(form).Checked = true;
+        Assert.Equal(new[] { false, true, true }, Root(form).Nodes.Cast<TreeNode>().Select(n => n.Checked));
     }
 
     [Fact]

@@ -4,7 +4,6 @@ using System.IO;
 using System.IO.Compression;
 using System.Linq;
 using System.Reflection;
-using System.Text;
 using System.Windows.Forms;
 using Mono.Data.Sqlite;
 using XMLConverter;
@@ -12,7 +11,6 @@ using Xunit;
 
 // File > Open Data Source as a user does it: the open dialog is answered with the file, the
 // tree and the grid are read back.
-[Collection("forms")]
 public class OpenSourceTests : IDisposable
 {
     const BindingFlags Any = BindingFlags.Public | BindingFlags.NonPublic | BindingFlags.Instance | BindingFlags.Static;

@@ -200,7 +200,7 @@ namespace XMLConverter
                     Conversions.ToString(Top));
                 Interaction.SaveSetting(
                     "XMLConverter", "Positions",
-                    "WindLeft",
+                    "Windleft",
                     Conversions.ToString(Left));
                 // XlsConvertMode is stored under Positions, not Options. The reader must look in
                 // that section.

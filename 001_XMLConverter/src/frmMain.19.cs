@@ -86,7 +86,12 @@ namespace XMLConverter
         private int savedLeft { set => akc = value; }
 
         // Calls under other names, joined to the bodies.
-        private void frmMain_Load(object sender, EventArgs e) => FrmMain_Load(sender, e);
+        private void frmMain_Load(object sender, EventArgs e)
+        {
+            StartPosition = FormStartPosition.Manual; // Mono centres a CenterScreen form after Load, over the saved position
+            FrmMain_Load(sender, e);
+            frmMain_Resize(sender, e); // the panes at the sizes Load restored
+        }
         private void Bgp() => LoadSettings();
         private void ᝫᙆ(string strFName) => Load_Data(strFName);
         private void ᝬᙆ(bool reopen) => OpenDatabase(reopen);
@@ -142,6 +147,9 @@ namespace XMLConverter
             ToolStripMenuItem26.Click += mnuXmlFox_Click;
             mnuDeleteTable.Click += (sender, e) => DropObject(0);
             mnuDeleteView.Click += (sender, e) => DropObject(1);
+            btnLeft.Click += btnLeft_Click;
+            btnRght.Click += btnRght_Click;
+            btnSourceTarget.Click += btnSourceTarget_Click;
         }
 
         /// <summary>
@@ -160,6 +168,8 @@ namespace XMLConverter
                 pnlRight.Width = checked(Width - pnlLeft.Width - 11);
                 pnlRight.Left = checked(pnlLeft.Width + 3);
                 lblTarget.Width = pnlRight.Width;
+                lblSource.Width = pnlLeft.Width;
+                btnLeft.Left = checked(spltrCenter.Left - 15);
                 lblTarget.Left = pnlRight.Left;
                 XMLVw.cSize = pnlRight.Size;
                 btnRght.Left = checked(Width - SystemInformation.BorderSize.Width * 2 - SystemInformation.FrameBorderSize.Width * 2 - 15);
@@ -227,7 +237,6 @@ namespace XMLConverter
         private int ColumnDataType(string typeName) => throw new NotImplementedException();
         private void ToolStripMenuItem19_Click(object sender, EventArgs e) => throw new NotImplementedException();
         private void mnuCreateTable_Click(object sender, EventArgs e) => throw new NotImplementedException();
-        private void dlgSave_FileOk(object sender, CancelEventArgs e) => throw new NotImplementedException();
         private void btnPrint_Click(object sender, EventArgs e) => throw new NotImplementedException();
         private void PrintDocument2_PrintPage(object sender, PrintPageEventArgs e) => throw new NotImplementedException();
     }

@@ -794,6 +794,7 @@ namespace XMLConverter
             this.DataGridView1.Location = new System.Drawing.Point(0, 28);
             this.DataGridView1.Name = "DataGridView1";
             this.DataGridView1.Size = new System.Drawing.Size(402, 213);
+            this.DataGridView1.MinimumSize = new System.Drawing.Size(61, 0); // Mono's DataGridView throws painting itself narrower than its row headers (a splitter drag far left)
             this.DataGridView1.TabIndex = 4;
             //
             //DataGrid1

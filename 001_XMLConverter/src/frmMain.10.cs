@@ -477,7 +477,7 @@ namespace XMLConverter
                     // Each Dir call with a pattern starts a fresh search. Deleting the file that
                     // was found makes the next call return the next match. An empty string means
                     // nothing matches and ends the loop.
-                    file = FileSystem.Dir(GlobModl.AppPath + "temp*.*", FileAttribute.Normal);
+                    file = FileSystem.Dir(GlobModl.AppPath + "TEMP*.*", FileAttribute.Normal); // the case they are written in (TEMP.csv): names match by case here
                     if (Operators.CompareString(file, "", false) == 0)
                     {
                         break;
@@ -504,7 +504,7 @@ namespace XMLConverter
                     // This loop works the same way as the one above, but on TempDir. If TempDir
                     // and AppPath are the same folder, this loop simply finds nothing left to
                     // delete.
-                    file = FileSystem.Dir(GlobModl.TempDir + "temp*.*", FileAttribute.Normal);
+                    file = FileSystem.Dir(GlobModl.TempDir + "Temp*.*", FileAttribute.Normal); // Temp.<ext>, TempXSD*
                     if (Operators.CompareString(file, "", false) == 0)
                     {
                         break;

@@ -17,7 +17,8 @@ namespace XMLConverter
         {
             try
             {
-                viewer = Process.Start(GlobModl.AppPath + GlobModl.HelpDoc);
+                // Mono's shell-execute of a document fails ("Access denied"); there xdg-open opens it.
+                viewer = Environment.OSVersion.Platform == PlatformID.Unix ? Process.Start("xdg-open", "\"" + GlobModl.AppPath + GlobModl.HelpDoc + "\"") : Process.Start(GlobModl.AppPath + GlobModl.HelpDoc);
             }
             catch (Exception ex)
             {

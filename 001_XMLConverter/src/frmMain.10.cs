@@ -512,7 +512,7 @@ namespace XMLConverter
 
                     try
                     {
-                        FileSystem.Kill(GlobModl.TempDir + file);
+                        FileSystem.Kill(System.IO.Path.GetDirectoryName(GlobModl.TempDir) + System.IO.Path.DirectorySeparatorChar + file); // Dir names the file in the folder holding TempDir's "Temp" prefix
                     }
                     catch (Exception ex3)
                     {
@@ -534,7 +534,7 @@ namespace XMLConverter
                     }
                     try
                     {
-                        FileSystem.Kill(GlobModl.TempDir + file);
+                        FileSystem.Kill(System.IO.Path.GetDirectoryName(GlobModl.TempDir) + System.IO.Path.DirectorySeparatorChar + file); // Dir names the file in the folder holding TempDir's "Temp" prefix
                     }
                     catch (Exception ex4)
                     {

@@ -1,4 +1,5 @@
 using System.Drawing;
+using System.IO;
 using System.Linq;
 using System.Windows.Forms;
 using XMLConverter;
@@ -48,7 +49,7 @@ public partial class DesktopToolsTests
     }
 
     [Fact]
-    public void SaveButtonInDemoModeShowsRegistrationInsteadOfTheSaveDialog()
+    public void SaveButtonInDemoModeShowsRegistrationAndExitRemovesTheTempFile()
     {
         bool register = false, saveDialog = false;
         RunProgram(main =>
@@ -66,5 +67,6 @@ public partial class DesktopToolsTests
         });
         Assert.True(register);
         Assert.False(saveDialog);
+        Assert.False(File.Exists(GlobModl.TempDir + "Temp.xml"), "the view's temp file outlived the exit");
     }
 }

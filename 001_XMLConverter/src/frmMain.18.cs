@@ -526,7 +526,7 @@ namespace XMLConverter
                         DataGridView1.Columns[ᠲᙆ].HeaderText = Strings.Replace(
                             DataGridView1.Columns[ᠲᙆ].HeaderText, "\n[Unique]", "", 1, -1,
                             CompareMethod.Binary);
-                        DataGridView1.DataSource = this.DataGridView1_DataTable();
+                        DataGridView1.DataSource = BindingSource1; // the full table, as picking it in the tree binds it
                     }
                     else
                     {

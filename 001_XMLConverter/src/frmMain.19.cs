@@ -50,9 +50,9 @@ namespace XMLConverter
         internal PageSetupDialog PageSetupDialog1;
 
         // State. akg is the source file or database name, akh the output extension.
-        private int akd, akf, akn, akt, aku, akv, akw, akz, ᠲᙆ, editState, headerHeight, splitStart, objectCount, SheetsInWBk;
+        private int akd, akn, akt, aku, akv, akw, akz, ᠲᙆ, editState, headerHeight, splitStart, objectCount, SheetsInWBk;
         private bool ake, akk, akl, akm, aky, isBusy, isModified;
-        private string akg, akh, aki, akj, akx, dbName, DB_FileName;
+        private string akh, aki, akj, akx, dbName;
         private string[] akq;
         private bool[] ᠵᙆ;
         private DataSet akp, scriptData;
@@ -86,7 +86,12 @@ namespace XMLConverter
         private int savedLeft { set => akc = value; }
 
         // Calls under other names, joined to the bodies.
-        private void frmMain_Load(object sender, EventArgs e) => FrmMain_Load(sender, e);
+        private void frmMain_Load(object sender, EventArgs e)
+        {
+            StartPosition = FormStartPosition.Manual; // Mono centres a CenterScreen form after Load, over the saved position
+            FrmMain_Load(sender, e);
+            frmMain_Resize(sender, e); // the panes at the sizes Load restored
+        }
         private void Bgp() => LoadSettings();
         private void ᝫᙆ(string strFName) => Load_Data(strFName);
         private void ᝬᙆ(bool reopen) => OpenDatabase(reopen);
@@ -142,6 +147,9 @@ namespace XMLConverter
             ToolStripMenuItem26.Click += mnuXmlFox_Click;
             mnuDeleteTable.Click += (sender, e) => DropObject(0);
             mnuDeleteView.Click += (sender, e) => DropObject(1);
+            btnLeft.Click += btnLeft_Click;
+            btnRght.Click += btnRght_Click;
+            btnSourceTarget.Click += btnSourceTarget_Click;
         }
 
         /// <summary>
@@ -160,6 +168,8 @@ namespace XMLConverter
                 pnlRight.Width = checked(Width - pnlLeft.Width - 11);
                 pnlRight.Left = checked(pnlLeft.Width + 3);
                 lblTarget.Width = pnlRight.Width;
+                lblSource.Width = pnlLeft.Width;
+                btnLeft.Left = checked(spltrCenter.Left - 15);
                 lblTarget.Left = pnlRight.Left;
                 XMLVw.cSize = pnlRight.Size;
                 btnRght.Left = checked(Width - SystemInformation.BorderSize.Width * 2 - SystemInformation.FrameBorderSize.Width * 2 - 15);
@@ -221,26 +231,14 @@ namespace XMLConverter
         }
 
         // Jobs of later issues: the generators, table loading and the readers of each source kind.
-        private void alt() => throw new NotImplementedException();
-        private void alu(string tableName) => throw new NotImplementedException();
-        private void alv() => throw new NotImplementedException();
         private void amb(int mode) => throw new NotImplementedException();
         private void amc() => throw new NotImplementedException();
-        private int amd(string level) => throw new NotImplementedException();
         private void ឲᙆ() => throw new NotImplementedException();
         private void ធᙆ() => throw new NotImplementedException();
-        private void Table_Load() => throw new NotImplementedException();
-        private void FillTable() => throw new NotImplementedException();
-        private void FillTableForEdit() => throw new NotImplementedException();
-        private int SheetsList() => throw new NotImplementedException();
-        private bool DocX2XML() => throw new NotImplementedException();
         private void OpenCsvFile(string path) => throw new NotImplementedException();
         private string CellColName(int column) => throw new NotImplementedException();
-        private string RightFieldName(string name) => throw new NotImplementedException();
         private int ColumnDataType(string typeName) => throw new NotImplementedException();
-        private void ToolStripMenuItem19_Click(object sender, EventArgs e) => throw new NotImplementedException();
         private void mnuCreateTable_Click(object sender, EventArgs e) => throw new NotImplementedException();
-        private void dlgSave_FileOk(object sender, CancelEventArgs e) => XMLVw.Save(dlgSave.FileName);
         private void btnPrint_Click(object sender, EventArgs e) => throw new NotImplementedException();
         private void PrintDocument2_PrintPage(object sender, PrintPageEventArgs e) => throw new NotImplementedException();
     }

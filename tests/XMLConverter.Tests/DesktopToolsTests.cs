@@ -20,7 +20,7 @@ using Xunit;
 /// main window, and every dialog it opens is answered by the test's answer function (a dialog it
 /// does not answer is closed).
 /// </summary>
-public class DesktopToolsTests
+public partial class DesktopToolsTests
 {
     private static readonly string ProgramDir = Path.GetDirectoryName(typeof(frmMain).Assembly.Location) + Path.DirectorySeparatorChar;
     private const BindingFlags Any = BindingFlags.Instance | BindingFlags.Static | BindingFlags.Public | BindingFlags.NonPublic;

@@ -80,6 +80,7 @@ namespace XMLConverter
             }
 
             // Column headers
+            var headerFont = new Font(font, FontStyle.Bold);
             float x = left;
             foreach (DataGridViewColumn col in cols)
             {
@@ -87,7 +88,7 @@ namespace XMLConverter
                 if (!printBlackWhite)
                     g.FillRectangle(Brushes.LightGray, rc);
                 g.DrawRectangle(Pens.Black, rc.X, rc.Y, rc.Width, rc.Height);
-                g.DrawString(col.HeaderText.Replace("\n", " "), new Font(font, FontStyle.Bold), Brushes.Black, rc, fmt);
+                g.DrawString(col.HeaderText.Replace("\n", " "), headerFont, Brushes.Black, rc, fmt);
                 x += rc.Width;
             }
             top += rowH;

@@ -342,4 +342,41 @@ public partial class DesktopToolsTests
                 System.Diagnostics.Process.GetProcessById(id).Kill();
         Assert.Contains("\t" + xml, File.ReadAllText(log));
     }
+
+    [Fact]
+    public void ExcelConversionModeDecidesHowTheWorkbookIsRead()
+    {
+        string book = Path.GetFullPath(ProgramDir + "../../../../ConsoleApp.Tests/data/book.xlsx");
+        GlobModl.allowHdr = true;
+        frmMain program = null;
+        bool asked = false;
+        RunProgram(main =>
+        {
+            program = main;
+            GlobModl.XlsConvertMode = true;
+            main.ToolStripMenuItem7.PerformClick();
+        }, f =>
+        {
+            if (program != null && f.GetType().FullName.Contains("CommonDialog"))
+            {
+                ((ComboBox)Get(program.dlgOpen, "fileNameComboBox")).Text = book;
+                ((Button)Get(program.dlgOpen, "openSaveButton")).PerformClick();
+                return true;
+            }
+            if (!(f is frmXlsConvertMode)) return false;
+            asked = true;
+            // The first rows are data, and the question is not to come again.
+            foreach (CheckBox box in Controls(f).OfType<CheckBox>())
+                box.Checked = false;
+            Click(f, "OK");
+            return true;
+        });
+        // The program saved the answers; the next tests start from the defaults again.
+        Interaction.SaveSetting("XMLConverter", "Options", "allowHdr", "1");
+        Interaction.SaveSetting("XMLConverter", "Positions", "XlsConvertMode", "1");
+        Assert.True(asked);
+        Assert.False(GlobModl.allowHdr);
+        Assert.False(GlobModl.XlsConvertMode);
+        Assert.Contains("hdr=no", GlobModl.strConn);
+    }
 }

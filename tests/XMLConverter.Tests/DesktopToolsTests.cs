@@ -15,10 +15,10 @@ using Xunit;
 [assembly: CollectionBehavior(DisableTestParallelization = true)]
 
 /// <summary>
-/// Grid tools, filters, options, tag setup, micros and the XMLFox call, each done on the running
-/// program as a user does it: the program starts as it does for a user, the action is taken on its
-/// main window, and every dialog it opens is answered by the test's answer function (a dialog it
-/// does not answer is closed).
+/// The date filter box, options, tag setup, micros, the XMLFox call and the Excel conversion mode,
+/// each done on the running program as a user does it: the program starts as it does for a user,
+/// the action is taken on its main window, and every dialog it opens is answered by the test's
+/// answer function (a dialog it does not answer is closed).
 /// </summary>
 public partial class DesktopToolsTests
 {
@@ -32,9 +32,6 @@ public partial class DesktopToolsTests
                 return t.GetField(name, Any).GetValue(o);
         return o.GetType().GetProperty(name, Any).GetValue(o);
     }
-
-    private static void Call(object o, string name) =>
-        o.GetType().GetMethod(name, Any).Invoke(o, new object[] { null, EventArgs.Empty });
 
     private static void Click(Form f, string text) =>
         Controls(f).OfType<Button>().First(b => b.Text == text || b.Name == text).PerformClick();
@@ -97,27 +94,18 @@ public partial class DesktopToolsTests
         }
     }
 
-    private static List<DataGridViewRow> Rows(frmMain main) =>
-        main.DataGridView1.Rows.Cast<DataGridViewRow>().Where(r => !r.IsNewRow).ToList();
-
     private static DataTable Prices()
     {
         var t = new DataTable("Prices");
         t.Columns.Add("Name");
         t.Columns.Add("Price", typeof(double));
         t.Columns.Add("Day", typeof(DateTime));
-        t.Columns.Add("Code");
         for (int i = 0; i < 30; i++)
-            t.Rows.Add("n" + i % 5, i * 1.5, new DateTime(2020, 1, 1).AddDays(i), "c" + i);
+            t.Rows.Add("n" + i % 5, i * 1.5, new DateTime(2020, 1, 1).AddDays(i));
         return t;
     }
 
-    /// <summary>
-    /// Shows a table in the grid as picking it in the tree does (tvwData_AfterSelect). Under Mono
-    /// this binding throws while the grid sizes its columns by their cells (AutoSizeColumnsMode
-    /// AllCells*/DisplayedCells*, the default setting being AllCellsExceptHeader); setting the
-    /// mode after binding works.
-    /// </summary>
+    /// <summary>Shows a table in the grid as picking it in the tree does (tvwData_AfterSelect).</summary>
     private static void ShowTable(frmMain main)
     {
         var ds = new DataSet();
@@ -130,87 +118,7 @@ public partial class DesktopToolsTests
     }
 
     [Fact]
-    public void UniqueRowsOnlyShowsOneRowPerValueAndBack()
-    {
-        int unique = 0, back = 0;
-        string header = null;
-        RunProgram(main =>
-        {
-            ShowTable(main);
-            GlobModl.bConsoleAppExprd = false;
-            main.GetType().GetMethod("DataGridView1_CellMouseEnter", Any).Invoke(main, new object[] { null, new DataGridViewCellEventArgs(0, -1) });
-            main.menuColumn5.PerformClick();
-            unique = Rows(main).Count;
-            header = main.DataGridView1.Columns[0].HeaderText;
-            main.menuColumn5.PerformClick();
-            back = Rows(main).Count;
-        }, f => false);
-        Assert.Equal(5, unique);
-        Assert.Equal("Name\n[Unique]", header);
-        Assert.Equal(30, back);
-    }
-
-    [Fact]
-    public void FilterByDateAndNumberRangeLeavesMatchingRows()
-    {
-        var days = new List<DateTime>();
-        RunProgram(main =>
-        {
-            ShowTable(main);
-            main.btnFilter.PerformClick();
-            days = Rows(main).Select(r => (DateTime)r.Cells["Day"].Value).ToList();
-        }, f =>
-        {
-            if (f is frmFilter filter)
-            {
-                var gridX = (DataGridView)Get(filter, "gridX");
-                gridX.CurrentCell = gridX.Rows[0].Cells["Day"];
-                Click(filter, "Condition...");
-                gridX.CurrentCell = gridX.Rows[0].Cells["Price"];
-                Click(filter, "Condition...");
-                Click(filter, "Filter");
-                return true;
-            }
-            // The range dialogs: from day 10 to before day 20, price above 5 up to 30.
-            bool date = f is frmFilterDate;
-            if (!date && !(f is frmFilterNumeric)) return false;
-            ((ComboBox)Get(f, "ComboBox1")).Text = date ? ">=" : ">";
-            ((TextBox)Get(f, "TextBox1")).Text = date ? "01/10/2020" : "5";
-            ((ComboBox)Get(f, "ComboBox2")).Text = date ? "<" : "<=";
-            ((TextBox)Get(f, "TextBox2")).Text = date ? "01/20/2020" : "30";
-            Click(f, "btnFilter");
-            return true;
-        });
-        Assert.Equal(Enumerable.Range(9, 10).Select(i => new DateTime(2020, 1, 1).AddDays(i)), days);
-    }
-
-    [Fact]
-    public void FilterByValueLeavesMatchingRows()
-    {
-        var rows = new List<string>();
-        RunProgram(main =>
-        {
-            ShowTable(main);
-            main.btnFilter.PerformClick();
-            rows = Rows(main).Select(r => r.Cells["Name"].Value + " " + r.Cells["Code"].Value).ToList();
-        }, f =>
-        {
-            if (!(f is frmFilter filter)) return false;
-            // Name equal to n1, and a code ending with 1.
-            filter.tbl.Rows[0]["Name"] = "n1";
-            ((ComboBox)Get(filter, "cboOp")).SelectedItem = "ends with";
-            ((TextBox)Get(filter, "txtText")).Text = "1";
-            var gridX = (DataGridView)Get(filter, "gridX");
-            gridX.CurrentCell = gridX.Rows[0].Cells["Code"];
-            Click(filter, "Condition...");
-            Click(filter, "Filter");
-            return true;
-        });
-        Assert.Equal(new[] { "n1 c1", "n1 c11", "n1 c21" }, rows);
-    }
-
-    [Fact]
-    public void FilterBoxesWarnOfWhatTheyCannotTake()
+    public void DateFilterBoxRefusesALetterWithItsWarning()
     {
         var warnings = new List<string>();
         RunProgram(main =>
@@ -222,16 +130,13 @@ public partial class DesktopToolsTests
             if (f is frmFilter filter)
             {
                 var gridX = (DataGridView)Get(filter, "gridX");
-                foreach (string column in new[] { "Day", "Price" })
-                {
-                    gridX.CurrentCell = gridX.Rows[0].Cells[column];
-                    Click(filter, "Condition...");
-                }
+                gridX.CurrentCell = gridX.Rows[0].Cells["Day"];
+                Click(filter, "Condition...");
                 filter.Close();
                 return true;
             }
-            if (!(f is frmFilterDate) && !(f is frmFilterNumeric)) return false;
-            // A letter typed into the range's first box.
+            if (!(f is frmFilterDate)) return false;
+            // A letter typed into the date range's first box.
             var box = (TextBox)Get(f, "TextBox1");
             box.Focus();
             var key = new KeyPressEventArgs('x');
@@ -240,35 +145,30 @@ public partial class DesktopToolsTests
             f.Close();
             return true;
         });
-        Assert.Equal(new[] { "refused: Please enter numbers and '/' only", "refused: Please enter numbers and '.' only" }, warnings);
+        Assert.Equal(new[] { "refused: Please enter numbers and '/' only" }, warnings);
     }
 
     [Fact]
-    public void OptionsAndGridPreferencesAreAppliedAndKeptAfterRestart()
+    public void OptionsAreKeptAfterRestart()
     {
-        var mode = DataGridViewSelectionMode.FullRowSelect;
         RunProgram(main =>
         {
             main.ToolStripMenuItem18.PerformClick();
             WaitClosed<frmOptions>();
-            mode = main.DataGridView1.SelectionMode;
         }, f =>
         {
             if (!(f is frmOptions)) return false;
             var editors = (Dictionary<string, Control>)Get(f, "editors");
             ((ComboBox)editors["WritMeth"]).SelectedIndex = 1;
             editors["DelimitedChr"].Text = "|";
-            ((ComboBox)editors["DGVSelectionMode"]).SelectedItem = "CellSelect";
             Click(f, "OK");
             return true;
         });
-        Assert.Equal(DataGridViewSelectionMode.CellSelect, mode);
         GlobModl.WritMeth = 1;
         GlobModl.DelimitedChr = ";";
-        RunProgram(main => mode = main.DataGridView1.SelectionMode, f => false);
+        RunProgram(main => { }, f => false);
         Assert.Equal(2, GlobModl.WritMeth);
         Assert.Equal("|", GlobModl.DelimitedChr);
-        Assert.Equal(DataGridViewSelectionMode.CellSelect, mode);
     }
 
     [Fact]

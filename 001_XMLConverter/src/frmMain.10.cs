@@ -469,6 +469,9 @@ namespace XMLConverter
                     "XMLConverter", "Options",
                     "AlternateColors",
                     Conversions.ToString(GlobModl.AlternateColors ? "1" : "0"));
+                Interaction.SaveSetting("XMLConverter", "Options", "GridFont", GlobModl.GridFont);
+                Interaction.SaveSetting("XMLConverter", "Options", "GridFontStyle", GlobModl.GridFontStyle);
+                Interaction.SaveSetting("XMLConverter", "Options", "GridFontSize", GlobModl.GridFontSize);
 
                 // ...вопросы сохранения параметров
 

@@ -142,6 +142,11 @@ namespace XMLConverter
             ToolStripMenuItem26.Click += mnuXmlFox_Click;
             mnuDeleteTable.Click += (sender, e) => DropObject(0);
             mnuDeleteView.Click += (sender, e) => DropObject(1);
+            ToolStripMenuItem23.Click += ToolStripMenuItem23_Click;
+            ToolStripMenuItem24.Click += ToolStripMenuItem24_Click;
+            ToolStripMenuItem25.Click += ToolStripMenuItem25_Click;
+            PrintDocument1.PrintPage += PrintDocument1_PrintPage;
+            DataGridView1.DataBindingComplete += DataGridView1_DataBindingComplete;
         }
 
         /// <summary>
@@ -196,9 +201,10 @@ namespace XMLConverter
             grid.AllowUserToResizeRows = GlobModl.DGVAllowUserToResizeRows;
             grid.SelectionMode = (DataGridViewSelectionMode)Enum.Parse(typeof(DataGridViewSelectionMode), GlobModl.DGVSelectionMode);
             grid.DefaultCellStyle.WrapMode = GlobModl.DGVRowsWrapMode ? DataGridViewTriState.True : DataGridViewTriState.False;
-            grid.AutoSizeColumnsMode = (DataGridViewAutoSizeColumnsMode)Enum.Parse(typeof(DataGridViewAutoSizeColumnsMode), GlobModl.DGVAutoSizeColumnsMode);
+            DataGridView1_DataBindingComplete(grid, null);
             grid.AllowUserToResizeColumns = GlobModl.DGVAllowUserToResizeColumns;
             grid.AlternatingRowsDefaultCellStyle.BackColor = GlobModl.AlternateColors ? Color.FromArgb(Conversions.ToInteger(GlobModl.DataGridAltBackColor)) : Color.Empty;
+            grid.DefaultCellStyle.Font = new Font(GlobModl.GridFont, (float)Conversions.ToInteger(GlobModl.GridFontSize), XMLTrVw.FontValue(GlobModl.GridFontStyle));
         }
 
         // Jobs of later issues: the generators, table loading and the readers of each source kind.
@@ -212,11 +218,8 @@ namespace XMLConverter
         private void ធᙆ() => throw new NotImplementedException();
         private void OpenCsvFile(string path) => throw new NotImplementedException();
         private string CellColName(int column) => throw new NotImplementedException();
-        private int ColumnDataType(string typeName) => throw new NotImplementedException();
         private void ToolStripMenuItem19_Click(object sender, EventArgs e) => throw new NotImplementedException();
         private void mnuCreateTable_Click(object sender, EventArgs e) => throw new NotImplementedException();
         private void dlgSave_FileOk(object sender, CancelEventArgs e) => throw new NotImplementedException();
-        private void btnPrint_Click(object sender, EventArgs e) => throw new NotImplementedException();
-        private void PrintDocument2_PrintPage(object sender, PrintPageEventArgs e) => throw new NotImplementedException();
     }
 }

@@ -814,6 +814,9 @@ namespace XMLConverter
             }
 
             GlobModl.AlternateColors = value == "1";
+            GlobModl.GridFont = Interaction.GetSetting("XMLConverter", "Options", "GridFont", GlobModl.GridFont);
+            GlobModl.GridFontStyle = Interaction.GetSetting("XMLConverter", "Options", "GridFontStyle", GlobModl.GridFontStyle);
+            GlobModl.GridFontSize = Interaction.GetSetting("XMLConverter", "Options", "GridFontSize", GlobModl.GridFontSize);
             ApplyGridSettings();
         }
     }

@@ -42,7 +42,8 @@ namespace XMLConverter
             { "DGVAutoSizeColumnsMode", "Column sizing" }, { "DGVAutoSizeRowsMode", "Row sizing" },
             { "DGVCellBorderStyle", "Cell borders" }, { "DGVRowsWrapMode", "Wrap cell text" },
             { "DGVAllowUserToResizeColumns", "Columns can be resized" }, { "DGVAllowUserToResizeRows", "Rows can be resized" },
-            { "AlternateColors", "Alternate row colour" }, { "DataGridAltBackColor", "Alternate colour" }
+            { "AlternateColors", "Alternate row colour" }, { "DataGridAltBackColor", "Alternate colour" },
+            { "GridFont", "Grid font" }, { "GridFontStyle", "Grid font style" }, { "GridFontSize", "Grid font size" }
         };
         private static readonly Dictionary<string, Type> gridEnums = new Dictionary<string, Type>
         {

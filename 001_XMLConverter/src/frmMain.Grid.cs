@@ -1,0 +1,150 @@
+using System;
+using System.Drawing;
+using System.Drawing.Printing;
+using System.Windows.Forms;
+using Microsoft.VisualBasic;
+using Microsoft.VisualBasic.CompilerServices;
+
+namespace XMLConverter
+{
+    public partial class frmMain : Form
+    {
+        /// <summary>
+        /// Kind of a .NET type name ("String", "Int32" …) in the filter expression, in the codes of
+        /// the console's XlsColDataType: 1 text, 2 date, 3 number, 4 null, 5 logical, 6 byte, 7 guid,
+        /// 8 time, 9 decimal, 0 anything else (quoted as text).
+        /// </summary>
+        private int ColumnDataType(string typeName)
+        {
+            switch (Strings.UCase(typeName))
+            {
+                case "STRING": case "CHAR": return 1;
+                case "DATETIME": return 2;
+                case "DOUBLE": case "SINGLE": case "INT16": case "INT32": case "INT64": case "UINT16": case "UINT32": case "UINT64": case "SBYTE": return 3;
+                case "DBNULL": return 4;
+                case "BOOLEAN": return 5;
+                case "BYTE": return 6;
+                case "GUID": return 7;
+                case "TIMESPAN": return 8;
+                case "DECIMAL": return 9;
+            }
+            return 0;
+        }
+
+        /// <summary>
+        /// Sizes the grid's columns as the DGVAutoSizeColumnsMode preference says, each time the
+        /// grid is bound. Mono's grid throws while binding when AutoSizeColumnsMode sizes by cells
+        /// (its new row lacks the cells of the columns being added), so those modes size the
+        /// columns here, once the binding is complete.
+        /// </summary>
+        private void DataGridView1_DataBindingComplete(object sender, DataGridViewBindingCompleteEventArgs e)
+        {
+            var mode = (DataGridViewAutoSizeColumnsMode)Enum.Parse(typeof(DataGridViewAutoSizeColumnsMode), GlobModl.DGVAutoSizeColumnsMode);
+            DataGridView1.AutoSizeColumnsMode = mode == DataGridViewAutoSizeColumnsMode.Fill ? mode : DataGridViewAutoSizeColumnsMode.None;
+            if (mode != DataGridViewAutoSizeColumnsMode.None && mode != DataGridViewAutoSizeColumnsMode.Fill)
+                DataGridView1.AutoResizeColumns(mode);
+        }
+
+        /// <summary>
+        /// The grid's Print button: the grid as it is shown (visible columns in display order, the
+        /// title with any filter) in DataGridViewPrintPreview, which prints it or saves it as a
+        /// picture. The page settings are File > Page Setup's.
+        /// </summary>
+        private void btnPrint_Click(object sender, EventArgs e)
+        {
+            try
+            {
+                PrintDocument2.DefaultPageSettings = PrintDocument1.DefaultPageSettings;
+                _gridPrinter = new DataGridViewPrint(PrintDocument2, DataGridView1, false) { Title = lblDGVTitle.Text };
+                // The page count for the footer's "Page n of m", found as the preview finds it.
+                PageSettings ps = PrintDocument2.DefaultPageSettings;
+                Graphics g = Graphics.FromImage(new Bitmap(ps.PaperSize.Width, ps.PaperSize.Height));
+                _printPageNumber = 0;
+                _printPageCount = 0;
+                do
+                    _printPageCount = checked(_printPageCount + 1);
+                while (_gridPrinter.Print(g, 0, 0));
+                var preview = new DataGridViewPrintPreview(_gridPrinter, DataGridView1) { Document = PrintDocument2, Text = lblDGVTitle.Text, WindowState = FormWindowState.Maximized };
+                preview.ShowDialog(this);
+                preview.Dispose();
+            }
+            catch (Exception ex)
+            {
+                ProjectData.SetProjectError(ex);
+                MessageBox.Show(ex.Message, "Print", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+                ProjectData.ClearProjectError();
+            }
+        }
+
+        private void PrintDocument2_PrintPage(object sender, PrintPageEventArgs e)
+        {
+            _printPageNumber = checked(_printPageNumber + 1);
+            e.HasMorePages = _gridPrinter.Print(e.Graphics, _printPageNumber, _printPageCount);
+            if (!e.HasMorePages)
+                _printPageNumber = 0;
+        }
+
+        /// <summary>
+        /// One page of the target (the text of the right pane) for PrintDocument1: the target's
+        /// name on top, then the lines that fit, long lines cut at the margin; a page number at
+        /// the foot. After the last page the next print starts again at the first line.
+        /// </summary>
+        private void PrintDocument1_PrintPage(object sender, PrintPageEventArgs e)
+        {
+            string[] lines = XMLVw.rchTextBox.Lines;
+            Font font = XMLVw.rchTextBox.Font;
+            float lineH = font.GetHeight(e.Graphics);
+            float y = e.MarginBounds.Top;
+            _printPageNumber = checked(_printPageNumber + 1);
+            if (_printPageNumber == 1)
+            {
+                _printRowIndex = 0;
+                _printTitle = lblTarget.Text;
+                e.Graphics.DrawString(_printTitle, new Font(font, FontStyle.Bold), Brushes.Black, e.MarginBounds.Left, y);
+                y += lineH * 2;
+            }
+            var fmt = new StringFormat { FormatFlags = StringFormatFlags.NoWrap, Trimming = StringTrimming.None };
+            while (_printRowIndex < lines.Length && y + lineH <= e.MarginBounds.Bottom)
+            {
+                e.Graphics.DrawString(lines[_printRowIndex], font, Brushes.Black, new RectangleF(e.MarginBounds.Left, y, e.MarginBounds.Width, lineH), fmt);
+                _printRowIndex = checked(_printRowIndex + 1);
+                y += lineH;
+            }
+            e.Graphics.DrawString("Page " + _printPageNumber, font, Brushes.Black, e.MarginBounds.Left, e.MarginBounds.Bottom + lineH);
+            _printMorePages = _printRowIndex < lines.Length;
+            e.HasMorePages = _printMorePages;
+            if (!_printMorePages)
+                _printPageNumber = 0;
+        }
+
+        // File > Page Setup, Print Preview and Print Target, all on PrintDocument1.
+        private void ToolStripMenuItem23_Click(object sender, EventArgs e) => PrintTry(() => PageSetupDialog1.ShowDialog(this));
+
+        private void ToolStripMenuItem24_Click(object sender, EventArgs e) => PrintTry(() => PrintPreviewDialog1.ShowDialog(this));
+
+        private void ToolStripMenuItem25_Click(object sender, EventArgs e) => PrintTry(() =>
+        {
+            if (PrintDialog1.ShowDialog(this) == DialogResult.OK)
+                PrintDocument1.Print();
+        });
+
+        /// <summary>
+        /// Runs a print step from the first page; a missing printer or another failure is told in
+        /// a message.
+        /// </summary>
+        private void PrintTry(Action printStep)
+        {
+            try
+            {
+                _printPageNumber = 0;
+                printStep();
+            }
+            catch (Exception ex)
+            {
+                ProjectData.SetProjectError(ex);
+                MessageBox.Show(ex.Message, "Print", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+                ProjectData.ClearProjectError();
+            }
+        }
+    }
+}

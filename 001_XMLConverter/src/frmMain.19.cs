@@ -122,7 +122,8 @@ namespace XMLConverter
         private void menuColumn4_Click(object sender, EventArgs e) => fixSelectColumn_Click(sender, e);
         private void menuColumn5_Click(object sender, EventArgs e) => distinctCountMenu_Click(sender, e);
         private void menuColumn6_Click(object sender, EventArgs e) => uniqueFilterMenu_Click(sender, e);
-        private void DataGridView1_CellMouseEnter(object sender, DataGridViewCellEventArgs e) => DataGridView1_CellClick(sender, e);
+        // While the column menu is open the pointer may cross other cells (Mono reports them); the menu keeps its column.
+        private void DataGridView1_CellMouseEnter(object sender, DataGridViewCellEventArgs e) { if (!menuColumn.Visible) DataGridView1_CellClick(sender, e); }
 
         /// <summary>
         /// The toolbar buttons and the menu items that InitializeComponent creates without a
@@ -147,6 +148,7 @@ namespace XMLConverter
             ToolStripMenuItem25.Click += ToolStripMenuItem25_Click;
             PrintDocument1.PrintPage += PrintDocument1_PrintPage;
             DataGridView1.DataBindingComplete += DataGridView1_DataBindingComplete;
+            DataGridView1.ColumnHeaderMouseClick += DataGridView1_ColumnHeaderMouseClick;
         }
 
         /// <summary>

@@ -46,6 +46,18 @@ namespace XMLConverter
         }
 
         /// <summary>
+        /// A right click on a column header opens the column menu that tvwData_AfterSelect gives
+        /// each header cell; Mono's grid does not open a header cell's own menu.
+        /// </summary>
+        private void DataGridView1_ColumnHeaderMouseClick(object sender, DataGridViewCellMouseEventArgs e)
+        {
+            if (e.Button != MouseButtons.Right)
+                return;
+            DataGridView1_CellClick(sender, new DataGridViewCellEventArgs(e.ColumnIndex, e.RowIndex));
+            menuColumn.Show(Cursor.Position);
+        }
+
+        /// <summary>
         /// The grid's Print button: the grid as it is shown (visible columns in display order, the
         /// title with any filter) in DataGridViewPrintPreview, which prints it or saves it as a
         /// picture. The page settings are File > Page Setup's.

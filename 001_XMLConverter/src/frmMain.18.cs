@@ -526,13 +526,14 @@ namespace XMLConverter
                         DataGridView1.Columns[ᠲᙆ].HeaderText = Strings.Replace(
                             DataGridView1.Columns[ᠲᙆ].HeaderText, "\n[Unique]", "", 1, -1,
                             CompareMethod.Binary);
-                        DataGridView1.DataSource = this.DataGridView1_DataTable();
+                        DataGridView1.DataSource = BindingSource1;
                     }
                     else
                     {
-                        // The index is kept because setting DataSource rebuilds the grid's
-                        // columns. The marker goes on the column at that index after rebinding.
-                        int gridCurrentIndex = ᠲᙆ;
+                        // The name is kept because setting DataSource rebuilds the grid's
+                        // columns (without the hidden ones). The marker goes on the column of
+                        // that name after rebinding.
+                        string gridCurrentIndex = DataGridView1.Columns[ᠲᙆ].Name;
                         var distFilter = new DataTableDistinct();
                         var distTable = new DataTable();
                         // The header text is passed before the marker is added, so it is the plain

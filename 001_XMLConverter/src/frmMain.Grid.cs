@@ -32,20 +32,6 @@ namespace XMLConverter
         }
 
         /// <summary>
-        /// Sizes the grid's columns as the DGVAutoSizeColumnsMode preference says, each time the
-        /// grid is bound. Mono's grid throws while binding when AutoSizeColumnsMode sizes by cells
-        /// (its new row lacks the cells of the columns being added), so those modes size the
-        /// columns here, once the binding is complete.
-        /// </summary>
-        private void DataGridView1_DataBindingComplete(object sender, DataGridViewBindingCompleteEventArgs e)
-        {
-            var mode = (DataGridViewAutoSizeColumnsMode)Enum.Parse(typeof(DataGridViewAutoSizeColumnsMode), GlobModl.DGVAutoSizeColumnsMode);
-            DataGridView1.AutoSizeColumnsMode = mode == DataGridViewAutoSizeColumnsMode.Fill ? mode : DataGridViewAutoSizeColumnsMode.None;
-            if (mode != DataGridViewAutoSizeColumnsMode.None && mode != DataGridViewAutoSizeColumnsMode.Fill)
-                DataGridView1.AutoResizeColumns(mode);
-        }
-
-        /// <summary>
         /// A right click on a column header opens the column menu that tvwData_AfterSelect gives
         /// each header cell; Mono's grid does not open a header cell's own menu.
         /// </summary>

@@ -226,6 +226,7 @@ namespace XMLConverter
             grid.AllowUserToResizeColumns = GlobModl.DGVAllowUserToResizeColumns;
             grid.AlternatingRowsDefaultCellStyle.BackColor = GlobModl.AlternateColors ? Color.FromArgb(Conversions.ToInteger(GlobModl.DataGridAltBackColor)) : Color.Empty;
             grid.DefaultCellStyle.Font = new Font(GlobModl.GridFont, (float)Conversions.ToInteger(GlobModl.GridFontSize), XMLTrVw.FontValue(GlobModl.GridFontStyle));
+            SizeGridColumns(grid, null);
         }
 
         private void SizeGridColumns(object sender, DataGridViewBindingCompleteEventArgs e)

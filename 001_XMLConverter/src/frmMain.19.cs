@@ -127,7 +127,8 @@ namespace XMLConverter
         private void menuColumn4_Click(object sender, EventArgs e) => fixSelectColumn_Click(sender, e);
         private void menuColumn5_Click(object sender, EventArgs e) => distinctCountMenu_Click(sender, e);
         private void menuColumn6_Click(object sender, EventArgs e) => uniqueFilterMenu_Click(sender, e);
-        private void DataGridView1_CellMouseEnter(object sender, DataGridViewCellEventArgs e) => DataGridView1_CellClick(sender, e);
+        // While the column menu is open the pointer may cross other cells (Mono reports them); the menu keeps its column.
+        private void DataGridView1_CellMouseEnter(object sender, DataGridViewCellEventArgs e) { if (!menuColumn.Visible) DataGridView1_CellClick(sender, e); }
 
         /// <summary>
         /// The toolbar buttons and the menu items that InitializeComponent creates without a
@@ -147,6 +148,11 @@ namespace XMLConverter
             ToolStripMenuItem26.Click += mnuXmlFox_Click;
             mnuDeleteTable.Click += (sender, e) => DropObject(0);
             mnuDeleteView.Click += (sender, e) => DropObject(1);
+            ToolStripMenuItem23.Click += ToolStripMenuItem23_Click;
+            ToolStripMenuItem24.Click += ToolStripMenuItem24_Click;
+            ToolStripMenuItem25.Click += ToolStripMenuItem25_Click;
+            PrintDocument1.PrintPage += PrintDocument1_PrintPage;
+            DataGridView1.ColumnHeaderMouseClick += DataGridView1_ColumnHeaderMouseClick;
             btnLeft.Click += btnLeft_Click;
             btnRght.Click += btnRght_Click;
             btnSourceTarget.Click += btnSourceTarget_Click;
@@ -219,6 +225,8 @@ namespace XMLConverter
             grid.DataBindingComplete += SizeGridColumns;
             grid.AllowUserToResizeColumns = GlobModl.DGVAllowUserToResizeColumns;
             grid.AlternatingRowsDefaultCellStyle.BackColor = GlobModl.AlternateColors ? Color.FromArgb(Conversions.ToInteger(GlobModl.DataGridAltBackColor)) : Color.Empty;
+            grid.DefaultCellStyle.Font = new Font(GlobModl.GridFont, (float)Conversions.ToInteger(GlobModl.GridFontSize), XMLTrVw.FontValue(GlobModl.GridFontStyle));
+            SizeGridColumns(grid, null);
         }
 
         private void SizeGridColumns(object sender, DataGridViewBindingCompleteEventArgs e)
@@ -237,9 +245,6 @@ namespace XMLConverter
         private void ធᙆ() => throw new NotImplementedException();
         private void OpenCsvFile(string path) => throw new NotImplementedException();
         private string CellColName(int column) => throw new NotImplementedException();
-        private int ColumnDataType(string typeName) => throw new NotImplementedException();
         private void mnuCreateTable_Click(object sender, EventArgs e) => throw new NotImplementedException();
-        private void btnPrint_Click(object sender, EventArgs e) => throw new NotImplementedException();
-        private void PrintDocument2_PrintPage(object sender, PrintPageEventArgs e) => throw new NotImplementedException();
     }
 }

@@ -215,12 +215,10 @@ namespace XMLConverter
         private void FillTableForEdit() => throw new NotImplementedException();
         private int SheetsList() => throw new NotImplementedException();
         private bool DocX2XML() => throw new NotImplementedException();
-        private void OpenCsvFile(string path) => throw new NotImplementedException();
         private string CellColName(int column) => throw new NotImplementedException();
         private string RightFieldName(string name) => throw new NotImplementedException();
         private int ColumnDataType(string typeName) => throw new NotImplementedException();
         private void ToolStripMenuItem19_Click(object sender, EventArgs e) => throw new NotImplementedException();
-        private void mnuCreateTable_Click(object sender, EventArgs e) => throw new NotImplementedException();
         private void dlgSave_FileOk(object sender, CancelEventArgs e) => throw new NotImplementedException();
         private void btnPrint_Click(object sender, EventArgs e) => throw new NotImplementedException();
         private void PrintDocument2_PrintPage(object sender, PrintPageEventArgs e) => throw new NotImplementedException();

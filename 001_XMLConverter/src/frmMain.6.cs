@@ -93,6 +93,8 @@ namespace XMLConverter
 					return;
 				}
 				tvwData.ContextMenuStrip = mnutvwData;
+				// The tree's menu holds the hidden OracleViews menu's items (Create/Delete Table, View…).
+				mnutvwData.Items.AddRange(ToolStripMenuItemOracleView.DropDownItems);
 				this.Refresh();
 				ShowProgress(20, "Open Database connection");
 				dataSet = new DataSet();

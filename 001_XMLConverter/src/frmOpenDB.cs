@@ -462,6 +462,7 @@ namespace XMLConverter
 
 		private void rbMySQL_CheckedChanged(System.Object eventSender, System.EventArgs eventArgs)
 		{
+			GlobModl.dbType = Convert.ToInt32(Interaction.IIf(rbMySQL.Checked, 2, GlobModl.dbType));
 			if (rbMySQL.Checked)
 			{
 				lblMySQL.Visible = true;

@@ -205,7 +205,11 @@ namespace XMLConverter
                             {
                                 this.BindingSource1.DataSource = this.akp.Tables[GlobModl.tableName];
                                 this.BindingNavigator1.BindingSource = this.BindingSource1;
+                                // Columns are sized after binding (see tvwData_AfterSelect).
+                                DataGridViewAutoSizeColumnsMode sizing = this.DataGridView1.AutoSizeColumnsMode;
+                                this.DataGridView1.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None;
                                 this.DataGridView1.DataSource = this.BindingSource1;
+                                this.DataGridView1.AutoSizeColumnsMode = sizing;
                                 dataGrid.Dock = DockStyle.None;
                                 this.DataGridView1.Dock = DockStyle.Bottom;
                                 this.DataGridView1.Visible = true;

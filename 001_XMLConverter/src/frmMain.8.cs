@@ -265,7 +265,12 @@ namespace XMLConverter
 						lblOpenTable.Left = checked(Splitter1.Left + 10);
 						BindingSource1.DataSource = dsSource.Tables[GlobModl.tableName];
 						BindingNavigator1.BindingSource = BindingSource1;
+						// Mono's DataGridView throws sizing the new columns against its new-row while
+						// binding, so columns are sized once the binding is done.
+						DataGridViewAutoSizeColumnsMode sizing = DataGridView1.AutoSizeColumnsMode;
+						DataGridView1.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None;
 						DataGridView1.DataSource = BindingSource1;
+						DataGridView1.AutoSizeColumnsMode = sizing;
 						TabControl1.Visible = true;
 						lblOpenTable.Visible = false;
 						grid.Dock = DockStyle.None;

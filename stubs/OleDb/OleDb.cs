@@ -59,6 +59,9 @@ namespace System.Data.OleDb
                 Inner = new MySqlConnection(new MySqlConnectionStringBuilder { Server = Key("Location"), Database = file, UserID = Key("User ID"), Password = Key("Password") }.ConnectionString);
             else
             {
+                // A server refuses a logon without a user name unless Windows authentication is asked for.
+                if ((provider.StartsWith("MSDAORA") || provider.StartsWith("SQLOLEDB")) && Key("User ID") == "" && Key("Integrated Security") == "")
+                    throw new OleDbException(provider.StartsWith("MSDAORA") ? "ORA-01017: invalid username/password; logon denied" : "Login failed for user ''.");
                 file = file.Replace('\\', Path.DirectorySeparatorChar);
                 if (!File.Exists(file)) throw new OleDbException("Could not find file '" + file + "'.");
                 bool excel = props.IndexOf("Excel", StringComparison.OrdinalIgnoreCase) >= 0;

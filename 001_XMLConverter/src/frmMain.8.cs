@@ -746,7 +746,7 @@ namespace XMLConverter
 						GlobModl.tableName = Strings.Mid(tag, 12);
 
 						// Number of Columns
-						if (GlobModl.fType == 4)
+						if (GlobModl.fType == 5)
 						{
 							FillTableForEdit();
 						}
@@ -754,8 +754,7 @@ namespace XMLConverter
 						{
 							FillTable();
 						}
-						// fType 5 counts one column fewer, so six table columns show "Columns =
-						// 5".
+						// An Oracle table is read with its ROWID, which is not counted.
 						TreeNode propertyNode = new TreeNode("Columns = " + Conversions.ToString(checked(dsSource.Tables[GlobModl.tableName].Columns.Count - (GlobModl.fType == 5 ? 1 : 0))));
 						propertyNode.ImageIndex = 1;
 						propertyNode.SelectedImageIndex = 1;

@@ -37,7 +37,6 @@ Partial Module Module1
 
         Try
             strTarget = AppPath & "Temp.xml"
-            bHasPfxSfx = False
             Dim strPfxSfx(1, 2), strD(1, 2) As String
             Dim dCol As DataColumn
             Dim r2 As Integer
@@ -53,10 +52,11 @@ Partial Module Module1
             ' NeedXSLtemplate is YES.
             bFirstLine = IIf(Not ((Parameters.tag1Field = "") And (Parameters.tag2Field = "SourceColName")), False, Parameters.NeedXSLtemplate = "YES")
             For iTmp = 0 To iAllLast - 1
+                bHasPfxSfx = False
                 strApp = AppPath & "TempXML.xml"
                 SheetName = tblNames(iTmp)
-                ' The table names are collected for the DTD root element declaration.
-                strTmpTblAll = strTmpTblAll & SheetName & ", "
+                ' The table tags are collected for the DTD root element declaration.
+                strTmpTblAll = strTmpTblAll & TableTag(iTmp + 1) & ", "
                 If Not GetATable() Then
                     ExportXmlToFile = False
                     Exit Function
@@ -190,6 +190,8 @@ Partial Module Module1
                 FileOpen(iFileNum, strApp, OpenMode.Binary)
                 FileGet(iFileNum, strTmp)
                 FileClose(iFileNum)
+                ' Mono writes LF line ends; the cuts below count on the CR LF that .NET writes.
+                If InStr(strTmp, vbCr) = 0 Then strTmp = Replace(strTmp, vbLf, vbCrLf)
                 Try
                     Kill(strApp)
                 Catch ex3
@@ -197,9 +199,9 @@ Partial Module Module1
                 If Parameters.Clear13 = "YES" Then
                     strTmp = Replace(strTmp, Chr(13), "")
                 End If
-                ' Text before position 40 is discarded. The first ">" found after it is taken as
-                ' the end of the DataSet root start tag.
-                strTmp = Mid(strTmp, 40)
+                ' The declaration line is discarded up to its line feed. The first ">" found after it
+                ' is taken as the end of the DataSet root start tag.
+                strTmp = Mid(strTmp, InStr(strTmp, vbLf))
                 iTmpFound = InStr(strTmp, ">")
                 If iTmpFound > 0 Then
                     ' A root tag ending in " />" means the DataSet wrote no rows.
@@ -209,12 +211,13 @@ Partial Module Module1
                     Else
                         iTmpFound = InStr(strTmp, ">")
                         If iTmpFound > 0 Then
-                            SourceTableName = Mid(strTmp, 3, iTmpFound - 3)
-                            strTmpTag = "<" & BuildTagOpen(2, iTmp + 1, "") & ">"
+                            SourceTableName = Split(Mid(strTmp, 3, iTmpFound - 3), " ")(0)
+                            strTmpTag = "<" & BuildTagOpen(2, iTmp + 1, "") & Mid(strTmp, 3 + Len(SourceTableName), iTmpFound - 3 - Len(SourceTableName)) & ">"
                             ' TX puts the table's DTD inside the table tag and wraps the rows in
                             ' <dataset>. That wrapper is closed below and after the row rewrite.
                             If Parameters.WritingMethod = "TX" Then
                                 '*** DTD schema here ******
+                                DTDString = ""
                                 BuildTableDtd(SheetName)
                                 strTmpTag = strTmpTag & vbLf & DTDString & vbLf & "<dataset>" & vbLf
                             End If
@@ -553,7 +556,7 @@ nothing1:
                 End Try
                 iHaveNode = InStr(sFileContent, vbLf)
                 If iHaveNode > 0 Then
-                    strNew2 = Mid(sFileContent, 1, iHaveNode) & "<!DOCTYPE DTDSchema ["
+                    strNew2 = Mid(sFileContent, 1, iHaveNode) & "<!DOCTYPE " & If((Parameters.RidDBtags = "YES") AndAlso (iAllLast = 1), TableTag(1), BuildTagClose(1, 0)) & " ["
                     strNew2 = strNew2 & vbLf
                     iNodeNameLen = If((Parameters.RidDBtags = "YES") AndAlso (iAllLast = 1), 1, 0)
                     ' The trailing ", " is removed from the name list, so "A, B, " becomes "A, B".

@@ -173,7 +173,8 @@ namespace XMLConverter
 		public const string strGLOBAL_CANT_OPEN_OUTPUT_FILE = " file is empty!";
 		public const string strGLOBAL_CANT_OPEN_OUTPUT_FILE_TITLE = "Error";
 		public const string strGLOBAL_TAB = "TAB";
-		public const string strComma = ",";
+		// The separator SystemXML.exe writes after each ODBC value (the console's Txt2Mdb reads the same).
+		public const string strComma = "^|^";
 		public const string strGLOBAL_CSV = "CSV";
 		public const string strGLOBAL_TDF = "TDF";
 		public const string strGLOBAL_DELETE_EXISTING_FILES = "Delete existing files";

@@ -203,9 +203,10 @@ namespace XMLConverter
                             }
                             else
                             {
+                                // Unbound first and sized after binding (see tvwData_AfterSelect).
+                                this.DataGridView1.DataSource = null;
                                 this.BindingSource1.DataSource = this.akp.Tables[GlobModl.tableName];
                                 this.BindingNavigator1.BindingSource = this.BindingSource1;
-                                // Columns are sized after binding (see tvwData_AfterSelect).
                                 DataGridViewAutoSizeColumnsMode sizing = this.DataGridView1.AutoSizeColumnsMode;
                                 this.DataGridView1.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None;
                                 this.DataGridView1.DataSource = this.BindingSource1;

@@ -56,7 +56,8 @@ namespace XMLConverter
         private string[] akq;
         private bool[] ᠵᙆ;
         private DataSet akp, scriptData;
-        private OleDbConnection akr, aks, ADOAccess, ADODataBase;
+        // dbConnection serves the tree's catalog queries; akr stays open for a table's edits.
+        private OleDbConnection akr, aks, ADOAccess, ADODataBase, dbConnection;
 
         // The same state under the names the other copy of the code uses.
         private bool isSplitting { get => ake; set => ake = value; }
@@ -71,7 +72,6 @@ namespace XMLConverter
         private bool isTableEmpty { get => aky; set => aky = value; }
         private int lastColumnIndex { get => akn; set => akn = value; }
         private DataSet dsSource { get => akp; set => akp = value; }
-        private OleDbConnection dbConnection { get => akr; set => akr = value; }
         private ImagingVariables imagingVars { get => _imagingVariables; set => _imagingVariables = value; }
         private ImagingVariables ImageResources => _imagingVariables;
         private DBTreeView XMLTrVw => XMLVw.XMLTrVw;

@@ -263,10 +263,12 @@ namespace XMLConverter
 						this.Refresh();
 						lblOpenTable.Top = checked((int)Math.Round(tvwData.Height / (double)2));
 						lblOpenTable.Left = checked(Splitter1.Left + 10);
+						// Mono's DataGridView throws when its source changes under it, and when it
+						// sizes new columns against its new-row while binding: it is unbound first and
+						// its columns are sized once the binding is done.
+						DataGridView1.DataSource = null;
 						BindingSource1.DataSource = dsSource.Tables[GlobModl.tableName];
 						BindingNavigator1.BindingSource = BindingSource1;
-						// Mono's DataGridView throws sizing the new columns against its new-row while
-						// binding, so columns are sized once the binding is done.
 						DataGridViewAutoSizeColumnsMode sizing = DataGridView1.AutoSizeColumnsMode;
 						DataGridView1.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None;
 						DataGridView1.DataSource = BindingSource1;

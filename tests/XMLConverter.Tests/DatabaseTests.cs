@@ -8,9 +8,6 @@ using System.Windows.Forms;
 using XMLConverter;
 using Xunit;
 
-// The forms and GlobModl are shared by the whole program, so tests run one at a time.
-[assembly: CollectionBehavior(DisableTestParallelization = true)]
-
 // File > Connect to Database as frmMain joins it: the dialog is answered, the tree's nodes are
 // selected, the Script tab's button and the tree's menu items are clicked. The Oracle and SQL Server
 // files are SQLite files (the stand-in's servers); MySQL is a MariaDB this test starts.

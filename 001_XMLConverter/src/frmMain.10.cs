@@ -200,7 +200,7 @@ namespace XMLConverter
                     Conversions.ToString(Top));
                 Interaction.SaveSetting(
                     "XMLConverter", "Positions",
-                    "WindLeft",
+                    "Windleft",
                     Conversions.ToString(Left));
                 // XlsConvertMode is stored under Positions, not Options. The reader must look in
                 // that section.
@@ -477,7 +477,7 @@ namespace XMLConverter
                     // Each Dir call with a pattern starts a fresh search. Deleting the file that
                     // was found makes the next call return the next match. An empty string means
                     // nothing matches and ends the loop.
-                    file = FileSystem.Dir(GlobModl.AppPath + "temp*.*", FileAttribute.Normal);
+                    file = FileSystem.Dir(GlobModl.AppPath + "TEMP*.*", FileAttribute.Normal); // the case they are written in (TEMP.csv): names match by case here
                     if (Operators.CompareString(file, "", false) == 0)
                     {
                         break;
@@ -504,7 +504,7 @@ namespace XMLConverter
                     // This loop works the same way as the one above, but on TempDir. If TempDir
                     // and AppPath are the same folder, this loop simply finds nothing left to
                     // delete.
-                    file = FileSystem.Dir(GlobModl.TempDir + "temp*.*", FileAttribute.Normal);
+                    file = FileSystem.Dir(GlobModl.TempDir + "Temp*.*", FileAttribute.Normal); // Temp.<ext>, TempXSD*
                     if (Operators.CompareString(file, "", false) == 0)
                     {
                         break;
@@ -512,7 +512,7 @@ namespace XMLConverter
 
                     try
                     {
-                        FileSystem.Kill(GlobModl.TempDir + file);
+                        FileSystem.Kill(System.IO.Path.GetDirectoryName(GlobModl.TempDir) + System.IO.Path.DirectorySeparatorChar + file); // Dir names the file in the folder holding TempDir's "Temp" prefix
                     }
                     catch (Exception ex3)
                     {
@@ -534,7 +534,7 @@ namespace XMLConverter
                     }
                     try
                     {
-                        FileSystem.Kill(GlobModl.TempDir + file);
+                        FileSystem.Kill(System.IO.Path.GetDirectoryName(GlobModl.TempDir) + System.IO.Path.DirectorySeparatorChar + file); // Dir names the file in the folder holding TempDir's "Temp" prefix
                     }
                     catch (Exception ex4)
                     {

@@ -203,14 +203,11 @@ namespace XMLConverter
                             }
                             else
                             {
-                                // Unbound first and sized after binding (see tvwData_AfterSelect).
+                                // Unbound first (see tvwData_AfterSelect).
                                 this.DataGridView1.DataSource = null;
                                 this.BindingSource1.DataSource = this.akp.Tables[GlobModl.tableName];
                                 this.BindingNavigator1.BindingSource = this.BindingSource1;
-                                DataGridViewAutoSizeColumnsMode sizing = this.DataGridView1.AutoSizeColumnsMode;
-                                this.DataGridView1.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None;
                                 this.DataGridView1.DataSource = this.BindingSource1;
-                                this.DataGridView1.AutoSizeColumnsMode = sizing;
                                 dataGrid.Dock = DockStyle.None;
                                 this.DataGridView1.Dock = DockStyle.Bottom;
                                 this.DataGridView1.Visible = true;

@@ -50,7 +50,7 @@ namespace XMLConverter
         internal PageSetupDialog PageSetupDialog1;
 
         // State. akg is the source file or database name, akh the output extension.
-        private int akd, akf, akn, akt, aku, akv, akw, akz, ᠲᙆ, editState, headerHeight, splitStart, objectCount, SheetsInWBk;
+        private int akd, akn, akt, aku, akv, akw, akz, ᠲᙆ, editState, headerHeight, splitStart, objectCount, SheetsInWBk;
         private bool ake, akk, akl, akm, aky, isBusy, isModified;
         private string akh, aki, akj, akx, dbName;
         private string[] akq;
@@ -86,7 +86,12 @@ namespace XMLConverter
         private int savedLeft { set => akc = value; }
 
         // Calls under other names, joined to the bodies.
-        private void frmMain_Load(object sender, EventArgs e) => FrmMain_Load(sender, e);
+        private void frmMain_Load(object sender, EventArgs e)
+        {
+            StartPosition = FormStartPosition.Manual; // Mono centres a CenterScreen form after Load, over the saved position
+            FrmMain_Load(sender, e);
+            frmMain_Resize(sender, e); // the panes at the sizes Load restored
+        }
         private void Bgp() => LoadSettings();
         private void ᝫᙆ(string strFName) => Load_Data(strFName);
         private void ᝬᙆ(bool reopen) => OpenDatabase(reopen);
@@ -142,6 +147,9 @@ namespace XMLConverter
             ToolStripMenuItem26.Click += mnuXmlFox_Click;
             mnuDeleteTable.Click += (sender, e) => DropObject(0);
             mnuDeleteView.Click += (sender, e) => DropObject(1);
+            btnLeft.Click += btnLeft_Click;
+            btnRght.Click += btnRght_Click;
+            btnSourceTarget.Click += btnSourceTarget_Click;
         }
 
         /// <summary>
@@ -160,6 +168,8 @@ namespace XMLConverter
                 pnlRight.Width = checked(Width - pnlLeft.Width - 11);
                 pnlRight.Left = checked(pnlLeft.Width + 3);
                 lblTarget.Width = pnlRight.Width;
+                lblSource.Width = pnlLeft.Width;
+                btnLeft.Left = checked(spltrCenter.Left - 15);
                 lblTarget.Left = pnlRight.Left;
                 XMLVw.cSize = pnlRight.Size;
                 btnRght.Left = checked(Width - SystemInformation.BorderSize.Width * 2 - SystemInformation.FrameBorderSize.Width * 2 - 15);
@@ -202,24 +212,31 @@ namespace XMLConverter
             grid.AllowUserToResizeRows = GlobModl.DGVAllowUserToResizeRows;
             grid.SelectionMode = (DataGridViewSelectionMode)Enum.Parse(typeof(DataGridViewSelectionMode), GlobModl.DGVSelectionMode);
             grid.DefaultCellStyle.WrapMode = GlobModl.DGVRowsWrapMode ? DataGridViewTriState.True : DataGridViewTriState.False;
-            grid.AutoSizeColumnsMode = (DataGridViewAutoSizeColumnsMode)Enum.Parse(typeof(DataGridViewAutoSizeColumnsMode), GlobModl.DGVAutoSizeColumnsMode);
+            // Mono sizes columns by their cells while a binding is still adding them, and fails
+            // there; so the grid binds unsized and each binding's columns are sized once bound.
+            grid.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None;
+            grid.DataBindingComplete -= SizeGridColumns;
+            grid.DataBindingComplete += SizeGridColumns;
             grid.AllowUserToResizeColumns = GlobModl.DGVAllowUserToResizeColumns;
             grid.AlternatingRowsDefaultCellStyle.BackColor = GlobModl.AlternateColors ? Color.FromArgb(Conversions.ToInteger(GlobModl.DataGridAltBackColor)) : Color.Empty;
         }
 
+        private void SizeGridColumns(object sender, DataGridViewBindingCompleteEventArgs e)
+        {
+            var mode = (DataGridViewAutoSizeColumnsMode)Enum.Parse(typeof(DataGridViewAutoSizeColumnsMode), GlobModl.DGVAutoSizeColumnsMode);
+            if (mode == DataGridViewAutoSizeColumnsMode.None || mode == DataGridViewAutoSizeColumnsMode.Fill)
+                DataGridView1.AutoSizeColumnsMode = mode;
+            else
+                DataGridView1.AutoResizeColumns(mode);
+        }
+
         // Jobs of later issues: the generators, table loading and the readers of each source kind.
-        private void alt() => throw new NotImplementedException();
-        private void alu(string tableName) => throw new NotImplementedException();
-        private void alv() => throw new NotImplementedException();
         private void amb(int mode) => throw new NotImplementedException();
         private void amc() => throw new NotImplementedException();
-        private int amd(string level) => throw new NotImplementedException();
         private void ឲᙆ() => throw new NotImplementedException();
         private void ធᙆ() => throw new NotImplementedException();
         private string CellColName(int column) => throw new NotImplementedException();
         private int ColumnDataType(string typeName) => throw new NotImplementedException();
-        private void ToolStripMenuItem19_Click(object sender, EventArgs e) => throw new NotImplementedException();
-        private void dlgSave_FileOk(object sender, CancelEventArgs e) => throw new NotImplementedException();
         private void btnPrint_Click(object sender, EventArgs e) => throw new NotImplementedException();
         private void PrintDocument2_PrintPage(object sender, PrintPageEventArgs e) => throw new NotImplementedException();
     }

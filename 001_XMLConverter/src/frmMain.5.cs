@@ -298,6 +298,7 @@ namespace XMLConverter
 						trv.ImageList = null;
 						trv.BeginUpdate();
 						trv.Nodes.Clear();
+						akk = false;
 						if (strFName != "")
 						{
 							strFname = GlobModl.ODBCDSName;
@@ -502,6 +503,7 @@ namespace XMLConverter
 				// load does not leave the wait message showing.
 				prgrBar.Visible = false;
 				lblPrg.Visible = false;
+				lblSource.Text = "Source";
 				lblSource.ForeColor = SystemColors.ActiveCaption;
 				lblSource.BackColor = SystemColors.Control;
 				Refresh();

@@ -263,16 +263,12 @@ namespace XMLConverter
 						this.Refresh();
 						lblOpenTable.Top = checked((int)Math.Round(tvwData.Height / (double)2));
 						lblOpenTable.Left = checked(Splitter1.Left + 10);
-						// Mono's DataGridView throws when its source changes under it, and when it
-						// sizes new columns against its new-row while binding: it is unbound first and
-						// its columns are sized once the binding is done.
+						// Mono's DataGridView throws when its source changes under it, so it is unbound
+						// first.
 						DataGridView1.DataSource = null;
 						BindingSource1.DataSource = dsSource.Tables[GlobModl.tableName];
 						BindingNavigator1.BindingSource = BindingSource1;
-						DataGridViewAutoSizeColumnsMode sizing = DataGridView1.AutoSizeColumnsMode;
-						DataGridView1.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None;
 						DataGridView1.DataSource = BindingSource1;
-						DataGridView1.AutoSizeColumnsMode = sizing;
 						TabControl1.Visible = true;
 						lblOpenTable.Visible = false;
 						grid.Dock = DockStyle.None;

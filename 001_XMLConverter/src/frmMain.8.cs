@@ -263,6 +263,9 @@ namespace XMLConverter
 						this.Refresh();
 						lblOpenTable.Top = checked((int)Math.Round(tvwData.Height / (double)2));
 						lblOpenTable.Left = checked(Splitter1.Left + 10);
+						// Mono's DataGridView throws when its source changes under it, so it is unbound
+						// first.
+						DataGridView1.DataSource = null;
 						BindingSource1.DataSource = dsSource.Tables[GlobModl.tableName];
 						BindingNavigator1.BindingSource = BindingSource1;
 						DataGridView1.DataSource = BindingSource1;
@@ -741,7 +744,7 @@ namespace XMLConverter
 						GlobModl.tableName = Strings.Mid(tag, 12);
 
 						// Number of Columns
-						if (GlobModl.fType == 4)
+						if (GlobModl.fType == 5)
 						{
 							FillTableForEdit();
 						}
@@ -749,8 +752,7 @@ namespace XMLConverter
 						{
 							FillTable();
 						}
-						// fType 5 counts one column fewer, so six table columns show "Columns =
-						// 5".
+						// An Oracle table is read with its ROWID, which is not counted.
 						TreeNode propertyNode = new TreeNode("Columns = " + Conversions.ToString(checked(dsSource.Tables[GlobModl.tableName].Columns.Count - (GlobModl.fType == 5 ? 1 : 0))));
 						propertyNode.ImageIndex = 1;
 						propertyNode.SelectedImageIndex = 1;

@@ -28,7 +28,8 @@ public class StartTests
             var timer = new System.Windows.Forms.Timer { Interval = 300 };
             timer.Tick += (s, e) =>
             {
-                var forms = Application.OpenForms.Cast<Form>().ToList();
+                // Only this program's shown forms: earlier tests may leave forms of their own threads.
+                var forms = Application.OpenForms.Cast<Form>().Where(f => f.Visible && !f.InvokeRequired).ToList();
                 var main = forms.OfType<frmMain>().FirstOrDefault();
                 var others = forms.Where(f => f != main).ToList();
                 sawWelcome |= others.OfType<frmFront>().Any();

@@ -46,7 +46,7 @@ public class OpenSourceTests : IDisposable
             {
                 var text = f.GetType().GetField("msgbox_text", Any);
                 if (text != null) { message = (string)text.GetValue(f); f.Close(); }
-                else Buttons(f).First(b => b.Text == "Open").PerformClick();
+                else Buttons(f).FirstOrDefault(b => b.Text == "Open")?.PerformClick();
             }
         };
         timer.Start();

@@ -62,7 +62,9 @@ namespace System.Data.OleDb
                 // A server refuses a logon without a user name unless Windows authentication is asked for.
                 if ((provider.StartsWith("MSDAORA") || provider.StartsWith("SQLOLEDB")) && Key("User ID") == "" && Key("Integrated Security") == "")
                     throw new OleDbException(provider.StartsWith("MSDAORA") ? "ORA-01017: invalid username/password; logon denied" : "Login failed for user ''.");
-                file = file.Replace('\\', Path.DirectorySeparatorChar);
+                // A name the program's file functions wrote with a backslash (TempDir + "TEMP_XLS.accdb") is
+                // used as it stands; other Windows paths get this system's separator.
+                if (!File.Exists(file)) file = file.Replace('\\', Path.DirectorySeparatorChar);
                 if (!File.Exists(file)) throw new OleDbException("Could not find file '" + file + "'.");
                 bool excel = props.IndexOf("Excel", StringComparison.OrdinalIgnoreCase) >= 0;
                 Inner = new SqliteConnection("Data Source=" + (excel ? ":memory:" : file));

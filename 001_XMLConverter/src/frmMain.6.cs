@@ -94,7 +94,10 @@ namespace XMLConverter
 				}
 				tvwData.ContextMenuStrip = mnutvwData;
 				// The tree's menu holds the hidden OracleViews menu's items (Create/Delete Table, View…).
-				mnutvwData.Items.AddRange(ToolStripMenuItemOracleView.DropDownItems);
+				ToolStripItem[] treeItems = new ToolStripItem[ToolStripMenuItemOracleView.DropDownItems.Count];
+				ToolStripMenuItemOracleView.DropDownItems.CopyTo(treeItems, 0);
+				ToolStripMenuItemOracleView.DropDownItems.Clear();
+				mnutvwData.Items.AddRange(treeItems);
 				this.Refresh();
 				ShowProgress(20, "Open Database connection");
 				dataSet = new DataSet();

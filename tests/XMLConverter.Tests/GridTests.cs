@@ -71,6 +71,9 @@ public class GridTests : IDisposable
     {
         foreach (var x in typeof(GlobModl).GetFields(Any).Zip(saved, (fi, v) => new { fi, v })) if (!x.fi.IsLiteral && !x.fi.IsInitOnly) x.fi.SetValue(null, x.v);
         f.Dispose();
+        // Dialogs the program closes but does not dispose (frmFilter, PrintPreviewDialog1) would
+        // stay among the open forms of the next test.
+        foreach (Form x in Application.OpenForms.Cast<Form>().ToList()) x.Dispose();
     }
 
     string[] Names() => grid.Rows.Cast<DataGridViewRow>().Where(r => !r.IsNewRow).Select(r => r.Cells[0].Value.ToString()).ToArray();

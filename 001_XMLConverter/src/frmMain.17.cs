@@ -203,6 +203,8 @@ namespace XMLConverter
                             }
                             else
                             {
+                                // Unbound first (see tvwData_AfterSelect).
+                                this.DataGridView1.DataSource = null;
                                 this.BindingSource1.DataSource = this.akp.Tables[GlobModl.tableName];
                                 this.BindingNavigator1.BindingSource = this.BindingSource1;
                                 this.DataGridView1.DataSource = this.BindingSource1;

@@ -242,7 +242,7 @@ namespace XMLConverter
         private void amb(int mode) => throw new NotImplementedException();
         private void amc() => throw new NotImplementedException();
         private void ឲᙆ() => throw new NotImplementedException();
-        private void ធᙆ() => throw new NotImplementedException();
+        private void ធᙆ() => FillTableForEdit();
         private string CellColName(int column) => throw new NotImplementedException();
     }
 }

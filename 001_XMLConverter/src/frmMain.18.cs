@@ -399,8 +399,9 @@ namespace XMLConverter
             {
                 // DisplayIndex must stay between 0 and the column count minus 1. Moving past
                 // either edge throws and is swallowed, so the column stays put.
-                DataGridView1.Columns[ᠲᙆ].DisplayIndex =
-                    checked(DataGridView1.Columns[ᠲᙆ].DisplayIndex + 1);
+                int target = checked(DataGridView1.Columns[ᠲᙆ].DisplayIndex + 1);
+                DataGridView1.Columns[ᠲᙆ].DisplayIndex = target;
+                KeepDisplayIndex(DataGridView1.Columns[ᠲᙆ], target);
             }
             catch (Exception ex)
             {
@@ -417,8 +418,9 @@ namespace XMLConverter
         {
             try
             {
-                DataGridView1.Columns[ᠲᙆ].DisplayIndex =
-                    checked(DataGridView1.Columns[ᠲᙆ].DisplayIndex - 1);
+                int target = checked(DataGridView1.Columns[ᠲᙆ].DisplayIndex - 1);
+                DataGridView1.Columns[ᠲᙆ].DisplayIndex = target;
+                KeepDisplayIndex(DataGridView1.Columns[ᠲᙆ], target);
             }
             catch (Exception ex)
             {

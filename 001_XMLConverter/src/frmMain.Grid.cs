@@ -1,6 +1,7 @@
 using System;
 using System.Drawing;
 using System.Drawing.Printing;
+using System.Linq;
 using System.Windows.Forms;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
@@ -29,6 +30,21 @@ namespace XMLConverter
                 case "DECIMAL": return 9;
             }
             return 0;
+        }
+
+        /// <summary>
+        /// Mono's grid orders columns of equal DisplayIndex by their index, so an assigned
+        /// DisplayIndex may leave the column where it was. Then every column is sent to the end in
+        /// the wanted order, and the grid is painted anew. Out of range targets throw, as the
+        /// assignment does on .NET.
+        /// </summary>
+        private void KeepDisplayIndex(DataGridViewColumn column, int target)
+        {
+            if (column.DisplayIndex == target) return;
+            var order = DataGridView1.Columns.Cast<DataGridViewColumn>().OrderBy(c => c.DisplayIndex).Where(c => c != column).ToList();
+            order.Insert(target, column);
+            foreach (var c in order) c.DisplayIndex = order.Count;
+            DataGridView1.Invalidate(true);
         }
 
         /// <summary>

@@ -112,6 +112,23 @@ public class GridTests : IDisposable
         Assert.Equal(4, Names().Length);
     }
 
+    // Move Right twice, Move Left once, then right past the last column, which leaves it put.
+    [Fact]
+    public void MoveRightAndLeftReorderTheColumnsAndTheXsdFollows()
+    {
+        Set(f, "ᠲᙆ", 0);
+        Click("menuColumn2_Click");
+        Click("menuColumn2_Click");
+        Click("ToolStripMenuItem10_Click");
+        string xsd = ((XMLView)Get(f, "XMLVw")).rchTextBox.Text;
+        Assert.True(xsd.IndexOf("element name=\"Price\"") < xsd.IndexOf("element name=\"Name\""));
+        Set(f, "ᠲᙆ", 3);
+        Click("menuColumn3_Click");
+        Set(f, "ᠲᙆ", 0);
+        Click("menuColumn2_Click");
+        Assert.Equal(new[] { "Born", "Price", "City", "Name" }, grid.Columns.Cast<DataGridViewColumn>().OrderBy(c => c.DisplayIndex).Select(c => c.Name));
+    }
+
     // The filter dialog on the grid: City equal to Paris and a date range on Born.
     [Fact]
     public void FilterByValueAndDateRangeLeavesMatchingRows()

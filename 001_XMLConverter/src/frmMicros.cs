@@ -37,16 +37,8 @@ namespace XMLConverter
                 ProjectData.SetProjectError(ex);
                 ProjectData.ClearProjectError();
             }
-            var ok = new Button { Text = "OK", Anchor = AnchorStyles.Top | AnchorStyles.Right, Location = new Point(346, 6) };
-            var cancel = new Button { Text = "Cancel", DialogResult = DialogResult.Cancel, Anchor = AnchorStyles.Top | AnchorStyles.Right, Location = new Point(427, 6) };
-            ok.Click += btnOk_Click;
-            cancel.Click += (s, e) => Close();
-            var bar = new Panel { Dock = DockStyle.Bottom, Height = 36, Width = 510 };
-            bar.Controls.Add(ok);
-            bar.Controls.Add(cancel);
             Controls.Add(grid);
-            Controls.Add(bar);
-            CancelButton = cancel;
+            frmOptions.AddOkCancelBar(this, 510, btnOk_Click);
             ClientSize = new Size(510, 220);
             StartPosition = FormStartPosition.CenterParent;
         }

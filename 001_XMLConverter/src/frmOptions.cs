@@ -71,19 +71,30 @@ namespace XMLConverter
             }
             tabs.TabPages.Add(Page("XSL Setup", xsl));
             tabs.TabPages.Add(Page("Grid", gridFields));
-            var ok = new Button { Text = "OK", Anchor = AnchorStyles.Top | AnchorStyles.Right, Location = new Point(236, 6) };
-            var cancel = new Button { Text = "Cancel", DialogResult = DialogResult.Cancel, Anchor = AnchorStyles.Top | AnchorStyles.Right, Location = new Point(317, 6) };
-            ok.Click += btnOk_Click;
-            cancel.Click += (s, e) => Close();
-            var bar = new Panel { Dock = DockStyle.Bottom, Height = 36, Width = 400 };
-            bar.Controls.Add(ok);
-            bar.Controls.Add(cancel);
             Controls.Add(tabs);
-            Controls.Add(bar);
-            AcceptButton = ok;
-            CancelButton = cancel;
+            AcceptButton = AddOkCancelBar(this, 400, btnOk_Click);
             ClientSize = new Size(400, 480);
             StartPosition = FormStartPosition.CenterParent;
+        }
+
+        /// <summary>
+        /// The bar at the foot of a settings dialog of the given width: any other buttons on its
+        /// left, OK (which runs onOk) and Cancel (which closes the dialog) on its right. Added after
+        /// the dialog's filling control, so that the fill stops above it. Returns OK.
+        /// </summary>
+        internal static Button AddOkCancelBar(Form dialog, int width, EventHandler onOk, params Control[] others)
+        {
+            var ok = new Button { Text = "OK", Anchor = AnchorStyles.Top | AnchorStyles.Right, Location = new Point(width - 164, 6) };
+            var cancel = new Button { Text = "Cancel", DialogResult = DialogResult.Cancel, Anchor = AnchorStyles.Top | AnchorStyles.Right, Location = new Point(width - 83, 6) };
+            ok.Click += onOk;
+            cancel.Click += (s, e) => dialog.Close();
+            var bar = new Panel { Dock = DockStyle.Bottom, Height = 36, Width = width };
+            bar.Controls.AddRange(others);
+            bar.Controls.Add(ok);
+            bar.Controls.Add(cancel);
+            dialog.Controls.Add(bar);
+            dialog.CancelButton = cancel;
+            return ok;
         }
 
         /// <summary>

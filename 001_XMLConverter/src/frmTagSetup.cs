@@ -52,18 +52,9 @@ namespace XMLConverter
             }
             cboSchema.SelectedIndexChanged += cboSchema_SelectedIndexChanged;
             var save = new Button { Text = "Save as schema", Location = new Point(6, 6), Width = 110 };
-            var ok = new Button { Text = "OK", Anchor = AnchorStyles.Top | AnchorStyles.Right, Location = new Point(226, 6) };
-            var cancel = new Button { Text = "Cancel", DialogResult = DialogResult.Cancel, Anchor = AnchorStyles.Top | AnchorStyles.Right, Location = new Point(307, 6) };
             save.Click += btnSave_Click;
-            ok.Click += btnOk_Click;
-            cancel.Click += (s, e) => Close();
-            var bar = new Panel { Dock = DockStyle.Bottom, Height = 36, Width = 390 };
-            bar.Controls.Add(save);
-            bar.Controls.Add(ok);
-            bar.Controls.Add(cancel);
             Controls.Add(table);
-            Controls.Add(bar);
-            CancelButton = cancel;
+            frmOptions.AddOkCancelBar(this, 390, btnOk_Click, save);
             ClientSize = new Size(390, 360);
             StartPosition = FormStartPosition.CenterParent;
         }

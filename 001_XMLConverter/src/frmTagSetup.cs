@@ -9,8 +9,8 @@ namespace XMLConverter
     /// <summary>
     /// XML tags setup: the tag templates of GlobModl ("XMLtags" settings, saved when the program
     /// closes) and the named tag schemas ("XMLtagsSchemas"). A schema is the ten start-tag
-    /// templates, each followed by the character 1 to 10 in turn. A closing tag is the first
-    /// word of its start tag, or "|value|" when the start tag is empty.
+    /// templates, each followed by the character 1 to 10 in turn. OK applies the boxes as such a
+    /// schema (frmMain.ApplyTagsSchema, which also makes the closing tags).
     /// </summary>
     public class frmTagSetup : Form
     {
@@ -77,31 +77,24 @@ namespace XMLConverter
                 MessageBox.Show("Please type a name for the schema.", Text);
                 return;
             }
-            string schema = "";
-            for (int i = 0; i < 10; i++)
-                schema += boxes[i].Text + Conversions.ToString(Strings.Chr(i + 1));
-            Interaction.SaveSetting("XMLConverter", "XMLtagsSchemas", Strings.Trim(cboSchema.Text), schema);
+            Interaction.SaveSetting("XMLConverter", "XMLtagsSchemas", Strings.Trim(cboSchema.Text), SchemaText());
             if (!cboSchema.Items.Contains(Strings.Trim(cboSchema.Text)))
                 cboSchema.Items.Add(Strings.Trim(cboSchema.Text));
         }
 
-        private void btnOk_Click(object sender, EventArgs e)
+        /// <summary>The ten boxes as a schema: each followed by the character 1 to 10 in turn.</summary>
+        private string SchemaText()
         {
+            string schema = "";
             for (int i = 0; i < 10; i++)
-                typeof(GlobModl).GetField(names[i]).SetValue(null, boxes[i].Text);
-            GlobModl.tagEndDatabase = EndTag(GlobModl.tag1Database, GlobModl.tag2Database);
-            GlobModl.tagEndTable = EndTag(GlobModl.tag1Table, GlobModl.tag2Table);
-            GlobModl.tagEndRecord = EndTag(GlobModl.tag1Record, GlobModl.tag2Record);
-            GlobModl.tagEndField = EndTag(GlobModl.tag1Field, GlobModl.tag2Field);
-            Close();
+                schema += boxes[i].Text + Conversions.ToString(Strings.Chr(i + 1));
+            return schema;
         }
 
-        private static string EndTag(string tag1, string tag2)
+        private void btnOk_Click(object sender, EventArgs e)
         {
-            string t = Strings.Trim(tag1);
-            if (t == "")
-                return "|" + Strings.Trim(tag2) + "|";
-            return t.Split(' ', '=')[0];
+            frmMain.ApplyTagsSchema(SchemaText());
+            Close();
         }
     }
 }

@@ -190,6 +190,29 @@ public partial class DesktopToolsTests
         Assert.Equal("col", GlobModl.tagEndField);
     }
 
+    // A template without "=" takes the value into the element's name, so its closing tag must too.
+    [Fact]
+    public void TagSetupClosesANameTemplateWithItsValue()
+    {
+        string[] saved = { GlobModl.tag1Record, GlobModl.tag2Record, GlobModl.tagEndRecord };
+        try
+        {
+            using (var f = new frmTagSetup())
+            {
+                var boxes = (TextBox[])Get(f, "boxes");
+                boxes[4].Text = "row";
+                boxes[5].Text = "SourceTableName";
+                f.Show();
+                Click(f, "OK");
+            }
+            Assert.Equal("row|SourceTableName|", GlobModl.tagEndRecord);
+        }
+        finally
+        {
+            GlobModl.tag1Record = saved[0]; GlobModl.tag2Record = saved[1]; GlobModl.tagEndRecord = saved[2];
+        }
+    }
+
     [Fact]
     public void MicroIsStoredAsTheConsoleRunsIt()
     {

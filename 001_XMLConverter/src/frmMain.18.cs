@@ -399,9 +399,8 @@ namespace XMLConverter
             {
                 // DisplayIndex must stay between 0 and the column count minus 1. Moving past
                 // either edge throws and is swallowed, so the column stays put.
-                int target = checked(DataGridView1.Columns[ᠲᙆ].DisplayIndex + 1);
-                DataGridView1.Columns[ᠲᙆ].DisplayIndex = target;
-                KeepDisplayIndex(DataGridView1.Columns[ᠲᙆ], target);
+                SetDisplayIndex(DataGridView1.Columns[ᠲᙆ],
+                    checked(DataGridView1.Columns[ᠲᙆ].DisplayIndex + 1));
             }
             catch (Exception ex)
             {
@@ -418,9 +417,8 @@ namespace XMLConverter
         {
             try
             {
-                int target = checked(DataGridView1.Columns[ᠲᙆ].DisplayIndex - 1);
-                DataGridView1.Columns[ᠲᙆ].DisplayIndex = target;
-                KeepDisplayIndex(DataGridView1.Columns[ᠲᙆ], target);
+                SetDisplayIndex(DataGridView1.Columns[ᠲᙆ],
+                    checked(DataGridView1.Columns[ᠲᙆ].DisplayIndex - 1));
             }
             catch (Exception ex)
             {

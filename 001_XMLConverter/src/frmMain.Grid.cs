@@ -33,13 +33,14 @@ namespace XMLConverter
         }
 
         /// <summary>
-        /// Mono's grid orders columns of equal DisplayIndex by their index, so an assigned
-        /// DisplayIndex may leave the column where it was. Then every column is sent to the end in
-        /// the wanted order, and the grid is painted anew. Out of range targets throw, as the
-        /// assignment does on .NET.
+        /// Sets a column's DisplayIndex. Mono's grid orders columns of equal DisplayIndex by their
+        /// index, so the assignment may leave the column where it was; then every column is sent
+        /// to the end in the wanted order, and the grid is painted anew. Out of range targets
+        /// throw, as the assignment does on .NET.
         /// </summary>
-        private void KeepDisplayIndex(DataGridViewColumn column, int target)
+        private void SetDisplayIndex(DataGridViewColumn column, int target)
         {
+            column.DisplayIndex = target;
             if (column.DisplayIndex == target) return;
             var order = DataGridView1.Columns.Cast<DataGridViewColumn>().OrderBy(c => c.DisplayIndex).Where(c => c != column).ToList();
             order.Insert(target, column);

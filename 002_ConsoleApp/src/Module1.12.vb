@@ -190,7 +190,8 @@ Partial Module Module1
     ''' </summary>
     Public Sub DTDfileWrite()
         Dim seen As New Collections.Generic.HashSet(Of String)
-        Dim tables As New Collections.Generic.Dictionary(Of String, String)
+        Dim tables As New Collections.Generic.Dictionary(Of String, Collections.Generic.List(Of String))
+        Dim inTable As New Collections.Generic.HashSet(Of String)
         Dim rec, fld, cols, atts As String
         DTDString = ""
         If Not (Parameters.RidDBtags = "YES" AndAlso iAllLast = 1) Then DTDString = AttList(BuildTagClose(1, 0), BuildTagOpen(1, 0, ""))
@@ -198,11 +199,11 @@ Partial Module Module1
             SheetName = tblNames(t)
             If Not GetATable() Then Exit Sub
             Dim tblTag As String = TableTag(t + 1)
-            If Not tables.ContainsKey(tblTag) Then tables(tblTag) = "" : DTDString &= AttList(tblTag, BuildTagOpen(2, t + 1, ""))
+            If Not tables.ContainsKey(tblTag) Then tables(tblTag) = New Collections.Generic.List(Of String) : DTDString &= AttList(tblTag, BuildTagOpen(2, t + 1, ""))
             SourceTableName = XmlConvert.EncodeName(Replace(Replace(SheetName, "$", ""), "'", ""))
             For r As Integer = 1 To Math.Max(1, dsAll.Tables(SheetName).Rows.Count)
                 rec = FixedName(BuildTagClose(3, r))
-                If InStr(" " & tables(tblTag), " " & rec & " |") = 0 Then tables(tblTag) &= rec & " | "
+                If inTable.Add(tblTag & vbTab & rec) Then tables(tblTag).Add(rec)
                 If Not seen.Add(rec) Then Continue For
                 cols = ""
                 atts = ""
@@ -227,7 +228,7 @@ Partial Module Module1
             Next
         Next
         For Each kv In tables
-            DTDString &= "<!ELEMENT " & kv.Key & " (" & Left(kv.Value, Len(kv.Value) - 3) & ")*>" & vbLf
+            DTDString &= "<!ELEMENT " & kv.Key & " (" & String.Join(" | ", kv.Value) & ")*>" & vbLf
         Next
     End Sub
 

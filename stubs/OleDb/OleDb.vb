@@ -27,6 +27,9 @@ Namespace Global.System.Data.OleDb
         Friend Db As SqliteConnection
         Friend Book As DataSet
         Friend Hdr, Imex As Boolean
+        ' The workbooks read so far, by full path, with the file's time of last write: the console
+        ' opens one workbook many times in a run, and a workbook is only read here, never changed.
+        Private Shared ReadOnly Books As New Collections.Generic.Dictionary(Of String, KeyValuePair(Of Date, DataSet))
 
         Sub New(connectionString As String)
             Me.ConnectionString = connectionString
@@ -50,6 +53,11 @@ Namespace Global.System.Data.OleDb
             End If
             Hdr = Not Regex.IsMatch(ext, "hdr\s*=\s*no", RegexOptions.IgnoreCase)
             Imex = Regex.IsMatch(ext, "imex\s*=\s*1", RegexOptions.IgnoreCase)
+            Dim key As String = Path.GetFullPath(src), written As Date = File.GetLastWriteTimeUtc(src)
+            If Books.ContainsKey(key) AndAlso Books(key).Key = written Then
+                Book = Books(key).Value
+                Return
+            End If
             Book = New DataSet
             Using s = File.Open(src, FileMode.Open, FileAccess.Read, FileShare.ReadWrite), r = ExcelDataReader.ExcelReaderFactory.CreateReader(s)
                 Do
@@ -66,6 +74,7 @@ Namespace Global.System.Data.OleDb
                     End While
                 Loop While r.NextResult()
             End Using
+            Books(key) = New KeyValuePair(Of Date, DataSet)(written, Book)
         End Sub
 
         Sub Close()

@@ -165,6 +165,26 @@ namespace XMLConverter
             return Interaction.InputBox(Prompt, Title, Default, GlobModl.FindLeft, GlobModl.FindTop);
         }
 
+        /// <summary>
+        /// Asks for FindString (bReplace: then for FindReplaceString) and keeps the answers; false,
+        /// with nothing kept, when the search text is empty.
+        /// </summary>
+        private bool AskFindStrings(bool bReplace)
+        {
+            string Title = bReplace ? "Replace" : "Find";
+            string s = AskFind("Find what:", Title, GlobModl.FindString);
+            if (s == "")
+            {
+                return false;
+            }
+            GlobModl.FindString = s;
+            if (bReplace)
+            {
+                GlobModl.FindReplaceString = AskFind("Replace with:", Title, GlobModl.FindReplaceString);
+            }
+            return true;
+        }
+
         private static string AddToList(string List, string Item)
         {
             return Strings.InStr("|" + List, "|" + Item + "|") > 0 ? List : Item + "|" + List;
@@ -172,14 +192,12 @@ namespace XMLConverter
 
         private void MenuEditFind_Click(object sender, EventArgs e)
         {
-            string s = AskFind("Find what:", "Find", GlobModl.FindString);
-            if (s == "")
+            if (!AskFindStrings(false))
             {
                 return;
             }
-            GlobModl.FindString = s;
             GlobModl.FindMode = 0;
-            GlobModl.FindList = AddToList(GlobModl.FindList, s);
+            GlobModl.FindList = AddToList(GlobModl.FindList, GlobModl.FindString);
             FindNext();
         }
 
@@ -234,15 +252,12 @@ namespace XMLConverter
 
         private void MenuEditReplace_Click(object sender, EventArgs e)
         {
-            string s = AskFind("Find what:", "Replace", GlobModl.FindString);
-            if (s == "")
+            if (!AskFindStrings(true))
             {
                 return;
             }
-            GlobModl.FindString = s;
-            GlobModl.FindReplaceString = AskFind("Replace with:", "Replace", GlobModl.FindReplaceString);
             GlobModl.FindMode = 1;
-            GlobModl.FindList = AddToList(GlobModl.FindList, s);
+            GlobModl.FindList = AddToList(GlobModl.FindList, GlobModl.FindString);
             GlobModl.FindReplaceList = AddToList(GlobModl.FindReplaceList, GlobModl.FindReplaceString);
             ReplaceAll();
         }
@@ -848,17 +863,15 @@ namespace XMLConverter
 
         private void btnTreeFind_Click(object sender, EventArgs e)
         {
-            string s = AskFind("Find what:", "Find", GlobModl.FindString);
-            if (s == "")
+            if (!AskFindStrings(false))
             {
                 return;
             }
-            GlobModl.FindString = s;
-            TreeNode n = FindNode(XMLTrVw.DBtrVw.Nodes, s);
+            TreeNode n = FindNode(XMLTrVw.DBtrVw.Nodes, GlobModl.FindString);
             GlobModl.FindFound = n != null;
             if (n == null)
             {
-                MessageBox.Show("Cannot find \"" + s + "\"", "Find", MessageBoxButtons.OK, MessageBoxIcon.Information);
+                MessageBox.Show("Cannot find \"" + GlobModl.FindString + "\"", "Find", MessageBoxButtons.OK, MessageBoxIcon.Information);
             }
             else
             {
@@ -877,13 +890,10 @@ namespace XMLConverter
 
         private void btnTreeReplace_Click(object sender, EventArgs e)
         {
-            string s = AskFind("Find what:", "Replace", GlobModl.FindString);
-            if (s == "")
+            if (!AskFindStrings(true))
             {
                 return;
             }
-            GlobModl.FindString = s;
-            GlobModl.FindReplaceString = AskFind("Replace with:", "Replace", GlobModl.FindReplaceString);
             ReplaceNodes(XMLTrVw.DBtrVw.Nodes);
         }
 

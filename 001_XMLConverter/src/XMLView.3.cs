@@ -185,6 +185,12 @@ namespace XMLConverter
             return true;
         }
 
+        /// <summary>How the find and replace commands compare: case-sensitive when FindCase is on.</summary>
+        private static CompareMethod FindCompare
+        {
+            get { return GlobModl.FindCase ? CompareMethod.Binary : CompareMethod.Text; }
+        }
+
         private static string AddToList(string List, string Item)
         {
             return Strings.InStr("|" + List, "|" + Item + "|") > 0 ? List : Item + "|" + List;
@@ -220,7 +226,7 @@ namespace XMLConverter
         /// </summary>
         private void FindNext()
         {
-            CompareMethod cm = GlobModl.FindCase ? CompareMethod.Binary : CompareMethod.Text;
+            CompareMethod cm = FindCompare;
             string t = rchTextBox.Text;
             int pos;
             if (GlobModl.FindUp)
@@ -265,7 +271,7 @@ namespace XMLConverter
         /// <summary>Replaces every match of FindString in the script by FindReplaceString.</summary>
         private void ReplaceAll()
         {
-            CompareMethod cm = GlobModl.FindCase ? CompareMethod.Binary : CompareMethod.Text;
+            CompareMethod cm = FindCompare;
             GlobModl.FindFound = Strings.InStr(rchTextBox.Text, GlobModl.FindString, cm) > 0;
             if (!GlobModl.FindFound)
             {
@@ -848,7 +854,7 @@ namespace XMLConverter
         {
             foreach (TreeNode n in Nodes)
             {
-                if (Strings.InStr(n.Text, Text, GlobModl.FindCase ? CompareMethod.Binary : CompareMethod.Text) > 0)
+                if (Strings.InStr(n.Text, Text, FindCompare) > 0)
                 {
                     return n;
                 }
@@ -883,7 +889,7 @@ namespace XMLConverter
         {
             foreach (TreeNode n in Nodes)
             {
-                n.Text = Strings.Replace(n.Text, GlobModl.FindString, GlobModl.FindReplaceString, 1, -1, GlobModl.FindCase ? CompareMethod.Binary : CompareMethod.Text);
+                n.Text = Strings.Replace(n.Text, GlobModl.FindString, GlobModl.FindReplaceString, 1, -1, FindCompare);
                 ReplaceNodes(n.Nodes);
             }
         }

@@ -281,17 +281,24 @@ namespace XMLConverter
             rchTextBox.Text = Strings.Replace(rchTextBox.Text, GlobModl.FindString, GlobModl.FindReplaceString, 1, -1, cm);
         }
 
+        /// <summary>Shows the font dialog for Current; the chosen font, or null on Cancel.</summary>
+        private static Font AskFont(Font Current)
+        {
+            using (FontDialog fd = new FontDialog { Font = Current })
+            {
+                return fd.ShowDialog() == DialogResult.OK ? fd.Font : null;
+            }
+        }
+
         private void MenuEditFont_Click(object sender, EventArgs e)
         {
-            using (FontDialog fd = new FontDialog { Font = rchTextBox.Font })
+            Font f = AskFont(rchTextBox.Font);
+            if (f != null)
             {
-                if (fd.ShowDialog() == DialogResult.OK)
-                {
-                    rchTextBox.Font = fd.Font;
-                    GlobModl.EditFont = fd.Font.Name;
-                    GlobModl.EditSize = Conversions.ToString(Math.Round(fd.Font.Size));
-                    GlobModl.EditStyle = fd.Font.Style.ToString();
-                }
+                rchTextBox.Font = f;
+                GlobModl.EditFont = f.Name;
+                GlobModl.EditSize = Conversions.ToString(Math.Round(f.Size));
+                GlobModl.EditStyle = f.Style.ToString();
             }
         }
 
@@ -905,15 +912,13 @@ namespace XMLConverter
 
         private void btnTreeFonts_Click(object sender, EventArgs e)
         {
-            using (FontDialog fd = new FontDialog { Font = XMLTrVw.DBtrVw.Font })
+            Font f = AskFont(XMLTrVw.DBtrVw.Font);
+            if (f != null)
             {
-                if (fd.ShowDialog() == DialogResult.OK)
-                {
-                    XMLTrVw.DBtrVw.Font = fd.Font;
-                    GlobModl.TreeFont = fd.Font.Name;
-                    GlobModl.TreeFontSize = Conversions.ToString(Math.Round(fd.Font.Size));
-                    GlobModl.TreeFontStyle = fd.Font.Style.ToString();
-                }
+                XMLTrVw.DBtrVw.Font = f;
+                GlobModl.TreeFont = f.Name;
+                GlobModl.TreeFontSize = Conversions.ToString(Math.Round(f.Size));
+                GlobModl.TreeFontStyle = f.Style.ToString();
             }
         }
 

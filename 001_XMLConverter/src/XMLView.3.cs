@@ -53,28 +53,43 @@ namespace XMLConverter
             btnValidate.Click += MenuEditValidate_Click;
             btnLegend.Click += (s, e) => new Legend().Show();
             btnListMbrs.Click += btnListMbrs_Click;
-            Resize += (s, e) => cSize = Size;
+            Resize += (s, e) => LayoutPanes();
         }
 
-        /// <summary>Sizes the view and lays out the schema pane, the splitter and the tabs.</summary>
+        /// <summary>
+        /// Sizes the view and lays out its panes: a new size raises Resize, which lays them out;
+        /// the same size lays them out here.
+        /// </summary>
         public Size cSize
         {
             get { return Size; }
             set
             {
-                Size = value;
-                TopPanel.Height = Height - BottomPanel.Height;
-                int h = TopPanel.ClientSize.Height;
-                int w = Math.Max(20, Math.Min(tvSchema.Width, Width - 20));
-                tvSchema.SetBounds(0, 26, w, h - 53);
-                HidetvSchema.Bounds = tvSchema.Bounds;
-                spltrCenter.SetBounds(w, 0, 3, h);
-                pnlSchemaStat.SetBounds(0, h - 26, w, 26);
-                TabXML.Width = TopPanel.ClientSize.Width - w - 3;
-                Size d = TabXML.DisplayRectangle.Size;
-                rchTextBox.SetBounds(0, 26, d.Width, d.Height - 26 - pnlTabXML.Height);
-                XMLTrVw.SetBounds(0, 26, d.Width, d.Height - 26);
+                if (Size == value)
+                {
+                    LayoutPanes();
+                }
+                else
+                {
+                    Size = value;
+                }
             }
+        }
+
+        /// <summary>Lays out the schema pane, the splitter and the tabs in the view's size.</summary>
+        private void LayoutPanes()
+        {
+            TopPanel.Height = Height - BottomPanel.Height;
+            int h = TopPanel.ClientSize.Height;
+            int w = Math.Max(20, Math.Min(tvSchema.Width, Width - 20));
+            tvSchema.SetBounds(0, 26, w, h - 53);
+            HidetvSchema.Bounds = tvSchema.Bounds;
+            spltrCenter.SetBounds(w, 0, 3, h);
+            pnlSchemaStat.SetBounds(0, h - 26, w, 26);
+            TabXML.Width = TopPanel.ClientSize.Width - w - 3;
+            Size d = TabXML.DisplayRectangle.Size;
+            rchTextBox.SetBounds(0, 26, d.Width, d.Height - 26 - pnlTabXML.Height);
+            XMLTrVw.SetBounds(0, 26, d.Width, d.Height - 26);
         }
 
         /// <summary>
@@ -122,7 +137,7 @@ namespace XMLConverter
                 ProjectData.ClearProjectError();
             }
             TabXML.SelectedIndex = TabNumber;
-            cSize = Size;
+            LayoutPanes();
         }
 
         public void Save(string FileName)
@@ -444,7 +459,7 @@ namespace XMLConverter
                 ErrorListBox.Items.Add("Validation passed: no errors.");
             }
             BottomPanel.Height = 80;
-            cSize = Size;
+            LayoutPanes();
         }
 
         private void AddError(int Line, int Position, string Message)
@@ -824,7 +839,7 @@ namespace XMLConverter
         {
             bSplitting = false;
             tvSchema.Width = spltrCenter.Left;
-            cSize = Size;
+            LayoutPanes();
         }
 
         // ---- Tree tab ----

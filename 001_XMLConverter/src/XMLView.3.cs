@@ -124,7 +124,6 @@ namespace XMLConverter
             {
                 DataSet ds = new DataSet();
                 ds.ReadXml(new StringReader(XMLText));
-                XMLTrVw.DBtrVw.Nodes.Clear();
                 XMLTrVw.DataSet = ds;
                 XMLTrVw.DBtrVw.Show();
                 DGXML.DataSource = ds;

@@ -553,6 +553,11 @@ namespace XMLConverter
             }
         }
 
+        /// <summary>Entry i + 1 names the XSD elements shown with Legend icon i; "schema" and unlisted names get icon 0.</summary>
+        private static readonly string[] SchemaKinds = ("|schema|complexType|group attributeGroup|annotation|sequence choice all|enumeration pattern length minLength maxLength " +
+            "minInclusive maxInclusive minExclusive maxExclusive totalDigits fractionDigits whiteSpace|restriction list union extension simpleContent " +
+            "complexContent|appinfo|attribute|any anyAttribute|element|simpleType|documentation").Split('|');
+
         private void AddSchemaNode(XmlNode Node, TreeNode NodeParent, string Prefix)
         {
             XmlElement el = Node as XmlElement;
@@ -562,10 +567,7 @@ namespace XMLConverter
             }
             TreeNode t = NodeParent.Nodes.Add(Prefix + SchemaLabel(el));
             t.Tag = el;
-            string[] kinds = ("|schema|complexType|group attributeGroup|annotation|sequence choice all|enumeration pattern length minLength maxLength " +
-                "minInclusive maxInclusive minExclusive maxExclusive totalDigits fractionDigits whiteSpace|restriction list union extension simpleContent " +
-                "complexContent|appinfo|attribute|any anyAttribute|element|simpleType|documentation").Split('|');
-            t.ImageIndex = Math.Max(Array.FindIndex(kinds, k => (" " + k + " ").Contains(" " + el.LocalName + " ")) - 1, 0);
+            t.ImageIndex = Math.Max(Array.FindIndex(SchemaKinds, k => (" " + k + " ").Contains(" " + el.LocalName + " ")) - 1, 0);
             t.SelectedImageIndex = t.ImageIndex;
             foreach (XmlNode c in el.ChildNodes)
             {

@@ -348,9 +348,13 @@ namespace XMLConverter
                 {
                     open.Add(m.Groups[2].Value);
                 }
-                else if (open.LastIndexOf(m.Groups[2].Value) >= 0)
+                else
                 {
-                    open.RemoveRange(open.LastIndexOf(m.Groups[2].Value), open.Count - open.LastIndexOf(m.Groups[2].Value));
+                    int i = open.LastIndexOf(m.Groups[2].Value);
+                    if (i >= 0)
+                    {
+                        open.RemoveRange(i, open.Count - i);
+                    }
                 }
             }
             if (open.Count > 0)

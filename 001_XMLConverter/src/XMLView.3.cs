@@ -483,7 +483,8 @@ namespace XMLConverter
             int start = 0;
             for (int l = 1; l < ErrPlaces[i].X && start >= 0; l++)
             {
-                start = t.IndexOf('\n', start) < 0 ? -1 : t.IndexOf('\n', start) + 1;
+                int nl = t.IndexOf('\n', start);
+                start = nl < 0 ? -1 : nl + 1;
             }
             TabXML.SelectedTab = Tab2;
             rchTextBox.Select(Math.Min(Math.Max(start, 0) + Math.Max(ErrPlaces[i].Y - 1, 0), t.Length), 0);

@@ -101,8 +101,7 @@ namespace XMLConverter
         {
             FileExt = Strings.LCase(FileExtension);
             rchTextBox.Text = XMLText;
-            ErrorListBox.Items.Clear();
-            ErrPlaces.Clear();
+            ClearErrors();
             BottomPanel.Height = 0;
             btnValidate.Enabled = true;
             try
@@ -427,8 +426,7 @@ namespace XMLConverter
         /// </summary>
         private void MenuEditValidate_Click(object sender, EventArgs e)
         {
-            ErrorListBox.Items.Clear();
-            ErrPlaces.Clear();
+            ClearErrors();
             XmlReaderSettings st = new XmlReaderSettings { DtdProcessing = DtdProcessing.Ignore };
             st.ValidationEventHandler += (s, a) => AddError(a.Exception.LineNumber, a.Exception.LinePosition, a.Message);
             try
@@ -463,6 +461,13 @@ namespace XMLConverter
             }
             BottomPanel.Height = 80;
             LayoutPanes();
+        }
+
+        /// <summary>Empties the error list and the places of its errors.</summary>
+        private void ClearErrors()
+        {
+            ErrorListBox.Items.Clear();
+            ErrPlaces.Clear();
         }
 
         private void AddError(int Line, int Position, string Message)
@@ -518,8 +523,7 @@ namespace XMLConverter
         {
             tvSchema.Nodes.Clear();
             SchemaDoc = null;
-            ErrorListBox.Items.Clear();
-            ErrPlaces.Clear();
+            ClearErrors();
             XmlSchema sch = null;
             try
             {

@@ -53,28 +53,43 @@ namespace XMLConverter
             btnValidate.Click += MenuEditValidate_Click;
             btnLegend.Click += (s, e) => new Legend().Show();
             btnListMbrs.Click += btnListMbrs_Click;
-            Resize += (s, e) => cSize = Size;
+            Resize += (s, e) => LayoutPanes();
         }
 
-        /// <summary>Sizes the view and lays out the schema pane, the splitter and the tabs.</summary>
+        /// <summary>
+        /// Sizes the view and lays out its panes: a new size raises Resize, which lays them out;
+        /// the same size lays them out here.
+        /// </summary>
         public Size cSize
         {
             get { return Size; }
             set
             {
-                Size = value;
-                TopPanel.Height = Height - BottomPanel.Height;
-                int h = TopPanel.ClientSize.Height;
-                int w = Math.Max(20, Math.Min(tvSchema.Width, Width - 20));
-                tvSchema.SetBounds(0, 26, w, h - 53);
-                HidetvSchema.Bounds = tvSchema.Bounds;
-                spltrCenter.SetBounds(w, 0, 3, h);
-                pnlSchemaStat.SetBounds(0, h - 26, w, 26);
-                TabXML.Width = TopPanel.ClientSize.Width - w - 3;
-                Size d = TabXML.DisplayRectangle.Size;
-                rchTextBox.SetBounds(0, 26, d.Width, d.Height - 26 - pnlTabXML.Height);
-                XMLTrVw.SetBounds(0, 26, d.Width, d.Height - 26);
+                if (Size == value)
+                {
+                    LayoutPanes();
+                }
+                else
+                {
+                    Size = value;
+                }
             }
+        }
+
+        /// <summary>Lays out the schema pane, the splitter and the tabs in the view's size.</summary>
+        private void LayoutPanes()
+        {
+            TopPanel.Height = Height - BottomPanel.Height;
+            int h = TopPanel.ClientSize.Height;
+            int w = Math.Max(20, Math.Min(tvSchema.Width, Width - 20));
+            tvSchema.SetBounds(0, 26, w, h - 53);
+            HidetvSchema.Bounds = tvSchema.Bounds;
+            spltrCenter.SetBounds(w, 0, 3, h);
+            pnlSchemaStat.SetBounds(0, h - 26, w, 26);
+            TabXML.Width = TopPanel.ClientSize.Width - w - 3;
+            Size d = TabXML.DisplayRectangle.Size;
+            rchTextBox.SetBounds(0, 26, d.Width, d.Height - 26 - pnlTabXML.Height);
+            XMLTrVw.SetBounds(0, 26, d.Width, d.Height - 26);
         }
 
         /// <summary>
@@ -86,8 +101,7 @@ namespace XMLConverter
         {
             FileExt = Strings.LCase(FileExtension);
             rchTextBox.Text = XMLText;
-            ErrorListBox.Items.Clear();
-            ErrPlaces.Clear();
+            ClearErrors();
             BottomPanel.Height = 0;
             btnValidate.Enabled = true;
             try
@@ -109,7 +123,6 @@ namespace XMLConverter
             {
                 DataSet ds = new DataSet();
                 ds.ReadXml(new StringReader(XMLText));
-                XMLTrVw.DBtrVw.Nodes.Clear();
                 XMLTrVw.DataSet = ds;
                 XMLTrVw.DBtrVw.Show();
                 DGXML.DataSource = ds;
@@ -122,7 +135,7 @@ namespace XMLConverter
                 ProjectData.ClearProjectError();
             }
             TabXML.SelectedIndex = TabNumber;
-            cSize = Size;
+            LayoutPanes();
         }
 
         public void Save(string FileName)
@@ -165,6 +178,32 @@ namespace XMLConverter
             return Interaction.InputBox(Prompt, Title, Default, GlobModl.FindLeft, GlobModl.FindTop);
         }
 
+        /// <summary>
+        /// Asks for FindString (bReplace: then for FindReplaceString) and keeps the answers; false,
+        /// with nothing kept, when the search text is empty.
+        /// </summary>
+        private bool AskFindStrings(bool bReplace)
+        {
+            string Title = bReplace ? "Replace" : "Find";
+            string s = AskFind("Find what:", Title, GlobModl.FindString);
+            if (s == "")
+            {
+                return false;
+            }
+            GlobModl.FindString = s;
+            if (bReplace)
+            {
+                GlobModl.FindReplaceString = AskFind("Replace with:", Title, GlobModl.FindReplaceString);
+            }
+            return true;
+        }
+
+        /// <summary>How the find and replace commands compare: case-sensitive when FindCase is on.</summary>
+        private static CompareMethod FindCompare
+        {
+            get { return GlobModl.FindCase ? CompareMethod.Binary : CompareMethod.Text; }
+        }
+
         private static string AddToList(string List, string Item)
         {
             return Strings.InStr("|" + List, "|" + Item + "|") > 0 ? List : Item + "|" + List;
@@ -172,14 +211,12 @@ namespace XMLConverter
 
         private void MenuEditFind_Click(object sender, EventArgs e)
         {
-            string s = AskFind("Find what:", "Find", GlobModl.FindString);
-            if (s == "")
+            if (!AskFindStrings(false))
             {
                 return;
             }
-            GlobModl.FindString = s;
             GlobModl.FindMode = 0;
-            GlobModl.FindList = AddToList(GlobModl.FindList, s);
+            GlobModl.FindList = AddToList(GlobModl.FindList, GlobModl.FindString);
             FindNext();
         }
 
@@ -202,7 +239,7 @@ namespace XMLConverter
         /// </summary>
         private void FindNext()
         {
-            CompareMethod cm = GlobModl.FindCase ? CompareMethod.Binary : CompareMethod.Text;
+            CompareMethod cm = FindCompare;
             string t = rchTextBox.Text;
             int pos;
             if (GlobModl.FindUp)
@@ -234,15 +271,12 @@ namespace XMLConverter
 
         private void MenuEditReplace_Click(object sender, EventArgs e)
         {
-            string s = AskFind("Find what:", "Replace", GlobModl.FindString);
-            if (s == "")
+            if (!AskFindStrings(true))
             {
                 return;
             }
-            GlobModl.FindString = s;
-            GlobModl.FindReplaceString = AskFind("Replace with:", "Replace", GlobModl.FindReplaceString);
             GlobModl.FindMode = 1;
-            GlobModl.FindList = AddToList(GlobModl.FindList, s);
+            GlobModl.FindList = AddToList(GlobModl.FindList, GlobModl.FindString);
             GlobModl.FindReplaceList = AddToList(GlobModl.FindReplaceList, GlobModl.FindReplaceString);
             ReplaceAll();
         }
@@ -250,7 +284,7 @@ namespace XMLConverter
         /// <summary>Replaces every match of FindString in the script by FindReplaceString.</summary>
         private void ReplaceAll()
         {
-            CompareMethod cm = GlobModl.FindCase ? CompareMethod.Binary : CompareMethod.Text;
+            CompareMethod cm = FindCompare;
             GlobModl.FindFound = Strings.InStr(rchTextBox.Text, GlobModl.FindString, cm) > 0;
             if (!GlobModl.FindFound)
             {
@@ -260,17 +294,24 @@ namespace XMLConverter
             rchTextBox.Text = Strings.Replace(rchTextBox.Text, GlobModl.FindString, GlobModl.FindReplaceString, 1, -1, cm);
         }
 
+        /// <summary>Shows the font dialog for Current; the chosen font, or null on Cancel.</summary>
+        private static Font AskFont(Font Current)
+        {
+            using (FontDialog fd = new FontDialog { Font = Current })
+            {
+                return fd.ShowDialog() == DialogResult.OK ? fd.Font : null;
+            }
+        }
+
         private void MenuEditFont_Click(object sender, EventArgs e)
         {
-            using (FontDialog fd = new FontDialog { Font = rchTextBox.Font })
+            Font f = AskFont(rchTextBox.Font);
+            if (f != null)
             {
-                if (fd.ShowDialog() == DialogResult.OK)
-                {
-                    rchTextBox.Font = fd.Font;
-                    GlobModl.EditFont = fd.Font.Name;
-                    GlobModl.EditSize = Conversions.ToString(Math.Round(fd.Font.Size));
-                    GlobModl.EditStyle = fd.Font.Style.ToString();
-                }
+                rchTextBox.Font = f;
+                GlobModl.EditFont = f.Name;
+                GlobModl.EditSize = Conversions.ToString(Math.Round(f.Size));
+                GlobModl.EditStyle = f.Style.ToString();
             }
         }
 
@@ -306,9 +347,13 @@ namespace XMLConverter
                 {
                     open.Add(m.Groups[2].Value);
                 }
-                else if (open.LastIndexOf(m.Groups[2].Value) >= 0)
+                else
                 {
-                    open.RemoveRange(open.LastIndexOf(m.Groups[2].Value), open.Count - open.LastIndexOf(m.Groups[2].Value));
+                    int i = open.LastIndexOf(m.Groups[2].Value);
+                    if (i >= 0)
+                    {
+                        open.RemoveRange(i, open.Count - i);
+                    }
                 }
             }
             if (open.Count > 0)
@@ -381,8 +426,7 @@ namespace XMLConverter
         /// </summary>
         private void MenuEditValidate_Click(object sender, EventArgs e)
         {
-            ErrorListBox.Items.Clear();
-            ErrPlaces.Clear();
+            ClearErrors();
             XmlReaderSettings st = new XmlReaderSettings { DtdProcessing = DtdProcessing.Ignore };
             st.ValidationEventHandler += (s, a) => AddError(a.Exception.LineNumber, a.Exception.LinePosition, a.Message);
             try
@@ -416,7 +460,14 @@ namespace XMLConverter
                 ErrorListBox.Items.Add("Validation passed: no errors.");
             }
             BottomPanel.Height = 80;
-            cSize = Size;
+            LayoutPanes();
+        }
+
+        /// <summary>Empties the error list and the places of its errors.</summary>
+        private void ClearErrors()
+        {
+            ErrorListBox.Items.Clear();
+            ErrPlaces.Clear();
         }
 
         private void AddError(int Line, int Position, string Message)
@@ -437,7 +488,8 @@ namespace XMLConverter
             int start = 0;
             for (int l = 1; l < ErrPlaces[i].X && start >= 0; l++)
             {
-                start = t.IndexOf('\n', start) < 0 ? -1 : t.IndexOf('\n', start) + 1;
+                int nl = t.IndexOf('\n', start);
+                start = nl < 0 ? -1 : nl + 1;
             }
             TabXML.SelectedTab = Tab2;
             rchTextBox.Select(Math.Min(Math.Max(start, 0) + Math.Max(ErrPlaces[i].Y - 1, 0), t.Length), 0);
@@ -471,8 +523,7 @@ namespace XMLConverter
         {
             tvSchema.Nodes.Clear();
             SchemaDoc = null;
-            ErrorListBox.Items.Clear();
-            ErrPlaces.Clear();
+            ClearErrors();
             XmlSchema sch = null;
             try
             {
@@ -511,6 +562,11 @@ namespace XMLConverter
             }
         }
 
+        /// <summary>Entry i + 1 names the XSD elements shown with Legend icon i; "schema" and unlisted names get icon 0.</summary>
+        private static readonly string[] SchemaKinds = ("|schema|complexType|group attributeGroup|annotation|sequence choice all|enumeration pattern length minLength maxLength " +
+            "minInclusive maxInclusive minExclusive maxExclusive totalDigits fractionDigits whiteSpace|restriction list union extension simpleContent " +
+            "complexContent|appinfo|attribute|any anyAttribute|element|simpleType|documentation").Split('|');
+
         private void AddSchemaNode(XmlNode Node, TreeNode NodeParent, string Prefix)
         {
             XmlElement el = Node as XmlElement;
@@ -520,10 +576,7 @@ namespace XMLConverter
             }
             TreeNode t = NodeParent.Nodes.Add(Prefix + SchemaLabel(el));
             t.Tag = el;
-            string[] kinds = ("|schema|complexType|group attributeGroup|annotation|sequence choice all|enumeration pattern length minLength maxLength " +
-                "minInclusive maxInclusive minExclusive maxExclusive totalDigits fractionDigits whiteSpace|restriction list union extension simpleContent " +
-                "complexContent|appinfo|attribute|any anyAttribute|element|simpleType|documentation").Split('|');
-            t.ImageIndex = Math.Max(Array.FindIndex(kinds, k => (" " + k + " ").Contains(" " + el.LocalName + " ")) - 1, 0);
+            t.ImageIndex = Math.Max(Array.FindIndex(SchemaKinds, k => (" " + k + " ").Contains(" " + el.LocalName + " ")) - 1, 0);
             t.SelectedImageIndex = t.ImageIndex;
             foreach (XmlNode c in el.ChildNodes)
             {
@@ -796,7 +849,7 @@ namespace XMLConverter
         {
             bSplitting = false;
             tvSchema.Width = spltrCenter.Left;
-            cSize = Size;
+            LayoutPanes();
         }
 
         // ---- Tree tab ----
@@ -833,7 +886,7 @@ namespace XMLConverter
         {
             foreach (TreeNode n in Nodes)
             {
-                if (Strings.InStr(n.Text, Text, GlobModl.FindCase ? CompareMethod.Binary : CompareMethod.Text) > 0)
+                if (Strings.InStr(n.Text, Text, FindCompare) > 0)
                 {
                     return n;
                 }
@@ -848,17 +901,15 @@ namespace XMLConverter
 
         private void btnTreeFind_Click(object sender, EventArgs e)
         {
-            string s = AskFind("Find what:", "Find", GlobModl.FindString);
-            if (s == "")
+            if (!AskFindStrings(false))
             {
                 return;
             }
-            GlobModl.FindString = s;
-            TreeNode n = FindNode(XMLTrVw.DBtrVw.Nodes, s);
+            TreeNode n = FindNode(XMLTrVw.DBtrVw.Nodes, GlobModl.FindString);
             GlobModl.FindFound = n != null;
             if (n == null)
             {
-                MessageBox.Show("Cannot find \"" + s + "\"", "Find", MessageBoxButtons.OK, MessageBoxIcon.Information);
+                MessageBox.Show("Cannot find \"" + GlobModl.FindString + "\"", "Find", MessageBoxButtons.OK, MessageBoxIcon.Information);
             }
             else
             {
@@ -870,34 +921,29 @@ namespace XMLConverter
         {
             foreach (TreeNode n in Nodes)
             {
-                n.Text = Strings.Replace(n.Text, GlobModl.FindString, GlobModl.FindReplaceString, 1, -1, GlobModl.FindCase ? CompareMethod.Binary : CompareMethod.Text);
+                n.Text = Strings.Replace(n.Text, GlobModl.FindString, GlobModl.FindReplaceString, 1, -1, FindCompare);
                 ReplaceNodes(n.Nodes);
             }
         }
 
         private void btnTreeReplace_Click(object sender, EventArgs e)
         {
-            string s = AskFind("Find what:", "Replace", GlobModl.FindString);
-            if (s == "")
+            if (!AskFindStrings(true))
             {
                 return;
             }
-            GlobModl.FindString = s;
-            GlobModl.FindReplaceString = AskFind("Replace with:", "Replace", GlobModl.FindReplaceString);
             ReplaceNodes(XMLTrVw.DBtrVw.Nodes);
         }
 
         private void btnTreeFonts_Click(object sender, EventArgs e)
         {
-            using (FontDialog fd = new FontDialog { Font = XMLTrVw.DBtrVw.Font })
+            Font f = AskFont(XMLTrVw.DBtrVw.Font);
+            if (f != null)
             {
-                if (fd.ShowDialog() == DialogResult.OK)
-                {
-                    XMLTrVw.DBtrVw.Font = fd.Font;
-                    GlobModl.TreeFont = fd.Font.Name;
-                    GlobModl.TreeFontSize = Conversions.ToString(Math.Round(fd.Font.Size));
-                    GlobModl.TreeFontStyle = fd.Font.Style.ToString();
-                }
+                XMLTrVw.DBtrVw.Font = f;
+                GlobModl.TreeFont = f.Name;
+                GlobModl.TreeFontSize = Conversions.ToString(Math.Round(f.Size));
+                GlobModl.TreeFontStyle = f.Style.ToString();
             }
         }
 

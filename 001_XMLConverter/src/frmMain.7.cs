@@ -365,35 +365,10 @@ namespace XMLConverter
 
         private void CreateXsdSchema()
         {
-            int num;
-            try
+            int num = this.OutputTableCount();
+            if (num < 0)
             {
-                // Reading TopNode.Text throws on an empty tree. This is the only check that a data
-                // source is open.
-                string text1 = this.tvwData.TopNode.Text;
-            }
-            catch (Exception exception1)
-            {
-                ProjectData.SetProjectError(exception1);
-                Exception exception = exception1;
-                MessageBox.Show("Please open some Data Source first!", "XML Converter", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
-                ProjectData.ClearProjectError();
                 return;
-            }
-            num = 0;
-            if (GlobModl.MultipleTables)
-            {
-                num = this.CollectCheckedTables();
-                // Multi-table mode needs at least one checked table and a visible grid.
-                if ((num == 0) | !(this.DataGrid1.Visible || this.DataGridView1.Visible))
-                {
-                    MessageBox.Show("Please check some table(s) in left pane!", "XML Converter", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
-                    return;
-                }
-            }
-            else
-            {
-                num = 1;
             }
             try
             {

@@ -110,11 +110,15 @@ namespace XMLConverter
             }
         }
 
-        /// <summary>The tables an output is made of, with the messages CreateXsdSchema gives; null when none.</summary>
-        private DataTable[] OutputTables()
+        /// <summary>The check before an output (Create XML, DTD, XSD): a data source must be open and, in
+        /// multi-table mode, some table checked (CollectCheckedTables) with a grid shown. Gives the number of
+        /// tables (1 outside multi-table mode), or -1 after the message that tells why not.</summary>
+        private int OutputTableCount()
         {
             try
             {
+                // Reading TopNode.Text throws on an empty tree. This is the only check that a data
+                // source is open.
                 string text1 = this.tvwData.TopNode.Text;
             }
             catch (Exception exception1)
@@ -122,18 +126,30 @@ namespace XMLConverter
                 ProjectData.SetProjectError(exception1);
                 MessageBox.Show("Please open some Data Source first!", "XML Converter", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
                 ProjectData.ClearProjectError();
-                return null;
+                return -1;
             }
-            if (GlobModl.MultipleTables)
+            if (!GlobModl.MultipleTables)
             {
-                int num = this.CollectCheckedTables();
-                if ((num == 0) | !(this.DataGrid1.Visible || this.DataGridView1.Visible))
-                {
-                    MessageBox.Show("Please check some table(s) in left pane!", "XML Converter", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
-                    return null;
-                }
-                return this.CheckedTables(num);
+                return 1;
             }
+            int num = this.CollectCheckedTables();
+            // Multi-table mode needs at least one checked table and a visible grid.
+            if ((num == 0) | !(this.DataGrid1.Visible || this.DataGridView1.Visible))
+            {
+                MessageBox.Show("Please check some table(s) in left pane!", "XML Converter", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+                return -1;
+            }
+            return num;
+        }
+
+        /// <summary>The tables an output is made of: the checked ones in multi-table mode, else the grid's
+        /// table (else the open one); null when OutputTableCount refused. CreateXsdSchema differs: it reads the
+        /// checked tables after its bar shows, and without a grid table it fails with an error.</summary>
+        private DataTable[] OutputTables()
+        {
+            int num = this.OutputTableCount();
+            if (num < 0) return null;
+            if (GlobModl.MultipleTables) return this.CheckedTables(num);
             return new[] { this.DataGridView1_DataTable() ?? this.akp.Tables[GlobModl.tableName] };
         }
 

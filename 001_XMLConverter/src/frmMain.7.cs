@@ -418,10 +418,7 @@ namespace XMLConverter
                     // the schema is replaced.
                     xmlFileText = Strings.Replace(xmlFileText, XmlConvert.EncodeName(GlobModl.tableName), XmlConvert.EncodeName(Strings.Replace(Strings.Replace(GlobModl.tableName, "$", "", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary), "'", "", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary)), 1, -1, Microsoft.VisualBasic.CompareMethod.Binary);
                 }
-                this.XMLVw.rchTextBox.Font = new Font(GlobModl.EditFont, (float) Conversions.ToInteger(GlobModl.EditSize), this.XMLVw.XMLTrVw.FontValue(GlobModl.EditStyle));
-                this.XMLVw.Visible = true;
-                this.XMLVw.XMLfileName = this.akg;
-                this.XMLVw.PopulateTabs(xmlFileText, 0, "xsd");
+                this.ShowInView(xmlFileText, "xsd");
                 this.ឨᙆ(90, "Create XSD schema");
                 this.Refresh();
                 this.ឨᙆ(100, "Done");

@@ -184,13 +184,19 @@ namespace XMLConverter
             this.Refresh();
         }
 
-        /// <summary>Shows an output in the XML view as CreateXsdSchema does.</summary>
+        /// <summary>Shows an output in the XML view: the editor font, the source's name and a tab of kind ext.</summary>
+        private void ShowInView(string text, string ext)
+        {
+            this.XMLVw.rchTextBox.Font = new Font(GlobModl.EditFont, (float) Conversions.ToInteger(GlobModl.EditSize), this.XMLVw.XMLTrVw.FontValue(GlobModl.EditStyle));
+            this.XMLVw.Visible = true;
+            this.XMLVw.XMLfileName = this.akg;
+            this.XMLVw.PopulateTabs(text, 0, ext);
+        }
+
+        /// <summary>Shows an output in the XML view and ends the bar (CreateXsdSchema ends its own, with a 90% step).</summary>
         private void ShowOutput(string text, string ext)
         {
-            this.XMLVw.rchTextBox.Font = new Font(GlobModl.EditFont, (float)Conversions.ToInteger(GlobModl.EditSize), this.XMLVw.XMLTrVw.FontValue(GlobModl.EditStyle));
-            this.XMLVw.Visible = true;
-            this.XMLVw.XMLfileName = Conversions.ToString(this.akg);
-            this.XMLVw.PopulateTabs(text, 0, ext);
+            this.ShowInView(text, ext);
             this.ShowBar(100, "Done");
             this.ShowBar(-1);
         }

@@ -384,7 +384,7 @@ namespace XMLConverter
                     foreach (DataTable table in this.CheckedTables(num))
                     {
                         set.Tables.Add(table.Clone());
-                        set.Tables[set.Tables.Count - 1].TableName = GlobModl.fType == 2 ? Strings.Replace(Strings.Replace(table.TableName, "$", "", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary), "'", "", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary) : table.TableName;
+                        set.Tables[set.Tables.Count - 1].TableName = GlobModl.fType == 2 ? XmlTableName(table.TableName) : table.TableName;
                     }
                     xmlFileText = set.GetXmlSchema();
                 }
@@ -416,7 +416,7 @@ namespace XMLConverter
                     // For fType 2 the encoded table name is replaced by one without $ and '. For
                     // example, "Sheet1_x0024_" becomes "Sheet1". Every occurrence of that text in
                     // the schema is replaced.
-                    xmlFileText = Strings.Replace(xmlFileText, XmlConvert.EncodeName(GlobModl.tableName), XmlConvert.EncodeName(Strings.Replace(Strings.Replace(GlobModl.tableName, "$", "", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary), "'", "", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary)), 1, -1, Microsoft.VisualBasic.CompareMethod.Binary);
+                    xmlFileText = Strings.Replace(xmlFileText, XmlConvert.EncodeName(GlobModl.tableName), XmlConvert.EncodeName(XmlTableName(GlobModl.tableName)), 1, -1, Microsoft.VisualBasic.CompareMethod.Binary);
                 }
                 this.ShowInView(xmlFileText, "xsd");
                 this.ឨᙆ(90, "Create XSD schema");

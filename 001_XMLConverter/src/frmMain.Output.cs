@@ -153,6 +153,12 @@ namespace XMLConverter
             return new[] { this.DataGridView1_DataTable() ?? this.akp.Tables[GlobModl.tableName] };
         }
 
+        /// <summary>A table name as the XML has it: Excel's $ and ' dropped ("Sheet1$" gives "Sheet1").</summary>
+        private static string XmlTableName(string tableName)
+        {
+            return Strings.Replace(Strings.Replace(tableName, "$", "", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary), "'", "", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary);
+        }
+
         /// <summary>The first num tables CollectCheckedTables put in akq; one the grid has not loaded is read by
         /// FillTable, as a click on it would.</summary>
         private DataTable[] CheckedTables(int num)
@@ -209,7 +215,7 @@ namespace XMLConverter
             for (int i = 0; i < tables.Length; i++)
             {
                 DataTable src = tables[i];
-                this.aki = Strings.Replace(Strings.Replace(src.TableName, "$", ""), "'", "");
+                this.aki = XmlTableName(src.TableName);
                 var ds = new DataSet();
                 DataTable t = src.Clone();
                 ds.Tables.Add(t);
@@ -546,7 +552,7 @@ namespace XMLConverter
             sb.Append("<table  bgcolor=\"" + GlobModl.BgClr + "\" border=\"" + GlobModl.BorderW + "\" bordercolor=\"" + GlobModl.BorderClr + "\" bordercolorlight=\"" + GlobModl.BorderClrLgt + "\" bordercolordark=\"" + GlobModl.BorderClrDrk + "\" cellpadding=\"" + GlobModl.CellP + "\" cellspacing=\"" + GlobModl.CellS + "\">\n");
             for (int n = 0; n < tables.Length; n++)
             {
-                this.aki = Strings.Replace(Strings.Replace(tables[n].TableName, "$", ""), "'", "");
+                this.aki = XmlTableName(tables[n].TableName);
                 sb.Append("<xsl:for-each select=\"" + (writMeth == 2 ? "/NewDataSet" : "") + (root ? "/" + this.BuildEndTag(1) : "") + "/" + this.BuildEndTag(2, n + 1) + "/" + this.BuildEndTag(3) + "\">\n\t<tr>\n\t<xsl:variable name=\"RowPos\" select=\"position() mod 2\"/>\n\t<xsl:choose>\n\t\t<xsl:when test=\"position() = 1\">\n\t<tr>\n");
                 var shown = tables[n].Columns.Cast<DataColumn>().Where(c => c.ColumnMapping != MappingType.Hidden).ToList();
                 foreach (DataColumn c in shown)

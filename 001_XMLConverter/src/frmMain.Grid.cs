@@ -11,11 +11,11 @@ namespace XMLConverter
     public partial class frmMain : Form
     {
         /// <summary>
-        /// Kind of a .NET type name ("String", "Int32" …) in the filter expression, in the codes of
-        /// the console's XlsColDataType: 1 text, 2 date, 3 number, 4 null, 5 logical, 6 byte, 7 guid,
-        /// 8 time, 9 decimal, 0 anything else (quoted as text).
+        /// Kind of a .NET type name ("String", "Int32" …) in the filter expression and the TransX
+        /// columns, in the codes of the console's XlsColDataType: 1 text, 2 date, 3 number, 4 null,
+        /// 5 logical, 6 byte, 7 guid, 8 time, 9 decimal, 0 anything else (quoted as text).
         /// </summary>
-        private int ColumnDataType(string typeName)
+        private static int ColumnDataType(string typeName)
         {
             switch (Strings.UCase(typeName))
             {

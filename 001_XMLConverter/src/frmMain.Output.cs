@@ -529,17 +529,22 @@ namespace XMLConverter
             return sb.Append("</columns>\n").ToString();
         }
 
+        /// <summary>A column's TransX type as the console writes it: its type name ("System." dropped, as
+        /// Mid(..., 8) does there) coded by ColumnDataType, and the console's name for that code.</summary>
         private static string TransXType(Type t)
         {
-            switch (Type.GetTypeCode(t))
+            switch (ColumnDataType(Strings.Mid(t.ToString(), 8)))
             {
-                case TypeCode.DateTime: return "date";
-                case TypeCode.Boolean: return "logical";
-                case TypeCode.Byte: return "byte";
-                case TypeCode.Decimal: return "decimal";
-                case TypeCode.Int16: case TypeCode.Int32: case TypeCode.Int64: case TypeCode.Single: case TypeCode.Double: return "number";
+                case 2: return "date";
+                case 3: return "number";
+                case 4: return "Null";
+                case 5: return "logical";
+                case 6: return "byte";
+                case 7: return "guid";
+                case 8: return "time";
+                case 9: return "decimal";
             }
-            return t == typeof(Guid) ? "guid" : t == typeof(TimeSpan) ? "time" : "string";
+            return "string";
         }
 
         /// <summary>The stylesheet of the console's GenerateXslFile (no scenario): a title row and odd/even rows

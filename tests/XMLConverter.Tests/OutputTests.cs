@@ -174,6 +174,19 @@ public class OutputTests : IDisposable
     }
 
     [Fact]
+    public void TransXTypes_TheConsolesNamesForTheColumnTypes()
+    {
+        // The console codes a column's type by XlsColDataType; unsigned and signed-byte columns are numbers.
+        var t = new DataTable("Sheet1$");
+        foreach (var type in new[] { typeof(uint), typeof(sbyte), typeof(byte), typeof(DateTime), typeof(bool), typeof(Guid), typeof(TimeSpan), typeof(decimal), typeof(char) })
+            t.Columns.Add(type.Name, type);
+        Set(f, "akg", "book.xlsx");
+        string xml = (string)Call(f, "BuildXml", new[] { t }, 5);
+        Assert.Contains("<columns>\n" + string.Concat(new[] { "UInt32 number", "SByte number", "Byte byte", "DateTime date", "Boolean logical", "Guid guid", "TimeSpan time", "Decimal decimal", "Char string" }
+            .Select(c => "    <column name=\"" + c.Split(' ')[0] + "\" type=\"" + c.Split(' ')[1] + "\" />\n")) + "</columns>", xml);
+    }
+
+    [Fact]
     public void Tags_FromTheSettings()
     {
         frmMain.ApplyTagsSchema("workbook name=\u0001SourceDBName\u0002worksheet name=\u0003SourceTableName\u0004\u0005SourceTableName\u0006\u0007SourceColName\u0008type=ColumnDataType\t\n");

@@ -342,23 +342,31 @@ namespace XMLConverter
         /// null when it has none.</summary>
         private static DataTable ScenarioRows(DataTable src)
         {
+            DataTable rows = TableSetRows("Select * from ScnrSets where fileName=? and tableName=? order by ColIdx", Strings.Replace(src.TableName, "'", "\""));
+            return rows.Rows.Count > 0 ? rows : null;
+        }
+
+        /// <summary>The rows a query of the program's TableSet.accdb gives for the open file and a table name
+        /// (its two ? markers, in that order); an empty table when the query fails (no file, no such table).</summary>
+        private static DataTable TableSetRows(string select, string tableName)
+        {
             try
             {
                 using (var con = new OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" + GlobModl.AppPath + "TableSet.accdb"))
                 {
-                    var cmd = new OleDbCommand("Select * from ScnrSets where fileName=? and tableName=? order by ColIdx", con);
-                    cmd.Parameters.AddWithValue("@fileName", GlobModl.strPath ?? "");
-                    cmd.Parameters.AddWithValue("@tableName", Strings.Replace(src.TableName, "'", "\""));
+                    var cmd = new OleDbCommand(select, con);
+                    cmd.Parameters.AddWithValue("fileName", GlobModl.strPath ?? "");
+                    cmd.Parameters.AddWithValue("tableName", tableName);
                     var set = new DataSet();
                     new OleDbDataAdapter { SelectCommand = cmd }.Fill(set);
-                    return set.Tables[0].Rows.Count > 0 ? set.Tables[0] : null;
+                    return set.Tables[0];
                 }
             }
             catch (Exception exception1)
             {
                 ProjectData.SetProjectError(exception1);
                 ProjectData.ClearProjectError();
-                return null;
+                return new DataTable();
             }
         }
 
@@ -485,27 +493,7 @@ namespace XMLConverter
         /// the Sets settings when SetTransX is on and the settings hold the table, else from the source columns.</summary>
         private static string TransXColumns(DataTable src)
         {
-            var sets = new DataTable();
-            if (GlobModl.SetTransX)
-            {
-                try
-                {
-                    using (var con = new OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" + GlobModl.AppPath + "TableSet.accdb"))
-                    {
-                        var cmd = new OleDbCommand("Select * from Sets where fileName=? and tableName=?", con);
-                        cmd.Parameters.AddWithValue("fileName", GlobModl.strPath ?? "");
-                        cmd.Parameters.AddWithValue("tableName", "\"" + src.TableName + (src.TableName.EndsWith("$") ? "" : "$") + "\"");
-                        var set = new DataSet();
-                        new OleDbDataAdapter { SelectCommand = cmd }.Fill(set);
-                        sets = set.Tables[0];
-                    }
-                }
-                catch (Exception exception1)
-                {
-                    ProjectData.SetProjectError(exception1);
-                    ProjectData.ClearProjectError();
-                }
-            }
+            DataTable sets = GlobModl.SetTransX ? TableSetRows("Select * from Sets where fileName=? and tableName=?", "\"" + src.TableName + (src.TableName.EndsWith("$") ? "" : "$") + "\"") : new DataTable();
             var sb = new StringBuilder();
             if (sets.Rows.Count == 0)
             {

@@ -243,23 +243,45 @@ public class OutputTests : IDisposable
         // The scenario settings (ScnrSets) in the program's TableSet.accdb, written through its own OleDb.
         GlobModl.AppPath = dir;
         GlobModl.strPath = "/data/book.xlsx";
+        TableSet(
+            "create table ScnrSets (fileName Text, tableName Text, ColIdx Long, Lvl Text, ColumnName Text, TagName Text, SubTagName Text, RowFlag YesNo, RowsTagName Text, ColDataType Text, Prefix Text, Suffix Text)",
+            "insert into ScnrSets values ('/data/book.xlsx', 'Sheet1$', 1, '1', 'Name', 'Person', '', 0, '', 'String', '', '')",
+            "insert into ScnrSets values ('/data/book.xlsx', 'Sheet1$', 2, '2', 'Qty', 'Amount', 'Stock', 1, 'Stocks', 'Double', '', ' kg')");
+        GlobModl.Scenario = true;
+        Open(Sheet("Sheet1$"));
+        string xml = Click("ToolStripMenuItem11_Click", "xml");
+        Assert.Contains("<Sheet1>\n    <Person>a &amp; b-c</Person>\n    <Stocks>\n    <Stock>\n      <Amount>1.5 kg</Amount>\n    </Stock>\n    </Stocks>\n  </Sheet1>\n  <Sheet1>\n    <Person />", xml);
+    }
+
+    [Fact]
+    public void SetTransX_ColumnsFromTheSetsSettings()
+    {
+        // The TransX settings (Sets) of the table, keyed by its name with "$" in double quotes.
+        GlobModl.AppPath = dir;
+        GlobModl.strPath = "/data/book.xlsx";
+        TableSet(
+            "create table Sets (fileName Text, tableName Text, ColumnName Text, Type Text, Constant Text, Virtual Text, Translate_ Text, LookUpKey Double, Query Memo)",
+            "insert into Sets values ('/data/book.xlsx', '\"Sheet1$\"', 'Name', 'string', '', '', '', 1, '')",
+            "insert into Sets values ('/data/book.xlsx', '\"Sheet1$\"', 'Qty', 'number', '0', '', '', Null, '')");
+        GlobModl.SetTransX = true;
+        Set(f, "akg", "book.xlsx");
+        string xml = (string)Call(f, "BuildXml", new[] { Sheet("Sheet1$") }, 5);
+        Assert.Contains("<lookup-key>\n\t<column name=\"Name\" />\n</lookup-key>\n<columns>\n\t<column name=\"Name\" type=\"string\" />\n\t<column name=\"Qty\" type=\"number\" constant=\"0\" />\n</columns>\n<dataset>", xml);
+    }
+
+    // Runs statements on the program's TableSet.accdb in dir, through the program's own OleDb.
+    void TableSet(params string[] sqls)
+    {
         File.WriteAllBytes(dir + "TableSet.accdb", new byte[0]);
         var asm = typeof(frmMain).Assembly;
         var con = Activator.CreateInstance(asm.GetType("System.Data.OleDb.OleDbConnection"), "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" + dir + "TableSet.accdb");
         con.GetType().GetMethod("Open").Invoke(con, null);
-        foreach (string sql in new[] {
-            "create table ScnrSets (fileName Text, tableName Text, ColIdx Long, Lvl Text, ColumnName Text, TagName Text, SubTagName Text, RowFlag YesNo, RowsTagName Text, ColDataType Text, Prefix Text, Suffix Text)",
-            "insert into ScnrSets values ('/data/book.xlsx', 'Sheet1$', 1, '1', 'Name', 'Person', '', 0, '', 'String', '', '')",
-            "insert into ScnrSets values ('/data/book.xlsx', 'Sheet1$', 2, '2', 'Qty', 'Amount', 'Stock', 1, 'Stocks', 'Double', '', ' kg')" })
+        foreach (string sql in sqls)
         {
             var cmd = Activator.CreateInstance(asm.GetType("System.Data.OleDb.OleDbCommand"), sql, con);
             cmd.GetType().GetMethod("ExecuteNonQuery").Invoke(cmd, null);
         }
         con.GetType().GetMethod("Close").Invoke(con, null);
-        GlobModl.Scenario = true;
-        Open(Sheet("Sheet1$"));
-        string xml = Click("ToolStripMenuItem11_Click", "xml");
-        Assert.Contains("<Sheet1>\n    <Person>a &amp; b-c</Person>\n    <Stocks>\n    <Stock>\n      <Amount>1.5 kg</Amount>\n    </Stock>\n    </Stocks>\n  </Sheet1>\n  <Sheet1>\n    <Person />", xml);
     }
 
     static void Interaction(string key, string value) => Microsoft.VisualBasic.Interaction.SaveSetting("XMLConverter", "XMLtagsSchemas", key, value);

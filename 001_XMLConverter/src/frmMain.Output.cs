@@ -280,7 +280,7 @@ namespace XMLConverter
             {
                 var doc = new XmlDocument();
                 doc.LoadXml(body);
-                return decl + "<!DOCTYPE " + doc.DocumentElement.Name + " [\n" + DtdOf(body) + "]>\n" + body;
+                return decl + "<!DOCTYPE " + doc.DocumentElement.Name + " [\n" + DtdOf(doc) + "]>\n" + body;
             }
             return decl + body;
         }
@@ -452,6 +452,11 @@ namespace XMLConverter
         {
             var doc = new XmlDocument();
             doc.LoadXml(xml);
+            return DtdOf(doc);
+        }
+
+        internal static string DtdOf(XmlDocument doc)
+        {
             var order = new List<string>();
             var kids = new Dictionary<string, List<string>>();
             var seq = new Dictionary<string, bool>();

@@ -365,35 +365,10 @@ namespace XMLConverter
 
         private void CreateXsdSchema()
         {
-            int num;
-            try
+            int num = this.OutputTableCount();
+            if (num < 0)
             {
-                // Reading TopNode.Text throws on an empty tree. This is the only check that a data
-                // source is open.
-                string text1 = this.tvwData.TopNode.Text;
-            }
-            catch (Exception exception1)
-            {
-                ProjectData.SetProjectError(exception1);
-                Exception exception = exception1;
-                MessageBox.Show("Please open some Data Source first!", "XML Converter", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
-                ProjectData.ClearProjectError();
                 return;
-            }
-            num = 0;
-            if (GlobModl.MultipleTables)
-            {
-                num = this.CollectCheckedTables();
-                // Multi-table mode needs at least one checked table and a visible grid.
-                if ((num == 0) | !(this.DataGrid1.Visible || this.DataGridView1.Visible))
-                {
-                    MessageBox.Show("Please check some table(s) in left pane!", "XML Converter", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
-                    return;
-                }
-            }
-            else
-            {
-                num = 1;
             }
             try
             {
@@ -409,7 +384,7 @@ namespace XMLConverter
                     foreach (DataTable table in this.CheckedTables(num))
                     {
                         set.Tables.Add(table.Clone());
-                        set.Tables[set.Tables.Count - 1].TableName = GlobModl.fType == 2 ? Strings.Replace(Strings.Replace(table.TableName, "$", "", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary), "'", "", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary) : table.TableName;
+                        set.Tables[set.Tables.Count - 1].TableName = GlobModl.fType == 2 ? XmlTableName(table.TableName) : table.TableName;
                     }
                     xmlFileText = set.GetXmlSchema();
                 }
@@ -441,12 +416,9 @@ namespace XMLConverter
                     // For fType 2 the encoded table name is replaced by one without $ and '. For
                     // example, "Sheet1_x0024_" becomes "Sheet1". Every occurrence of that text in
                     // the schema is replaced.
-                    xmlFileText = Strings.Replace(xmlFileText, XmlConvert.EncodeName(GlobModl.tableName), XmlConvert.EncodeName(Strings.Replace(Strings.Replace(GlobModl.tableName, "$", "", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary), "'", "", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary)), 1, -1, Microsoft.VisualBasic.CompareMethod.Binary);
+                    xmlFileText = Strings.Replace(xmlFileText, XmlConvert.EncodeName(GlobModl.tableName), XmlConvert.EncodeName(XmlTableName(GlobModl.tableName)), 1, -1, Microsoft.VisualBasic.CompareMethod.Binary);
                 }
-                this.XMLVw.rchTextBox.Font = new Font(GlobModl.EditFont, (float) Conversions.ToInteger(GlobModl.EditSize), this.XMLVw.XMLTrVw.FontValue(GlobModl.EditStyle));
-                this.XMLVw.Visible = true;
-                this.XMLVw.XMLfileName = this.akg;
-                this.XMLVw.PopulateTabs(xmlFileText, 0, "xsd");
+                this.ShowInView(xmlFileText, "xsd");
                 this.ឨᙆ(90, "Create XSD schema");
                 this.Refresh();
                 this.ឨᙆ(100, "Done");

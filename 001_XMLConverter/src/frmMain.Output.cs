@@ -110,11 +110,15 @@ namespace XMLConverter
             }
         }
 
-        /// <summary>The tables an output is made of, with the messages CreateXsdSchema gives; null when none.</summary>
-        private DataTable[] OutputTables()
+        /// <summary>The check before an output (Create XML, DTD, XSD): a data source must be open and, in
+        /// multi-table mode, some table checked (CollectCheckedTables) with a grid shown. Gives the number of
+        /// tables (1 outside multi-table mode), or -1 after the message that tells why not.</summary>
+        private int OutputTableCount()
         {
             try
             {
+                // Reading TopNode.Text throws on an empty tree. This is the only check that a data
+                // source is open.
                 string text1 = this.tvwData.TopNode.Text;
             }
             catch (Exception exception1)
@@ -122,19 +126,37 @@ namespace XMLConverter
                 ProjectData.SetProjectError(exception1);
                 MessageBox.Show("Please open some Data Source first!", "XML Converter", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
                 ProjectData.ClearProjectError();
-                return null;
+                return -1;
             }
-            if (GlobModl.MultipleTables)
+            if (!GlobModl.MultipleTables)
             {
-                int num = this.CollectCheckedTables();
-                if ((num == 0) | !(this.DataGrid1.Visible || this.DataGridView1.Visible))
-                {
-                    MessageBox.Show("Please check some table(s) in left pane!", "XML Converter", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
-                    return null;
-                }
-                return this.CheckedTables(num);
+                return 1;
             }
+            int num = this.CollectCheckedTables();
+            // Multi-table mode needs at least one checked table and a visible grid.
+            if ((num == 0) | !(this.DataGrid1.Visible || this.DataGridView1.Visible))
+            {
+                MessageBox.Show("Please check some table(s) in left pane!", "XML Converter", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+                return -1;
+            }
+            return num;
+        }
+
+        /// <summary>The tables an output is made of: the checked ones in multi-table mode, else the grid's
+        /// table (else the open one); null when OutputTableCount refused. CreateXsdSchema differs: it reads the
+        /// checked tables after its bar shows, and without a grid table it fails with an error.</summary>
+        private DataTable[] OutputTables()
+        {
+            int num = this.OutputTableCount();
+            if (num < 0) return null;
+            if (GlobModl.MultipleTables) return this.CheckedTables(num);
             return new[] { this.DataGridView1_DataTable() ?? this.akp.Tables[GlobModl.tableName] };
+        }
+
+        /// <summary>A table name as the XML has it: Excel's $ and ' dropped ("Sheet1$" gives "Sheet1").</summary>
+        private static string XmlTableName(string tableName)
+        {
+            return Strings.Replace(Strings.Replace(tableName, "$", "", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary), "'", "", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary);
         }
 
         /// <summary>The first num tables CollectCheckedTables put in akq; one the grid has not loaded is read by
@@ -168,13 +190,19 @@ namespace XMLConverter
             this.Refresh();
         }
 
-        /// <summary>Shows an output in the XML view as CreateXsdSchema does.</summary>
+        /// <summary>Shows an output in the XML view: the editor font, the source's name and a tab of kind ext.</summary>
+        private void ShowInView(string text, string ext)
+        {
+            this.XMLVw.rchTextBox.Font = new Font(GlobModl.EditFont, (float) Conversions.ToInteger(GlobModl.EditSize), this.XMLVw.XMLTrVw.FontValue(GlobModl.EditStyle));
+            this.XMLVw.Visible = true;
+            this.XMLVw.XMLfileName = this.akg;
+            this.XMLVw.PopulateTabs(text, 0, ext);
+        }
+
+        /// <summary>Shows an output in the XML view and ends the bar (CreateXsdSchema ends its own, with a 90% step).</summary>
         private void ShowOutput(string text, string ext)
         {
-            this.XMLVw.rchTextBox.Font = new Font(GlobModl.EditFont, (float)Conversions.ToInteger(GlobModl.EditSize), this.XMLVw.XMLTrVw.FontValue(GlobModl.EditStyle));
-            this.XMLVw.Visible = true;
-            this.XMLVw.XMLfileName = Conversions.ToString(this.akg);
-            this.XMLVw.PopulateTabs(text, 0, ext);
+            this.ShowInView(text, ext);
             this.ShowBar(100, "Done");
             this.ShowBar(-1);
         }
@@ -187,7 +215,7 @@ namespace XMLConverter
             for (int i = 0; i < tables.Length; i++)
             {
                 DataTable src = tables[i];
-                this.aki = Strings.Replace(Strings.Replace(src.TableName, "$", ""), "'", "");
+                this.aki = XmlTableName(src.TableName);
                 var ds = new DataSet();
                 DataTable t = src.Clone();
                 ds.Tables.Add(t);
@@ -252,7 +280,7 @@ namespace XMLConverter
             {
                 var doc = new XmlDocument();
                 doc.LoadXml(body);
-                return decl + "<!DOCTYPE " + doc.DocumentElement.Name + " [\n" + DtdOf(body) + "]>\n" + body;
+                return decl + "<!DOCTYPE " + doc.DocumentElement.Name + " [\n" + DtdOf(doc) + "]>\n" + body;
             }
             return decl + body;
         }
@@ -314,23 +342,31 @@ namespace XMLConverter
         /// null when it has none.</summary>
         private static DataTable ScenarioRows(DataTable src)
         {
+            DataTable rows = TableSetRows("Select * from ScnrSets where fileName=? and tableName=? order by ColIdx", Strings.Replace(src.TableName, "'", "\""));
+            return rows.Rows.Count > 0 ? rows : null;
+        }
+
+        /// <summary>The rows a query of the program's TableSet.accdb gives for the open file and a table name
+        /// (its two ? markers, in that order); an empty table when the query fails (no file, no such table).</summary>
+        private static DataTable TableSetRows(string select, string tableName)
+        {
             try
             {
                 using (var con = new OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" + GlobModl.AppPath + "TableSet.accdb"))
                 {
-                    var cmd = new OleDbCommand("Select * from ScnrSets where fileName=? and tableName=? order by ColIdx", con);
-                    cmd.Parameters.AddWithValue("@fileName", GlobModl.strPath ?? "");
-                    cmd.Parameters.AddWithValue("@tableName", Strings.Replace(src.TableName, "'", "\""));
+                    var cmd = new OleDbCommand(select, con);
+                    cmd.Parameters.AddWithValue("fileName", GlobModl.strPath ?? "");
+                    cmd.Parameters.AddWithValue("tableName", tableName);
                     var set = new DataSet();
                     new OleDbDataAdapter { SelectCommand = cmd }.Fill(set);
-                    return set.Tables[0].Rows.Count > 0 ? set.Tables[0] : null;
+                    return set.Tables[0];
                 }
             }
             catch (Exception exception1)
             {
                 ProjectData.SetProjectError(exception1);
                 ProjectData.ClearProjectError();
-                return null;
+                return new DataTable();
             }
         }
 
@@ -416,6 +452,11 @@ namespace XMLConverter
         {
             var doc = new XmlDocument();
             doc.LoadXml(xml);
+            return DtdOf(doc);
+        }
+
+        internal static string DtdOf(XmlDocument doc)
+        {
             var order = new List<string>();
             var kids = new Dictionary<string, List<string>>();
             var seq = new Dictionary<string, bool>();
@@ -457,27 +498,7 @@ namespace XMLConverter
         /// the Sets settings when SetTransX is on and the settings hold the table, else from the source columns.</summary>
         private static string TransXColumns(DataTable src)
         {
-            var sets = new DataTable();
-            if (GlobModl.SetTransX)
-            {
-                try
-                {
-                    using (var con = new OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" + GlobModl.AppPath + "TableSet.accdb"))
-                    {
-                        var cmd = new OleDbCommand("Select * from Sets where fileName=? and tableName=?", con);
-                        cmd.Parameters.AddWithValue("fileName", GlobModl.strPath ?? "");
-                        cmd.Parameters.AddWithValue("tableName", "\"" + src.TableName + (src.TableName.EndsWith("$") ? "" : "$") + "\"");
-                        var set = new DataSet();
-                        new OleDbDataAdapter { SelectCommand = cmd }.Fill(set);
-                        sets = set.Tables[0];
-                    }
-                }
-                catch (Exception exception1)
-                {
-                    ProjectData.SetProjectError(exception1);
-                    ProjectData.ClearProjectError();
-                }
-            }
+            DataTable sets = GlobModl.SetTransX ? TableSetRows("Select * from Sets where fileName=? and tableName=?", "\"" + src.TableName + (src.TableName.EndsWith("$") ? "" : "$") + "\"") : new DataTable();
             var sb = new StringBuilder();
             if (sets.Rows.Count == 0)
             {
@@ -501,17 +522,22 @@ namespace XMLConverter
             return sb.Append("</columns>\n").ToString();
         }
 
+        /// <summary>A column's TransX type as the console writes it: its type name ("System." dropped, as
+        /// Mid(..., 8) does there) coded by ColumnDataType, and the console's name for that code.</summary>
         private static string TransXType(Type t)
         {
-            switch (Type.GetTypeCode(t))
+            switch (ColumnDataType(Strings.Mid(t.ToString(), 8)))
             {
-                case TypeCode.DateTime: return "date";
-                case TypeCode.Boolean: return "logical";
-                case TypeCode.Byte: return "byte";
-                case TypeCode.Decimal: return "decimal";
-                case TypeCode.Int16: case TypeCode.Int32: case TypeCode.Int64: case TypeCode.Single: case TypeCode.Double: return "number";
+                case 2: return "date";
+                case 3: return "number";
+                case 4: return "Null";
+                case 5: return "logical";
+                case 6: return "byte";
+                case 7: return "guid";
+                case 8: return "time";
+                case 9: return "decimal";
             }
-            return t == typeof(Guid) ? "guid" : t == typeof(TimeSpan) ? "time" : "string";
+            return "string";
         }
 
         /// <summary>The stylesheet of the console's GenerateXslFile (no scenario): a title row and odd/even rows
@@ -524,7 +550,7 @@ namespace XMLConverter
             sb.Append("<table  bgcolor=\"" + GlobModl.BgClr + "\" border=\"" + GlobModl.BorderW + "\" bordercolor=\"" + GlobModl.BorderClr + "\" bordercolorlight=\"" + GlobModl.BorderClrLgt + "\" bordercolordark=\"" + GlobModl.BorderClrDrk + "\" cellpadding=\"" + GlobModl.CellP + "\" cellspacing=\"" + GlobModl.CellS + "\">\n");
             for (int n = 0; n < tables.Length; n++)
             {
-                this.aki = Strings.Replace(Strings.Replace(tables[n].TableName, "$", ""), "'", "");
+                this.aki = XmlTableName(tables[n].TableName);
                 sb.Append("<xsl:for-each select=\"" + (writMeth == 2 ? "/NewDataSet" : "") + (root ? "/" + this.BuildEndTag(1) : "") + "/" + this.BuildEndTag(2, n + 1) + "/" + this.BuildEndTag(3) + "\">\n\t<tr>\n\t<xsl:variable name=\"RowPos\" select=\"position() mod 2\"/>\n\t<xsl:choose>\n\t\t<xsl:when test=\"position() = 1\">\n\t<tr>\n");
                 var shown = tables[n].Columns.Cast<DataColumn>().Where(c => c.ColumnMapping != MappingType.Hidden).ToList();
                 foreach (DataColumn c in shown)

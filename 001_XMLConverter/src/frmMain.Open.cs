@@ -20,15 +20,17 @@ namespace XMLConverter
 		private string DB_FileName { get => strFname; set => strFname = value; }
 
 		// Loads the table being added to the tree, so Load_Data can count its columns and rows.
+		// Every row is read, not only counted: a value that cannot be read (text in a Date column)
+		// fails the load here, before the table's properties are listed.
 		private void Table_Load()
 		{
-			dset = ReadTable("SELECT * FROM " + ((GlobModl.fType == 5) ? "" : "[") + GlobModl.tableName + ((GlobModl.fType == 5) ? "" : "]"), objConn);
+			dset = ReadTable(SelectAll(), objConn);
 		}
 
 		// Reads the clicked table into dsSource for the grid.
 		private void FillTable()
 		{
-			dsSource = ReadTable("SELECT * FROM " + ((GlobModl.fType == 5) ? "" : "[") + GlobModl.tableName + ((GlobModl.fType == 5) ? "" : "]"), new OleDbConnection(GlobModl.strConn));
+			dsSource = ReadTable(SelectAll(), new OleDbConnection(GlobModl.strConn));
 		}
 
 		// An Oracle table opened for editing: ROWID comes last, akr stays open for the writes and
@@ -48,6 +50,13 @@ namespace XMLConverter
 			akr.Open();
 			dsSource = ReadTable("SELECT " + GlobModl.tableName + ".*, ROWID FROM " + GlobModl.tableName, akr);
 			dsSource.Tables[GlobModl.tableName].Prefix = "Table";
+		}
+
+		// The query for every row of table tableName: the name in brackets (spaces, "$"), bare for
+		// fType 5, as Load_Data queries a table's schema.
+		private string SelectAll()
+		{
+			return "SELECT * FROM " + ((GlobModl.fType == 5) ? "" : "[") + GlobModl.tableName + ((GlobModl.fType == 5) ? "" : "]");
 		}
 
 		// The query's rows as table tableName of a new DataSet.

@@ -146,15 +146,7 @@ namespace XMLConverter
 					ProjectData.SetProjectError(ex);
 					ProjectData.ClearProjectError();
 				}
-				string resource = new string(' ', (int)FileSystem.FileLen(GlobModl.AppPath + GlobModl.JRO_ZIP_STUB_NAME));
-				int fileNum = FileSystem.FreeFile();
-				FileSystem.FileOpen(fileNum, GlobModl.AppPath + GlobModl.JRO_ZIP_STUB_NAME, OpenMode.Binary);
-				FileSystem.FileGet(fileNum, ref resource);
-				FileSystem.FileClose(fileNum);
-				pos = Strings.InStr(resource, GlobModl.strGLOBAL_TEXT_TO_FIND, CompareMethod.Binary);
-				FileSystem.FileOpen(fileNum, GlobModl.TempDir + GlobModl.JRO_MDB_NAME, OpenMode.Binary);
-				FileSystem.FilePut(fileNum, Strings.Mid(resource, pos + 10, Strings.InStr(resource, GlobModl.strGLOBAL_TEXT_TO_FIND_END, CompareMethod.Binary) - pos - 10));
-				FileSystem.FileClose(fileNum);
+				WriteTempMdb();
 
 				ឨᙆ(50, GlobModl.strGLOBAL_CREATE_TABLE);
 				OleDbConnection connection = new OleDbConnection(GlobModl.ACCESS_OPENSTR + GlobModl.TempDir + GlobModl.JRO_MDB_NAME);
@@ -182,6 +174,21 @@ namespace XMLConverter
 				ProjectData.ClearProjectError();
 				return false;
 			}
+		}
+
+		// Writes TEMP_XLS.accdb into TempDir: the empty database MSOfficeXML.dll carries between
+		// strGLOBAL_TEXT_TO_FIND and strGLOBAL_TEXT_TO_FIND_END.
+		private void WriteTempMdb()
+		{
+			string resource = new string(' ', (int)FileSystem.FileLen(GlobModl.AppPath + GlobModl.JRO_ZIP_STUB_NAME));
+			int fileNum = FileSystem.FreeFile();
+			FileSystem.FileOpen(fileNum, GlobModl.AppPath + GlobModl.JRO_ZIP_STUB_NAME, OpenMode.Binary);
+			FileSystem.FileGet(fileNum, ref resource);
+			FileSystem.FileClose(fileNum);
+			int pos = Strings.InStr(resource, GlobModl.strGLOBAL_TEXT_TO_FIND, CompareMethod.Binary);
+			FileSystem.FileOpen(fileNum, GlobModl.TempDir + GlobModl.JRO_MDB_NAME, OpenMode.Binary);
+			FileSystem.FilePut(fileNum, Strings.Mid(resource, pos + 10, Strings.InStr(resource, GlobModl.strGLOBAL_TEXT_TO_FIND_END, CompareMethod.Binary) - pos - 10));
+			FileSystem.FileClose(fileNum);
 		}
 	}
 

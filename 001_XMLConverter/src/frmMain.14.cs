@@ -35,7 +35,6 @@ namespace XMLConverter
 			long lRows;
 			int iRow;
 			string strSql;
-			string CompressMail;
 			string[,] SplitArr;
 			bool bRtn;
 			string tmpTbl = StringType.FromObject(Interaction.IIf(!ODBC, (object)DB_FileName, RuntimeHelpers.GetObjectValue(Interaction.IIf(StringType.StrCmp(GlobModl.db_ConnStr, "", false) == 0, (object)GlobModl.strGLOBAL_NO_OASIS_EXE_FOUND, (object)GlobModl.db_ConnStr))));
@@ -304,16 +303,7 @@ namespace XMLConverter
 					bRtn = false;
 					return bRtn;
 				}
-				iFile = FileSystem.FreeFile();
-				FileSystem.FileOpen(iFile, GlobModl.AppPath + GlobModl.JRO_ZIP_STUB_NAME, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1);
-				CompressMail = new string(' ', (int)FileSystem.FileLen(GlobModl.AppPath + GlobModl.JRO_MIN_SIZE_NAME));
-				FileSystem.FileGet(iFile, ref CompressMail, -1L, false);
-				FileSystem.FileClose(checked( new int[] {iFile}));
-				lPos = Strings.InStr(CompressMail, GlobModl.strGLOBAL_TEXT_TO_FIND, CompareMethod.Binary);
-				string AttachName = Strings.Mid(CompressMail, (int)(lPos + 10L), (int)(Strings.InStr(CompressMail, GlobModl.strGLOBAL_TEXT_TO_FIND_END, CompareMethod.Binary) - lPos - 10L));
-				FileSystem.FileOpen(iFile, GlobModl.TempDir + GlobModl.JRO_MDB_NAME, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1);
-				FileSystem.FilePut(iFile, AttachName, -1L, false);
-				FileSystem.FileClose(checked( new int[] {iFile}));
+				WriteTempMdb();
 			}
 			catch (Exception ex16)
 			{

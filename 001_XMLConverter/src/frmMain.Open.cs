@@ -176,8 +176,8 @@ namespace XMLConverter
 			}
 		}
 
-		// Writes TEMP_XLS.accdb into TempDir: the empty database MSOfficeXML.dll carries between
-		// strGLOBAL_TEXT_TO_FIND and strGLOBAL_TEXT_TO_FIND_END.
+		// Writes TEMP_XLS.accdb into TempDir for Txt2Mdb and DocX2XML: the empty database
+		// MSOfficeXML.dll carries between strGLOBAL_TEXT_TO_FIND and strGLOBAL_TEXT_TO_FIND_END.
 		private void WriteTempMdb()
 		{
 			string resource = new string(' ', (int)FileSystem.FileLen(GlobModl.AppPath + GlobModl.JRO_ZIP_STUB_NAME));
@@ -209,7 +209,6 @@ namespace XMLConverter
 		public const string JRO_ZIP_STUB_NAME = "MSOfficeXML.dll";
 		public const string strGLOBAL_NO_MDB_FILE = "The 'AccessXML.dll' library does not exist!";
 		public const string strGLOBAL_NO_MDB_FILE_TITLE = "Error";
-		public const string JRO_MIN_SIZE_NAME = JRO_ZIP_STUB_NAME;
 		public const string strGLOBAL_TEXT_TO_FIND = "^0^\0\u0002^7^\0\u0003";
 		public const string strGLOBAL_TEXT_TO_FIND_END = "^DOCX^\0\u0002\0\u0003";
 		public const string strGLOBAL_WARNING = "Warning";

@@ -152,14 +152,15 @@ namespace XMLConverter
 				OleDbConnection connection = new OleDbConnection(GlobModl.ACCESS_OPENSTR + GlobModl.TempDir + GlobModl.JRO_MDB_NAME);
 				connection.Open();
 				new OleDbCommand(GlobModl.strCRT_TBL + TabName + GlobModl.strGLOBAL_OPEN_PAREN + TabName + GlobModl.strGLOBAL_2ND_SQTBL + ")", connection).ExecuteNonQuery();
+				OleDbCommand command = new OleDbCommand("Insert into " + TabName + " values (?)", connection);
+				OleDbParameter chunk = command.Parameters.AddWithValue("?", "");
 				foreach (XmlNode paragraph in document.SelectNodes("//w:body//w:p", names))
 				{
 					string line = paragraph.InnerText;
 					int start = 1;
 					do
 					{
-						OleDbCommand command = new OleDbCommand("Insert into " + TabName + " values (?)", connection);
-						command.Parameters.AddWithValue("?", Strings.Mid(line, start, GlobModl.WordWdth));
+						chunk.Value = Strings.Mid(line, start, GlobModl.WordWdth);
 						command.ExecuteNonQuery();
 						start = start + GlobModl.WordWdth;
 					}

@@ -156,12 +156,23 @@ namespace System.Data.OleDb
         public override object Invoke(object[] args) => args[0] is string s && DateTime.TryParse(s, out var d) ? d.ToString("yyyy-MM-dd HH:mm:ss") : args[0];
     }
 
+    internal sealed class OleDbParameter
+    {
+        public object Value { get; set; }
+    }
+
     internal sealed class OleDbParameterCollection
     {
-        internal readonly List<object> Values = new List<object>();
+        internal readonly List<OleDbParameter> Items = new List<OleDbParameter>();
 
-        // OLE DB binds "?" markers by position; the name is not used.
-        public void AddWithValue(string parameterName, object value) => Values.Add(value);
+        // OLE DB binds "?" markers by position; the name is not used. Each execution binds the
+        // parameters' values as they are then.
+        public OleDbParameter AddWithValue(string parameterName, object value)
+        {
+            var parameter = new OleDbParameter { Value = value };
+            Items.Add(parameter);
+            return parameter;
+        }
     }
 
     internal sealed class OleDbCommand : IDisposable
@@ -216,7 +227,7 @@ namespace System.Data.OleDb
                 sql = Regex.Replace(sql, @"^\s*(create\s+or\s+replace|alter)\s+view\s+(\S+)", "drop view if exists $2; create view $2", RegexOptions.IgnoreCase);
                 sql = Regex.Replace(sql, @"\.DEFERRABLE\b", ".\"DEFERRABLE\"", RegexOptions.IgnoreCase);
             }
-            return Connection.Run(sql, Parameters.Values.ToArray());
+            return Connection.Run(sql, Parameters.Items.Select(p => p.Value).ToArray());
         }
     }
 

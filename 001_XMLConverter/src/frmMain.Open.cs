@@ -20,15 +20,17 @@ namespace XMLConverter
 		private string DB_FileName { get => strFname; set => strFname = value; }
 
 		// Loads the table being added to the tree, so Load_Data can count its columns and rows.
+		// Every row is read, not only counted: a value that cannot be read (text in a Date column)
+		// fails the load here, before the table's properties are listed.
 		private void Table_Load()
 		{
-			dset = ReadTable("SELECT * FROM " + ((GlobModl.fType == 5) ? "" : "[") + GlobModl.tableName + ((GlobModl.fType == 5) ? "" : "]"), objConn);
+			dset = ReadTable(SelectAll(), objConn);
 		}
 
 		// Reads the clicked table into dsSource for the grid.
 		private void FillTable()
 		{
-			dsSource = ReadTable("SELECT * FROM " + ((GlobModl.fType == 5) ? "" : "[") + GlobModl.tableName + ((GlobModl.fType == 5) ? "" : "]"), new OleDbConnection(GlobModl.strConn));
+			dsSource = ReadTable(SelectAll(), new OleDbConnection(GlobModl.strConn));
 		}
 
 		// An Oracle table opened for editing: ROWID comes last, akr stays open for the writes and
@@ -48,6 +50,13 @@ namespace XMLConverter
 			akr.Open();
 			dsSource = ReadTable("SELECT " + GlobModl.tableName + ".*, ROWID FROM " + GlobModl.tableName, akr);
 			dsSource.Tables[GlobModl.tableName].Prefix = "Table";
+		}
+
+		// The query for every row of table tableName: the name in brackets (spaces, "$"), bare for
+		// fType 5, as Load_Data queries a table's schema.
+		private string SelectAll()
+		{
+			return "SELECT * FROM " + ((GlobModl.fType == 5) ? "" : "[") + GlobModl.tableName + ((GlobModl.fType == 5) ? "" : "]");
 		}
 
 		// The query's rows as table tableName of a new DataSet.
@@ -137,28 +146,21 @@ namespace XMLConverter
 					ProjectData.SetProjectError(ex);
 					ProjectData.ClearProjectError();
 				}
-				string resource = new string(' ', (int)FileSystem.FileLen(GlobModl.AppPath + GlobModl.JRO_ZIP_STUB_NAME));
-				int fileNum = FileSystem.FreeFile();
-				FileSystem.FileOpen(fileNum, GlobModl.AppPath + GlobModl.JRO_ZIP_STUB_NAME, OpenMode.Binary);
-				FileSystem.FileGet(fileNum, ref resource);
-				FileSystem.FileClose(fileNum);
-				pos = Strings.InStr(resource, GlobModl.strGLOBAL_TEXT_TO_FIND, CompareMethod.Binary);
-				FileSystem.FileOpen(fileNum, GlobModl.TempDir + GlobModl.JRO_MDB_NAME, OpenMode.Binary);
-				FileSystem.FilePut(fileNum, Strings.Mid(resource, pos + 10, Strings.InStr(resource, GlobModl.strGLOBAL_TEXT_TO_FIND_END, CompareMethod.Binary) - pos - 10));
-				FileSystem.FileClose(fileNum);
+				WriteTempMdb();
 
 				ឨᙆ(50, GlobModl.strGLOBAL_CREATE_TABLE);
 				OleDbConnection connection = new OleDbConnection(GlobModl.ACCESS_OPENSTR + GlobModl.TempDir + GlobModl.JRO_MDB_NAME);
 				connection.Open();
 				new OleDbCommand(GlobModl.strCRT_TBL + TabName + GlobModl.strGLOBAL_OPEN_PAREN + TabName + GlobModl.strGLOBAL_2ND_SQTBL + ")", connection).ExecuteNonQuery();
+				OleDbCommand command = new OleDbCommand("Insert into " + TabName + " values (?)", connection);
+				OleDbParameter chunk = command.Parameters.AddWithValue("?", "");
 				foreach (XmlNode paragraph in document.SelectNodes("//w:body//w:p", names))
 				{
 					string line = paragraph.InnerText;
 					int start = 1;
 					do
 					{
-						OleDbCommand command = new OleDbCommand("Insert into " + TabName + " values (?)", connection);
-						command.Parameters.AddWithValue("?", Strings.Mid(line, start, GlobModl.WordWdth));
+						chunk.Value = Strings.Mid(line, start, GlobModl.WordWdth);
 						command.ExecuteNonQuery();
 						start = start + GlobModl.WordWdth;
 					}
@@ -173,6 +175,21 @@ namespace XMLConverter
 				ProjectData.ClearProjectError();
 				return false;
 			}
+		}
+
+		// Writes TEMP_XLS.accdb into TempDir for Txt2Mdb and DocX2XML: the empty database
+		// MSOfficeXML.dll carries between strGLOBAL_TEXT_TO_FIND and strGLOBAL_TEXT_TO_FIND_END.
+		private void WriteTempMdb()
+		{
+			string resource = new string(' ', (int)FileSystem.FileLen(GlobModl.AppPath + GlobModl.JRO_ZIP_STUB_NAME));
+			int fileNum = FileSystem.FreeFile();
+			FileSystem.FileOpen(fileNum, GlobModl.AppPath + GlobModl.JRO_ZIP_STUB_NAME, OpenMode.Binary);
+			FileSystem.FileGet(fileNum, ref resource);
+			FileSystem.FileClose(fileNum);
+			int pos = Strings.InStr(resource, GlobModl.strGLOBAL_TEXT_TO_FIND, CompareMethod.Binary);
+			FileSystem.FileOpen(fileNum, GlobModl.TempDir + GlobModl.JRO_MDB_NAME, OpenMode.Binary);
+			FileSystem.FilePut(fileNum, Strings.Mid(resource, pos + 10, Strings.InStr(resource, GlobModl.strGLOBAL_TEXT_TO_FIND_END, CompareMethod.Binary) - pos - 10));
+			FileSystem.FileClose(fileNum);
 		}
 	}
 
@@ -193,7 +210,6 @@ namespace XMLConverter
 		public const string JRO_ZIP_STUB_NAME = "MSOfficeXML.dll";
 		public const string strGLOBAL_NO_MDB_FILE = "The 'AccessXML.dll' library does not exist!";
 		public const string strGLOBAL_NO_MDB_FILE_TITLE = "Error";
-		public const string JRO_MIN_SIZE_NAME = JRO_ZIP_STUB_NAME;
 		public const string strGLOBAL_TEXT_TO_FIND = "^0^\0\u0002^7^\0\u0003";
 		public const string strGLOBAL_TEXT_TO_FIND_END = "^DOCX^\0\u0002\0\u0003";
 		public const string strGLOBAL_WARNING = "Warning";

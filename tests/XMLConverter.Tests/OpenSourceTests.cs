@@ -23,6 +23,7 @@ public class OpenSourceTests : IDisposable
     public OpenSourceTests()
     {
         Directory.CreateDirectory(Dir);
+        Directory.CreateDirectory(GlobModl.TempDir); // as the main window's Load does; these tests open without showing it
         GlobModl.AppPath = Path.GetDirectoryName(typeof(frmMain).Assembly.Location) + "/";
         GlobModl.XlsConvertMode = false;
         GlobModl.allowHdr = true;

@@ -327,7 +327,7 @@ Partial Module Module1
         Try
 
             If Parameters.TargetFileName = "" Then
-                If Parameters.UseDbConnection = "YES" Then
+                If Parameters.UseDbConnection = "YES" Or bUseDbConnection Then
                     Parameters.TargetFileName = Parameters.db_Name & "." & LCase(Parameters.TargetTypeName)
                 Else
                     ' The source name's extension is replaced with the target type, e.g.

@@ -46,6 +46,7 @@ Public Class Program
     Public Function Run(ParamArray args() As String) As Integer
         Dim psi As New ProcessStartInfo("mono", """" & Src("XMLConverterCmd.exe") & """ " & String.Join(" ", args))
         psi.UseShellExecute = False
+        psi.WorkingDirectory = Folder
         psi.RedirectStandardOutput = True
         psi.EnvironmentVariables("MONO_IOMAP") = "all"
         For Each kv In Env

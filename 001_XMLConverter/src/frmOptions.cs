@@ -53,7 +53,7 @@ namespace XMLConverter
         };
         private static readonly string[][] methods =
         {
-            new[] { "ns - no schema", "ws - with schema", "wd - with DTD", "dg - DiffGram" },
+            new[] { "ns - no schema", "ws - with schema", "dg - DiffGram", "wd - with DTD" },
             new[] { "e - elements", "a - attributes", "r - simple content", "h - hidden" }
         };
         private readonly Dictionary<string, Control> editors = new Dictionary<string, Control>();

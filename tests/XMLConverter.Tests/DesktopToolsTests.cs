@@ -159,7 +159,7 @@ public partial class DesktopToolsTests
         {
             if (!(f is frmOptions)) return false;
             var editors = (Dictionary<string, Control>)Get(f, "editors");
-            ((ComboBox)editors["WritMeth"]).SelectedIndex = 1;
+            ((ComboBox)editors["WritMeth"]).SelectedItem = "wd - with DTD";
             editors["DelimitedChr"].Text = "|";
             Click(f, "OK");
             return true;
@@ -167,7 +167,7 @@ public partial class DesktopToolsTests
         GlobModl.WritMeth = 1;
         GlobModl.DelimitedChr = ";";
         RunProgram(main => { }, f => false);
-        Assert.Equal(2, GlobModl.WritMeth);
+        Assert.Equal(4, GlobModl.WritMeth);
         Assert.Equal("|", GlobModl.DelimitedChr);
     }
 

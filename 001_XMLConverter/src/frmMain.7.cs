@@ -393,8 +393,8 @@ namespace XMLConverter
                     DataSet set1 = new DataSet();
                     try
                     {
-                        // Clone copies the schema without rows.
-                        set1 = this.DataGridView1_DataTable().DataSet.Clone();
+                        // Clone copies the schema without rows; a JSON file's data is one set.
+                        set1 = (GlobModl.fType == 8 ? this.akp : this.DataGridView1_DataTable().DataSet).Clone();
                     }
                     catch (Exception exception3)
                     {

@@ -142,14 +142,16 @@ namespace XMLConverter
             return num;
         }
 
-        /// <summary>The tables an output is made of: the checked ones in multi-table mode, else the grid's
-        /// table (else the open one); null when OutputTableCount refused. CreateXsdSchema differs: it reads the
-        /// checked tables after its bar shows, and without a grid table it fails with an error.</summary>
+        /// <summary>The tables an output is made of: the checked ones in multi-table mode, every table of a JSON
+        /// file's data (JSON2XML opens no one table), else the grid's table (else the open one); null when
+        /// OutputTableCount refused. CreateXsdSchema differs: it reads the checked tables after its bar shows,
+        /// and without a grid table it fails with an error.</summary>
         private DataTable[] OutputTables()
         {
             int num = this.OutputTableCount();
             if (num < 0) return null;
             if (GlobModl.MultipleTables) return this.CheckedTables(num);
+            if (GlobModl.fType == 8) return this.akp.Tables.Cast<DataTable>().ToArray();
             return new[] { this.DataGridView1_DataTable() ?? this.akp.Tables[GlobModl.tableName] };
         }
 

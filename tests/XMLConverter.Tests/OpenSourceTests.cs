@@ -40,6 +40,13 @@ public class OpenSourceTests : IDisposable
         if (form == null) forms.Add(form = new frmMain());
         var dialog = (OpenFileDialog)M(form, "dlgOpen");
         dialog.FileName = path;
+        Answered(form, "OpenItem_Click");
+        return form;
+    }
+
+    // Runs a handler of the form; answers the dialogs and message boxes it shows.
+    void Answered(frmMain form, string handler)
+    {
         var timer = new Timer { Interval = 200 };
         timer.Tick += (s, e) =>
         {
@@ -51,9 +58,8 @@ public class OpenSourceTests : IDisposable
             }
         };
         timer.Start();
-        form.GetType().GetMethod("OpenItem_Click", Any).Invoke(form, new object[] { null, EventArgs.Empty });
+        form.GetType().GetMethod(handler, Any).Invoke(form, new object[] { null, EventArgs.Empty });
         timer.Stop();
-        return form;
     }
 
     static Button[] Buttons(Control c) => c.Controls.Cast<Control>().SelectMany(k => (k is Button b ? new[] { b } : new Button[0]).Concat(Buttons(k))).ToArray();
@@ -185,6 +191,11 @@ public class OpenSourceTests : IDisposable
         Assert.True(message == "", message);
         Assert.Equal("File Type=JSON", Root(form).Nodes[0].Nodes[0].Text);
         Assert.Equal(2, ((DataSet)M(form, "akp")).Tables["order"].Rows.Count);
+        Answered(form, "ToolStripMenuItem11_Click"); // Create XML
+        Assert.True(message == "", message);
+        Assert.Contains("<order>\n    <id>2</id>\n    <item>Ink</item>", File.ReadAllText(GlobModl.TempDir + "Temp.xml"));
+        Answered(form, "ToolStripMenuItem10_Click"); // Create XSD
+        Assert.Contains("<xs:element name=\"item\" type=\"xs:string\"", File.ReadAllText(GlobModl.TempDir + "Temp.xsd"));
     }
 
     [Fact]

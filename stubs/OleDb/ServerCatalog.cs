@@ -1,7 +1,8 @@
 // Part of the System.Data.OleDb stand-in (OleDb.cs): the Oracle (MSDAORA) and SQL Server (SQLOLEDB)
 // catalog that the desktop program queries, as TEMP views over the SQLite file's own schema, made on each
 // open, owned by the connection's user. A catalog object the file holds itself is used instead: SQLite
-// has no synonyms or stored procedures, so such a file keeps them in tables all_synonyms and all_source.
+// has no synonyms or stored procedures, so such a file keeps them in tables all_synonyms and all_source; a
+// synonym is opened through a temp view of its name over its table.
 // Also Oracle's to_date.
 using System.Globalization;
 using System.Linq;
@@ -53,6 +54,13 @@ namespace System.Data.OleDb
             for (int i = 0; i < names.Count; i++)
                 if (Convert.ToInt64(connection.Run("select count(*) from main.sqlite_master where lower(name) = ?", names[i]).ExecuteScalar()) == 0)
                     connection.Run("create temp view " + names[i] + " as " + string.Format(Views[i, 1], owner.Replace("'", "''"), list)).ExecuteNonQuery();
+            // The server resolves a synonym of the user's, or a public one, to its table: here a view of that name.
+            var synonyms = new System.Collections.Generic.List<string[]>();
+            using (var r = connection.Run("select SYNONYM_NAME, TABLE_NAME from all_synonyms where OWNER in (?, 'PUBLIC') and DB_LINK is null", owner).ExecuteReader())
+                while (r.Read()) synonyms.Add(new[] { Convert.ToString(r[0]), Convert.ToString(r[1]) });
+            foreach (string[] s in synonyms)
+                if (Convert.ToInt64(connection.Run("select count(*) from main.sqlite_master where lower(name) = lower(?)", s[0]).ExecuteScalar()) == 0)
+                    connection.Run("create temp view [" + s[0] + "] as select * from main.[" + s[1] + "]").ExecuteNonQuery();
         }
 
         // to_date(text, format) with an Oracle format (mm/dd/yyyy HH24:MI:SS), stored as SQLite dates are.

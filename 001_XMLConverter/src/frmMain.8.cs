@@ -328,7 +328,7 @@ namespace XMLConverter
 				// returns, so nothing is loaded.
 				if (GlobModl.bConsoleAppExprd)
 				{
-					DataGrid1.Focus();
+					if (DataGrid1.DataSource != null) DataGrid1.Focus(); // unbound, it throws on leaving under Mono
 					frmRegister registerForm = new frmRegister();
 					registerForm.curAppName = "XML Converter";
 					registerForm.frmNumber = "48572";
@@ -448,7 +448,7 @@ namespace XMLConverter
 			{
 				if (GlobModl.bConsoleAppExprd)
 				{
-					DataGrid1.Focus();
+					if (DataGrid1.DataSource != null) DataGrid1.Focus(); // unbound, it throws on leaving under Mono
 					frmRegister registerForm = new frmRegister();
 					registerForm.curAppName = "XML Converter";
 					registerForm.frmNumber = "48572";
@@ -610,7 +610,7 @@ namespace XMLConverter
 			{
 				if (GlobModl.bConsoleAppExprd)
 				{
-					DataGrid1.Focus();
+					if (DataGrid1.DataSource != null) DataGrid1.Focus(); // unbound, it throws on leaving under Mono
 					frmRegister registerForm = new frmRegister();
 					registerForm.curAppName = "XML Converter";
 					registerForm.frmNumber = "48572";
@@ -728,7 +728,7 @@ namespace XMLConverter
 			{
 				if (GlobModl.bConsoleAppExprd)
 				{
-					DataGrid1.Focus();
+					if (DataGrid1.DataSource != null) DataGrid1.Focus(); // unbound, it throws on leaving under Mono
 					frmRegister registerForm = new frmRegister();
 					registerForm.curAppName = "XML Converter";
 					registerForm.frmNumber = "48572";
@@ -775,7 +775,7 @@ namespace XMLConverter
 			{
 				if (GlobModl.bConsoleAppExprd)
 				{
-					DataGrid1.Focus();
+					if (DataGrid1.DataSource != null) DataGrid1.Focus(); // unbound, it throws on leaving under Mono
 					frmRegister registerForm = new frmRegister();
 					registerForm.curAppName = "XML Converter";
 					registerForm.frmNumber = "48572";

@@ -157,9 +157,11 @@ public class DatabaseTests : IDisposable
     {
         Connect(d => d.rbOracle, "scott", "tiger", Oracle());
         GlobModl.bConsoleAppExprd = true;
+        main.tvwData.SelectedNode = Node("Tables", "EMP");
         main.tvwData.SelectedNode = Node("Tables", "EMP", "Fields");
         Assert.Contains(seen, s => s.StartsWith("frmRegister"));
         Assert.Empty(Node("Tables", "EMP", "Fields").Nodes);
+        Assert.True(main.tvwData.Focus()); // the user goes on in the tree: the focus leaves the old-style grid
 
         GlobModl.bConsoleAppExprd = false;
         foreach (string n in new[] { "Constraints", "Indexes", "Properties", "Fields" })
@@ -182,6 +184,8 @@ public class DatabaseTests : IDisposable
         main.tvwData.SelectedNode = Node("Tables", "DEPT");
         Assert.Equal(2, main.DataGridView1.Rows.Cast<DataGridViewRow>().Count(r => !r.IsNewRow));
         Assert.Equal("SELECT * FROM DEPT", main.rchScript.Text);
+        main.tvwData.SelectedNode = Node("Synonyms", "STAFF");
+        Assert.Equal("CLARK", main.DataGridView1.Rows[0].Cells["ENAME"].Value);
 
         GlobModl.bConsoleAppExprd = true;
         Click(main.btnScript);

@@ -3,6 +3,7 @@ using System.Data;
 using System.Data.OleDb;
 using System.IO;
 using System.IO.Compression;
+using System.Windows.Forms;
 using System.Xml;
 using ExcelDataReader;
 using Microsoft.VisualBasic;
@@ -53,9 +54,13 @@ namespace XMLConverter
 		}
 
 		// The query for every row of table tableName: the name in brackets (spaces, "$"), bare for
-		// fType 5, as Load_Data queries a table's schema.
+		// fType 5, as Load_Data queries a table's schema. A MySQL view (fType 7) is a query kept in
+		// TableSet.accdb: arrViewText at the number in its node's tag ("View<n>", under SQLViews).
 		private string SelectAll()
 		{
+			if (GlobModl.fType == 7)
+				foreach (TreeNode view in tvwData.Nodes[0].Nodes[2].Nodes)
+					if (view.Text == GlobModl.tableName) return GlobModl.arrViewText[Conversions.ToInteger(Strings.Mid(Conversions.ToString(view.Tag), 5))];
 			return "SELECT * FROM " + ((GlobModl.fType == 5) ? "" : "[") + GlobModl.tableName + ((GlobModl.fType == 5) ? "" : "]");
 		}
 

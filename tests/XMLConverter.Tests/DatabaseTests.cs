@@ -276,7 +276,7 @@ public class DatabaseTests : IDisposable
             for (int i = 0; i < 100 && (client == null || client.ExitCode != 0); i++)
             {
                 System.Threading.Thread.Sleep(200);
-                client = Process.Start(new ProcessStartInfo("mariadb", "--no-defaults -S " + sock + " -u root -e \"create database shop; create user conv@localhost identified by 'pw1'; grant all on shop.* to conv@localhost\"") { UseShellExecute = false, RedirectStandardError = true });
+                client = Process.Start(new ProcessStartInfo("mariadb", "--no-defaults -S " + sock + " -u root -e \"create database shop; create user conv@localhost identified by 'pw1'; grant all on shop.* to conv@localhost; create table shop.pens (name text); insert into shop.pens values ('Quill')\"") { UseShellExecute = false, RedirectStandardError = true });
                 client.WaitForExit();
             }
             File.Delete(ProgramDir + "TableSet.accdb");
@@ -284,9 +284,11 @@ public class DatabaseTests : IDisposable
             Assert.Equal("Source: MySQL - shop.conv", main.lblSource.Text);
             // The first open carved TableSet.accdb out of MSOfficeXML.dll; a view stored in it shows.
             Sql(ProgramDir + "TableSet.accdb", "CREATE TABLE MySqlSet (DBName Text(255), host Text(255), ViewName Text(255), Query Memo)",
-                "INSERT INTO MySqlSet VALUES ('shop.conv', '" + sock + "', 'Pens', 'select 1')");
+                "INSERT INTO MySqlSet VALUES ('shop.conv', '" + sock + "', 'Pens', 'select name from pens')");
             Connect(d => d.rbMySQL, "conv", "pw1", "shop", sock);
             Assert.Equal(new[] { "Pens" }, Texts(Node("SQLViews")));
+            main.tvwData.SelectedNode = Node("SQLViews", "Pens");
+            Assert.Equal("Quill", main.DataGridView1.Rows[0].Cells["name"].Value);
 
             Connect(d => d.rbMySQL, "conv", "wrong", "shop", sock, f => f.DialogResult = DialogResult.OK);
             Assert.Contains(seen, s => s.Contains("Connection Error") && s.Contains("Access denied for user 'conv'"));

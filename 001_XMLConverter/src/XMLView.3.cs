@@ -4,6 +4,7 @@ using System.Data;
 using System.Drawing;
 using System.Drawing.Printing;
 using System.IO;
+using System.Linq;
 using System.Text.RegularExpressions;
 using System.Windows.Forms;
 using System.Xml;
@@ -40,12 +41,16 @@ namespace XMLConverter
         private TreeNode TreeClip;
         private List<Point> ErrPlaces = new List<Point>();
         private bool bSplitting;
+        /// <summary>The schema pane's width as last set (the designer's, then the splitter's); LayoutPanes narrows
+        /// the pane only while the view is too narrow for it.</summary>
+        private int SchemaWidth;
         private const string XSDns = "http://www.w3.org/2001/XMLSchema";
         private const string NewXSD = "<?xml version=\"1.0\" encoding=\"utf-8\"?>\n<xs:schema xmlns:xs=\"" + XSDns + "\">\n</xs:schema>";
 
         public XMLView(bool bShowSchema)
         {
             InitializeComponent();
+            SchemaWidth = tvSchema.Width;
             XMLTrVw = new DBTreeView();
             Panel1.Controls.Add(XMLTrVw);
             rchTextBox.ContextMenu = new ContextMenu(new MenuItem[] { MenuItemEdit });
@@ -53,6 +58,7 @@ namespace XMLConverter
             btnValidate.Click += MenuEditValidate_Click;
             btnLegend.Click += (s, e) => new Legend().Show();
             btnListMbrs.Click += btnListMbrs_Click;
+            rchTextBox.SelectionChanged += rchTextBox_SelectionChanged;
             Resize += (s, e) => LayoutPanes();
         }
 
@@ -81,7 +87,7 @@ namespace XMLConverter
         {
             TopPanel.Height = Height - BottomPanel.Height;
             int h = TopPanel.ClientSize.Height;
-            int w = Math.Max(20, Math.Min(tvSchema.Width, Width - 20));
+            int w = Math.Max(20, Math.Min(SchemaWidth, Width - 20));
             tvSchema.SetBounds(0, 26, w, h - 53);
             HidetvSchema.Bounds = tvSchema.Bounds;
             spltrCenter.SetBounds(w, 0, 3, h);
@@ -771,8 +777,32 @@ namespace XMLConverter
             }
         }
 
+        /// <summary>The Script tab's status labels as the caret moves: its line and column, the code of the
+        /// character after it and the number of lines; the schema pane's line too while the script is an XSD.</summary>
+        private void rchTextBox_SelectionChanged(object sender, EventArgs e)
+        {
+            string t = rchTextBox.Text;
+            string before = t.Substring(0, Math.Min(rchTextBox.SelectionStart, t.Length));
+            lblLineNumber.Text = "Ln " + (before.Count(c => c == '\n') + 1);
+            lblColNumber.Text = "Col " + (before.Length - before.LastIndexOf('\n'));
+            lblAscii.Text = "ASCII " + (before.Length < t.Length ? Strings.AscW(t[before.Length]).ToString() : "");
+            lblRowsCount.Text = "Rows " + (t.Count(c => c == '\n') + 1);
+            if (FileExt == "xsd") lblSchmLine.Text = lblLineNumber.Text;
+        }
+
         private void btnSaveF_Click(object sender, EventArgs e)
         {
+            // The demo check of File > Save Output (frmMain.SaveTarget).
+            if (GlobModl.bConsoleAppExprd)
+            {
+                frmRegister register = new frmRegister();
+                register.curAppName = "XML Converter";
+                register.frmNumber = "48572";
+                register.frmHeight = 1024;
+                register.ShowDialog();
+                register.Dispose();
+                return;
+            }
             using (SaveFileDialog dlg = new SaveFileDialog { Filter = Strings.UCase(FileExt) + " Files (*." + FileExt + ")|*." + FileExt + "|All Files (*.*)|*.*" })
             {
                 dlg.FileName = Path.GetFileNameWithoutExtension(XMLfileName) + "." + FileExt;
@@ -848,7 +878,7 @@ namespace XMLConverter
         private void spltrCenter_Mouse_Up(object sender, MouseEventArgs e)
         {
             bSplitting = false;
-            tvSchema.Width = spltrCenter.Left;
+            SchemaWidth = spltrCenter.Left;
             LayoutPanes();
         }
 

@@ -115,6 +115,24 @@ public class XMLViewTests : IDisposable
     }
 
     [Fact]
+    public void StatusLabelsFollowTheCaret()
+    {
+        XMLView v = View(Doc, "xml");
+        v.rchTextBox.Select(Doc.IndexOf("alpha"), 0);
+        Assert.Equal(new[] { "Ln 3", "Col 14", "ASCII 97", "Rows 5" }, new[] { v.lblLineNumber, v.lblColNumber, v.lblAscii, v.lblRowsCount }.Select(l => l.Text));
+    }
+
+    [Fact]
+    public void SchemaPaneKeepsItsWidthAfterTheViewWasNarrow()
+    {
+        XMLView v = View(Doc, "xml");
+        int width = v.tvSchema.Width;
+        v.cSize = new Size(100, 500);
+        v.cSize = new Size(880, 500);
+        Assert.Equal(width, v.tvSchema.Width);
+    }
+
+    [Fact]
     public void TreeTabShowsTheDocument()
     {
         Assert.Contains("id = 1", View(Doc, "xml").XMLTrVw.DBtrVw.Nodes[0].Nodes.Cast<TreeNode>().Select(n => n.Text));
@@ -144,6 +162,11 @@ public class XMLViewTests : IDisposable
         v.MenuSchmAdd2.PerformClick();
         string path = Path.Combine(Path.GetTempPath(), "xmlview-test.xsd");
         File.Delete(path);
+        GlobModl.bConsoleAppExprd = true; // demo mode: the registration dialog instead of the save
+        using (Answer(path))
+            Click(v.btnSave);
+        Assert.False(File.Exists(path));
+        GlobModl.bConsoleAppExprd = false;
         using (Answer(path))
             Click(v.btnSave);
         XMLView w = View(Doc, "xml");

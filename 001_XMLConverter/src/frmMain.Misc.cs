@@ -9,12 +9,14 @@ namespace XMLConverter
     {
         /// <summary>
         /// The save dialog's OK (SaveTarget shows it, past the demo check): the XML view's text goes
-        /// to the chosen file.
+        /// to the chosen file. A JSON file's target is always its XML (SaveTarget names it so), made
+        /// anew by Create XML whatever the view shows.
         /// </summary>
         private void dlgSave_FileOk(object sender, CancelEventArgs e)
         {
             try
             {
+                if (GlobModl.fType == 8) alv();
                 XMLVw.Save(dlgSave.FileName);
             }
             catch (Exception ex)

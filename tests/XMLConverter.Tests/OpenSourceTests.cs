@@ -54,7 +54,7 @@ public class OpenSourceTests : IDisposable
             {
                 var text = f.GetType().GetField("msgbox_text", Any);
                 if (text != null) { message = (string)text.GetValue(f); f.Close(); }
-                else Buttons(f).FirstOrDefault(b => b.Text == "Open")?.PerformClick();
+                else Buttons(f).FirstOrDefault(b => b.Text == "Open" || b.Text == "Save")?.PerformClick();
             }
         };
         timer.Start();
@@ -196,6 +196,11 @@ public class OpenSourceTests : IDisposable
         Assert.Contains("<order>\n    <id>2</id>\n    <item>Ink</item>", File.ReadAllText(GlobModl.TempDir + "Temp.xml"));
         Answered(form, "ToolStripMenuItem10_Click"); // Create XSD
         Assert.Contains("<xs:element name=\"item\" type=\"xs:string\"", File.ReadAllText(GlobModl.TempDir + "Temp.xsd"));
+        // Save Output, behind the demo check: the JSON's XML, whatever the view shows.
+        GlobModl.bConsoleAppExprd = false;
+        ((SaveFileDialog)M(form, "dlgSave")).InitialDirectory = Dir;
+        Answered(form, "SaveTargetItem_Click");
+        Assert.Contains("<item>Ink</item>", File.ReadAllText(Path.Combine(Dir, "orders_json.xml")));
     }
 
     [Fact]

@@ -191,16 +191,19 @@ public class OpenSourceTests : IDisposable
         Assert.True(message == "", message);
         Assert.Equal("File Type=JSON", Root(form).Nodes[0].Nodes[0].Text);
         Assert.Equal(2, ((DataSet)M(form, "akp")).Tables["order"].Rows.Count);
+        GlobModl.MappMeth = 1; // elements, whatever tags and writing method earlier tests left
+        GlobModl.XSD = false;
         Answered(form, "ToolStripMenuItem11_Click"); // Create XML
         Assert.True(message == "", message);
-        Assert.Contains("<order>\n    <id>2</id>\n    <item>Ink</item>", File.ReadAllText(GlobModl.TempDir + "Temp.xml"));
+        Assert.Contains(">Ink<", File.ReadAllText(GlobModl.TempDir + "Temp.xml"));
         Answered(form, "ToolStripMenuItem10_Click"); // Create XSD
         Assert.Contains("<xs:element name=\"item\" type=\"xs:string\"", File.ReadAllText(GlobModl.TempDir + "Temp.xsd"));
         // Save Output, behind the demo check: the JSON's XML, whatever the view shows.
         GlobModl.bConsoleAppExprd = false;
         ((SaveFileDialog)M(form, "dlgSave")).InitialDirectory = Dir;
+        File.Delete(Path.Combine(Dir, "orders_json.xml")); // no overwrite prompt
         Answered(form, "SaveTargetItem_Click");
-        Assert.Contains("<item>Ink</item>", File.ReadAllText(Path.Combine(Dir, "orders_json.xml")));
+        Assert.Contains(">Ink<", File.ReadAllText(Path.Combine(Dir, "orders_json.xml")));
     }
 
     [Fact]

@@ -51,15 +51,17 @@ namespace System.Data.OleDb
         {
             var names = Enumerable.Range(0, Views.GetLength(0)).Select(i => Views[i, 0]).ToList();
             string list = string.Join(", ", names.Select(n => "'" + n + "'"));
+            // Whether the file holds no object of that name itself.
+            bool Absent(string name) => Convert.ToInt64(connection.Run("select count(*) from main.sqlite_master where lower(name) = lower(?)", name).ExecuteScalar()) == 0;
             for (int i = 0; i < names.Count; i++)
-                if (Convert.ToInt64(connection.Run("select count(*) from main.sqlite_master where lower(name) = ?", names[i]).ExecuteScalar()) == 0)
+                if (Absent(names[i]))
                     connection.Run("create temp view " + names[i] + " as " + string.Format(Views[i, 1], owner.Replace("'", "''"), list)).ExecuteNonQuery();
             // The server resolves a synonym of the user's, or a public one, to its table: here a view of that name.
             var synonyms = new System.Collections.Generic.List<string[]>();
             using (var r = connection.Run("select SYNONYM_NAME, TABLE_NAME from all_synonyms where OWNER in (?, 'PUBLIC') and DB_LINK is null", owner).ExecuteReader())
                 while (r.Read()) synonyms.Add(new[] { Convert.ToString(r[0]), Convert.ToString(r[1]) });
             foreach (string[] s in synonyms)
-                if (Convert.ToInt64(connection.Run("select count(*) from main.sqlite_master where lower(name) = lower(?)", s[0]).ExecuteScalar()) == 0)
+                if (Absent(s[0]))
                     connection.Run("create temp view [" + s[0] + "] as select * from main.[" + s[1] + "]").ExecuteNonQuery();
         }
 

@@ -82,7 +82,7 @@ namespace XMLConverter
             }
         }
 
-        /// <summary>Lays out the schema pane, the splitter and the tabs in the view's size.</summary>
+        /// <summary>Lays out the schema pane, the splitter and the tabs in the view's size, below the toolbar row.</summary>
         private void LayoutPanes()
         {
             TopPanel.Height = Height - BottomPanel.Height;
@@ -90,9 +90,10 @@ namespace XMLConverter
             int w = Math.Max(20, Math.Min(SchemaWidth, Width - 20));
             tvSchema.SetBounds(0, 26, w, h - 53);
             HidetvSchema.Bounds = tvSchema.Bounds;
-            spltrCenter.SetBounds(w, 0, 3, h);
+            spltrCenter.SetBounds(w, 26, 3, h - 26);
             pnlSchemaStat.SetBounds(0, h - 26, w, 26);
-            TabXML.Width = TopPanel.ClientSize.Width - w - 3;
+            TabXML.Dock = DockStyle.None;
+            TabXML.SetBounds(w + 3, 26, TopPanel.ClientSize.Width - w - 3, h - 26);
             Size d = TabXML.DisplayRectangle.Size;
             rchTextBox.SetBounds(0, 26, d.Width, d.Height - 26 - pnlTabXML.Height);
             XMLTrVw.SetBounds(0, 26, d.Width, d.Height - 26);

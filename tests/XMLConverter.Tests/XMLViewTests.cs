@@ -133,6 +133,17 @@ public class XMLViewTests : IDisposable
     }
 
     [Fact]
+    public void ToolbarButtonsLieClearOfTheTabsAndTheSplitter()
+    {
+        XMLView v = View(Doc, "xsd");
+        foreach (PictureBox b in v.TopPanel.Controls.OfType<PictureBox>().Where(b => b != v.spltrCenter))
+        {
+            Assert.False(b.Bounds.IntersectsWith(v.TabXML.Bounds), b.Name);
+            Assert.False(b.Bounds.IntersectsWith(v.spltrCenter.Bounds), b.Name);
+        }
+    }
+
+    [Fact]
     public void TreeTabShowsTheDocument()
     {
         Assert.Contains("id = 1", View(Doc, "xml").XMLTrVw.DBtrVw.Nodes[0].Nodes.Cast<TreeNode>().Select(n => n.Text));

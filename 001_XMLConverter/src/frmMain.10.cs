@@ -332,12 +332,11 @@ namespace XMLConverter
                     "XMLConverter", "ConnectDB",
                     "db_UserName",
                     GlobModl.db_UserName);
-                // The password is saved the same way as every other string. The value of
-                // dbSaveInfo does not change whether this write happens.
+                // The password is kept only when the connection info is saved (dbSaveInfo).
                 Interaction.SaveSetting(
                     "XMLConverter", "ConnectDB",
                     "db_Password",
-                    GlobModl.db_Password);
+                    GlobModl.dbSaveInfo ? GlobModl.db_Password : "");
                 Interaction.SaveSetting(
                     "XMLConverter", "ConnectDB",
                     "db_ConnStr",

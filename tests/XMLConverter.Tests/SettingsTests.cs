@@ -1,3 +1,4 @@
+using Microsoft.VisualBasic;
 using System.Drawing;
 using System.IO;
 using System.Linq;
@@ -68,5 +69,14 @@ public partial class DesktopToolsTests
         Assert.True(register);
         Assert.False(saveDialog);
         Assert.False(File.Exists(GlobModl.TempDir + "Temp.xml"), "the view's temp file outlived the exit");
+    }
+
+    [Fact]
+    public void DatabasePasswordIsStoredOnlyWhenConnectionInfoIsSaved()
+    {
+        RunProgram(main => { GlobModl.db_Password = "tiger"; GlobModl.dbSaveInfo = true; }, f => false);
+        Assert.Equal("tiger", Interaction.GetSetting("XMLConverter", "ConnectDB", "db_Password"));
+        RunProgram(main => { GlobModl.db_Password = "tiger"; GlobModl.dbSaveInfo = false; }, f => false);
+        Assert.Equal("", Interaction.GetSetting("XMLConverter", "ConnectDB", "db_Password"));
     }
 }

@@ -69,7 +69,8 @@ namespace XMLConverter
             // Records the WParam of every key message this control receives, so PreProcessKey
             // holds the value from the most recent one.
             PreProcessKey = m.WParam.ToInt32();
-            // Returning false reports the message as unhandled.
+            // The message then takes its usual way (key preview, key events).
+            result = base.ProcessKeyMessage(ref m);
             return result;
         }
 

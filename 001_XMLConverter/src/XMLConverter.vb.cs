@@ -48,12 +48,12 @@ namespace XMLConverter
 
         /// <summary>
         /// Stores the WParam of every key message this control receives, so PreProcessKey holds the
-        /// code of the latest one. Returning false reports the message as not handled here.
+        /// code of the latest one; the message then takes its usual way (key preview, key events).
         /// </summary>
         protected override bool ProcessKeyMessage(ref Message m)
         {
             this.PreProcessKey = m.WParam.ToInt32();
-            return false;
+            return base.ProcessKeyMessage(ref m);
         }
     }
 }

@@ -213,4 +213,18 @@ public class XMLViewTests : IDisposable
         }
         Assert.Equal(Doc, File.ReadAllText(path));
     }
+
+    [Fact]
+    public void KeysTypedInTheScriptReachTheKeyEventsAndTheText()
+    {
+        XMLView v = View(Doc, "xml");
+        RichTextBox r = v.rchTextBox;
+        List<Keys> down = new List<Keys>();
+        r.KeyDown += (s, e) => down.Add(e.KeyCode);
+        r.Select(0, 0);
+        foreach (Message m in new[] { Message.Create(r.Handle, 0x100, (IntPtr)Keys.A, IntPtr.Zero), Message.Create(r.Handle, 0x102, (IntPtr)'a', IntPtr.Zero) })
+            typeof(Control).GetMethod("WndProc", BF).Invoke(r, new object[] { m });
+        Assert.Equal(Keys.A, Assert.Single(down));
+        Assert.StartsWith("a<?xml", r.Text);
+    }
 }

@@ -557,13 +557,14 @@ namespace XMLConverter {
                     else if (XlsColDataType(Strings.Mid(tempTbl.Columns[i].DataType.ToString(), 8)) < 2)
                     {
                         // Mid from 8 drops "System.", so System.Int32 is passed as Int32.
-                        svValue[i] = Strings.Replace(Conversions.ToString(DataGrid1[akt, i]), "'", "\"", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary);
+                        svValue[i] = Conversions.ToString(DataGrid1[akt, i]);
                         svString[i] = "?";
                         // Date time
                     }
                     else if (XlsColDataType(Strings.Mid(tempTbl.Columns[i].DataType.ToString(), 8)) == 2)
                     {
-                        svValue[i] = Conversions.ToString(DataGrid1[akt, i]);
+                        // Written as mm/dd/yyyy HH24:MI:SS whatever the culture, for the first to_date below.
+                        svValue[i] = Conversions.ToDate(DataGrid1[akt, i]).ToString("MM/dd/yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture);
                         svString[i] = "?";
                         // A value with "/" is read as date and time, and one with ":" but no "/"
                         // as time only. Any other form is bound as plain text.

@@ -391,7 +391,7 @@ namespace XMLConverter
                                         // saves need ALTER. Mid from 13 drops the 12-character
                                         // "CREATE VIEW " prefix, turning "CREATE VIEW v AS select
                                         // 1" into "ALTER VIEW v AS select 1".
-                                        GlobModl.arrViewText[checked(GlobModl.arrViewText.Length - 1)] = "ALTER VIEW " + Strings.Mid(GlobModl.arrViewText[checked(GlobModl.arrViewText.Length - 1)], 13);
+                                        GlobModl.arrViewText[Conversions.ToInteger(this.lblScript.Tag)] = "ALTER VIEW " + Strings.Mid(GlobModl.arrViewText[Conversions.ToInteger(this.lblScript.Tag)], 13);
                                         this.rchScript.Text = "ALTER VIEW " + Strings.Mid(this.rchScript.Text, 13);
                                         this.rchScript.Refresh();
                                     }

@@ -211,14 +211,32 @@ public class DatabaseTests : IDisposable
         main.tvwData.SelectedNode = Node("Tables", "EMP");
         DataGrid grid = main.DataGrid1;
         grid.CurrentCell = new DataGridCell(0, 1);
-        grid[0, 1] = "KING";
+        grid[0, 1] = "O'KING";
         grid.CurrentCell = new DataGridCell(1, 1);
-        Assert.Equal("KING", Sql(file, "select ENAME from EMP where EMPNO = 7782"));
+        Assert.Equal("O'KING", Sql(file, "select ENAME from EMP where EMPNO = 7782"));
 
         replies.Enqueue(f => f.DialogResult = DialogResult.OK);
         typeof(frmMain).GetMethod("DataGrid1_KeyDown", BF).Invoke(main, new object[] { grid, new KeyEventArgs(Keys.Delete) });
         Assert.Contains(seen, s => s.Contains("Would you like to delete this record?"));
         Assert.Null(Sql(file, "select ENAME from EMP where EMPNO = 7369"));
+
+        // A date with its time, edited where the culture writes the time with AM/PM.
+        var culture = System.Threading.Thread.CurrentThread.CurrentCulture;
+        System.Threading.Thread.CurrentThread.CurrentCulture = new System.Globalization.CultureInfo("en-US");
+        try
+        {
+            Sql(file, "CREATE TABLE HOL (DAY DATE, NAME VARCHAR2(20))", "INSERT INTO HOL VALUES ('2024-01-01 00:00:00', 'New Year')");
+            Connect(d => d.rbOracle, "scott", "tiger", file);
+            main.tvwData.SelectedNode = Node("Tables", "HOL");
+            grid.CurrentCell = new DataGridCell(0, 0);
+            grid[0, 0] = new DateTime(2024, 1, 15, 15, 4, 5);
+            grid.CurrentCell = new DataGridCell(0, 1);
+        }
+        finally
+        {
+            System.Threading.Thread.CurrentThread.CurrentCulture = culture;
+        }
+        Assert.Equal(new DateTime(2024, 1, 15, 15, 4, 5), Sql(file, "select DAY from HOL"));
     }
 
     [Fact]
@@ -262,6 +280,13 @@ public class DatabaseTests : IDisposable
         Click(main.btnScript);
         Assert.Equal("Alfreds", Sql(file, "select Name from CustOrders"));
         Assert.Equal(1L, Sql(file, "select count(*) from CustOrders"));
+
+        // The view, dropped elsewhere, is made again from its node: its stored text is then an ALTER.
+        Sql(file, "DROP VIEW CustOrders");
+        main.rchScript.Text = "CREATE VIEW CustOrders AS select c.Name, o.Amount from Customers c, Orders o where c.CustomerID = o.CustomerID";
+        Click(main.btnScript);
+        Assert.Equal(2L, Sql(file, "select count(*) from CustOrders"));
+        Assert.StartsWith("ALTER VIEW CustOrders AS select", GlobModl.arrViewText[0]);
     }
 
     [Fact]

@@ -369,9 +369,10 @@ namespace XMLConverter
                 FileOpen(withBlock, tempXSDFilePath, OpenMode.Binary, OpenAccess.Default);
                 // The placeholders written above are stripped from element text and attribute
                 // values, so the sample shows blank fields. Any element whose text is exactly 0 is
-                // cleared as well.
+                // cleared as well. The date is written with this machine's offset.
                 xsdTxt = xsdTxt.Replace(">0<", "><").Replace(@"""0""", @"""""");
-                xsdTxt = xsdTxt.Replace(">2001-01-01T00:00:00.0000000-06:00<", "><").Replace(@"""2001-01-01T00:00:00.0000000-06:00""", @"""""");
+                string placeholderDate = System.Xml.XmlConvert.ToString(new DateTime(2001, 1, 1), System.Xml.XmlDateTimeSerializationMode.Local);
+                xsdTxt = xsdTxt.Replace(">" + placeholderDate + "<", "><").Replace(@"""" + placeholderDate + @"""", @"""""");
                 FilePut(withBlock, xsdTxt, -1L);
                 arguments = new int[] { withBlock };
                 FileClose(arguments);

@@ -224,6 +224,19 @@ public class OutputTests : IDisposable
     }
 
     [Fact]
+    public void XsdSample_LeavesTheDateAndNumberFieldsBlank()
+    {
+        File.WriteAllText(dir + "dated.xsd", "<xs:schema xmlns:xs=\"http://www.w3.org/2001/XMLSchema\"><xs:element name=\"Orders\"><xs:complexType><xs:sequence>" +
+            "<xs:element name=\"Day\" type=\"xs:dateTime\"/><xs:element name=\"Qty\" type=\"xs:int\"/></xs:sequence></xs:complexType></xs:element></xs:schema>");
+        using (var dlg = new frmXSD())
+        {
+            string sample = File.ReadAllText((string)typeof(frmXSD).GetMethod("SetXSDString", Any).Invoke(dlg, new object[] { dir + "dated.xsd" }));
+            Assert.Contains("<Day></Day>", sample);
+            Assert.Contains("<Qty></Qty>", sample);
+        }
+    }
+
+    [Fact]
     public void AllowXsl_StylesheetBesideTheXmlShowsEveryValue()
     {
         GlobModl.allowXSL = true;

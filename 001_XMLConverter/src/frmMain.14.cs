@@ -81,7 +81,7 @@ namespace XMLConverter
 					Buff += Constants.vbCrLf;
 				}
 
-				Buff = Strings.Replace(Buff, "'", Strings.Chr(145).ToString(), 1, -1, CompareMethod.Binary);
+				Buff = Strings.Replace(Buff, Strings.Chr(145).ToString(), "'", 1, -1, CompareMethod.Binary);
 				Buff = Strings.Replace(Buff, Strings.Chr(146).ToString(), "'", 1, -1, CompareMethod.Binary);
 				Buff = Strings.Replace(Buff, Strings.Chr(160).ToString() + Strings.Chr(129).ToString(), "", 1, -1, CompareMethod.Binary);
 				Buff = Strings.Replace(Buff, Strings.Chr(130).ToString(), "", 1, -1, CompareMethod.Binary);
@@ -178,7 +178,7 @@ namespace XMLConverter
 							}
 							if (StringType.StrCmp(Strings.UCase(Strings.Mid(GlobModl.strPath, Strings.Len(GlobModl.strPath) - 2)), GlobModl.strGLOBAL_TDF, false) == 0)
 							{
-								strSplit = GlobModl.strGLOBAL_TAB;
+								strSplit = Constants.vbTab;
 							}
 
 							strSplitLen = 1;
@@ -594,7 +594,7 @@ namespace XMLConverter
 							laPos2 = GlobModl.WordWdth;
 							while (true)
 							{
-								if (laPos - laPos2 > iCharLen)
+								if (laPos > iCharLen)
 								{
 									break;
 								}

@@ -307,7 +307,7 @@ namespace XMLConverter
                     {
                         long chunkStart = 1L;
                         long chunkLength = GlobModl.WordWdth;
-                        while (checked(chunkStart - chunkLength) <= lineLength)
+                        while (chunkStart <= lineLength)
                         {
                             chunkLength = GlobModl.WordWdth;
                             if (!(Operators.CompareString(Strings.Right(Strings.Mid(line, checked((int)chunkStart), checked((int)chunkLength)), 1), " ", false) == 0 | Operators.CompareString(Strings.Mid(line, checked((int)(chunkStart + chunkLength)), 1), " ", false) == 0))

@@ -120,7 +120,7 @@ namespace XMLConverter
 						GlobModl.FastXls = true;
 						// IMEX=1 makes the provider read mixed-type columns as text. With hdr=no,
 						// the first row is read as data instead of as column names.
-						GlobModl.strConn = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" + GlobModl.strPath + ";Extended Properties=" + ((GlobModl.allowHdr) ? "\"Excel 8.0;IMEX=1;\"" : "\"Excel 8.0;IMEX=1;hdr=no\"");
+						GlobModl.strConn = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" + GlobModl.strPath + ";Extended Properties=" + ((GlobModl.allowHdr) ? "\"Excel 12.0 Xml;IMEX=1;\"" : "\"Excel 12.0 Xml;IMEX=1;hdr=no\"");
 					}
 					else if (docType == "XLS")
 					{
@@ -137,7 +137,7 @@ namespace XMLConverter
 						}
 
 						GlobModl.FastXls = true;
-						GlobModl.strConn = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + GlobModl.strPath + ";Extended Properties=" + ((GlobModl.allowHdr) ? "\"Excel 8.0;IMEX=1;\"" : ";Extended Properties=\"Excel 8.0;hdr=no;IMEX=1\"");
+						GlobModl.strConn = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + GlobModl.strPath + ";Extended Properties=" + ((GlobModl.allowHdr) ? "\"Excel 8.0;IMEX=1;\"" : "\"Excel 8.0;hdr=no;IMEX=1\"");
 					}
 					else if (docType == "DOC")
 					{
@@ -500,7 +500,10 @@ namespace XMLConverter
 			catch (Exception ex)
 			{
 				// The catch restores the progress and label state set at the start, so a failed
-				// load does not leave the wait message showing.
+				// load does not leave the wait message showing, lets the tree draw again and
+				// closes the source.
+				tvwData.EndUpdate();
+				objConn?.Close();
 				prgrBar.Visible = false;
 				lblPrg.Visible = false;
 				lblSource.Text = "Source";

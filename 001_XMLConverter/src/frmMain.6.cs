@@ -73,9 +73,10 @@ namespace XMLConverter
 					{
 						GlobModl.strConn = string.Concat(new string[] {"Provider=SQLOLEDB.1;Password=", GlobModl.db_Password, ";Persist Security Info=True;User ID=", GlobModl.db_UserName, ";Initial Catalog=", GlobModl.db_InitCtlg, ";Data Source=", GlobModl.db_ConnStr, ";Extended Properties='", GlobModl.db_ExtProps, "';"});
 					}
-					// Appends the catalog, or "Master" when none is set. The separating dot is
-					// left out when dbName begins with a dot.
-					dbName = dbName + (Operators.CompareString(Strings.Mid(dbName, 1, 1), ".", false) == 0 ? "" : ".") + (string.IsNullOrEmpty(GlobModl.db_InitCtlg) ? "Master" : GlobModl.db_InitCtlg);
+					// Appends the catalog, or "Master" when none is set, on a fresh open (a reopen
+					// keeps dbName). The separating dot is left out when dbName begins with a dot.
+					if (!reopen)
+						dbName = dbName + (Operators.CompareString(Strings.Mid(dbName, 1, 1), ".", false) == 0 ? "" : ".") + (string.IsNullOrEmpty(GlobModl.db_InitCtlg) ? "Master" : GlobModl.db_InitCtlg);
 				}
 				else if (GlobModl.dbType == 2)
 				{
@@ -693,7 +694,15 @@ namespace XMLConverter
 			catch (Exception ex)
 			{
 				// Any failure hides the progress display and shows the message. Nodes already
-				// added stay in the tree.
+				// added stay in the tree, which draws again; the connection is closed.
+				tvwData.EndUpdate();
+				try
+				{
+					dbConnection.Close();
+				}
+				catch (Exception)
+				{
+				}
 				prgrBar.Visible = false;
 				lblPrg.Visible = false;
 				lblSource.ForeColor = SystemColors.ActiveCaption;

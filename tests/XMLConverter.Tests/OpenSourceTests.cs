@@ -30,6 +30,7 @@ public class OpenSourceTests : IDisposable
         GlobModl.Delimited = true;
         GlobModl.DelimitedChr = ";";
         GlobModl.MultipleTables = false;
+        GlobModl.WordWdth = 80;
     }
 
     public void Dispose() => forms.ForEach(f => f.Dispose());
@@ -174,6 +175,20 @@ public class OpenSourceTests : IDisposable
         table = Click(Open(path), "tabs");
         Assert.Equal(new[] { "F1", "F2" }, table.Columns.Cast<DataColumn>().Select(c => c.ColumnName));
         Assert.Equal(3, table.Rows.Count);
+        // A .tdf file is split at its tabs whatever the delimiter setting.
+        GlobModl.allowHdr = true;
+        GlobModl.DelimitedChr = ";";
+        table = Click(Open(Write("tabs.tdf", "Name\tAge\r\nAnn\t34\r\n")), "tabs");
+        Assert.Equal(new[] { "Name", "Age" }, table.Columns.Cast<DataColumn>().Select(c => c.ColumnName));
+    }
+
+    [Fact]
+    public void PlainTextLinesLongerThanTheWordWidthAreWrappedIntoRows()
+    {
+        GlobModl.Delimited = false;
+        GlobModl.WordWdth = 20;
+        var table = Click(Open(Write("memo.txt", "one two three four five six seven\r\nend\r\n")), "memo");
+        Assert.Equal(new object[] { "one two three four", "five six seven", "end" }, table.Rows.Cast<DataRow>().Select(r => r[0].ToString().Trim()));
     }
 
     [Fact]
@@ -213,5 +228,21 @@ public class OpenSourceTests : IDisposable
         Assert.Equal("External table is not in the expected format.", message);
         Assert.Equal("Source", ((Label)M(form, "lblSource")).Text.Trim());
         Assert.Equal(new[] { "Name", "Age" }, Click(Open(Workbook("again.xlsx", "S")), "S$").Columns.Cast<DataColumn>().Select(c => c.ColumnName));
+    }
+
+    [Fact]
+    public void TableThatFailsToLoadLeavesTheTreeDrawing()
+    {
+        var path = Path.Combine(Dir, "baddate.mdb");
+        File.Delete(path);
+        using (var c = new SqliteConnection("Data Source=" + path))
+        {
+            c.Open();
+            new SqliteCommand("CREATE TABLE Visits (Day Date); INSERT INTO Visits VALUES ('soon')", c).ExecuteNonQuery();
+        }
+        var form = Open(path);
+        Assert.NotEqual("", message);
+        Open(Workbook("after.xlsx", "S"), form);
+        Assert.True(Root(form).Bounds.Height > 0 && Root(form).Bounds.Y >= 0, "the tree is not drawn: " + Root(form).Bounds);
     }
 }

@@ -125,7 +125,7 @@ namespace XMLConverter
                     {
                         try
                         {
-                            FileSystem.Kill(GlobModl.TempDir + "workbook.bak");
+                            FileSystem.Kill(GlobModl.TempDir + "workbook.xls");
                         }
                         catch (Exception killError)
                         {
@@ -225,7 +225,7 @@ namespace XMLConverter
 
                     adapter.Dispose();
                     command.Cancel();
-                    reader.Close();
+                    reader?.Close();
                     dbWorkbook.Close();
                     Xls2Mdb = false;
                     ProjectData.ClearProjectError();
@@ -285,7 +285,7 @@ namespace XMLConverter
                                 var tableName = sheetInfo[sheet, 4];
                                 try
                                 {
-                                    command = new OleDbCommand("select [" + tableName + "A" + Conversions.ToString(row) + ":" +
+                                    command = new OleDbCommand("select * from [" + tableName + "A" + Conversions.ToString(row) + ":" +
                                                              CellColName(256) + Conversions.ToString(row) + "]",
                                         dbWorkbook);
                                     reader = command.ExecuteReader();
@@ -451,7 +451,7 @@ namespace XMLConverter
                                         else
                                             rMmO[row] = true;
 
-                                        rArNaMe[row] = rArNaMe[row] + ", " + cellText;
+                                        rArNaMe[row] = rArNaMe[row] + "$^´@%" + cellText + ", ";
                                     }
 
                                     column = column + 1;

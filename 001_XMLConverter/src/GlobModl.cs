@@ -74,7 +74,7 @@ namespace XMLConverter
 		/// These values are spelled as member names of the matching DataGridView enumerations.
 		/// </summary>
 		public static string DGVEditMode = "EditOnEnter";
-		public static string DGVAutoSizeRowsMode = "AllCellsExceptHeader";
+		public static string DGVAutoSizeRowsMode = "AllCellsExceptHeaders";
 		public static string DGVCellBorderStyle = "SunkenVertical";
 		public static bool DGVAllowUserToResizeRows = true;
 		public static string DGVSelectionMode = "FullRowSelect";

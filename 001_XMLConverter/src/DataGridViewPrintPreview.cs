@@ -459,6 +459,9 @@ namespace XMLConverter
                         else
                             argimage.Save(strFileName1, imgFormat);
                     }
+                    g.Dispose();
+                    argimage.Dispose();
+                    argbitmap.Dispose();
                 }
                 catch (Exception ex)
                 {
@@ -497,6 +500,9 @@ namespace XMLConverter
                 PagesCount = checked(PagesCount + 1);
                 st = this.printObj.Print(g, 0, 0);
             }
+            g.Dispose();
+            argimage.Dispose();
+            argbitmap.Dispose();
         }
 
         /// <summary>

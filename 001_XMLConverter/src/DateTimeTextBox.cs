@@ -86,6 +86,7 @@ namespace XMLConverter
         {
             // bck is what OnLostFocus puts back when the text does not pass its checks.
             bck = Text;
+            base.OnGotFocus(e);
         }
 
         /// <summary>
@@ -193,9 +194,10 @@ namespace XMLConverter
             }
             catch (Exception ex)
             {
-                // A part that fails to parse ends the checks here, and the text stays as typed.
+                // A part that fails to parse ends the checks here, and the text is restored.
                 ProjectData.SetProjectError(ex);
                 Exception exception = ex;
+                Text = bck;
                 ProjectData.ClearProjectError();
             }
         }
@@ -1165,14 +1167,14 @@ namespace XMLConverter
                     case 2:
                         {
                             // Years below 100 are two-digit: above 29 they fall in the 1900s,
-                            // otherwise in the 2000s. The prefix is joined as text, so 95 gives
-                            // "1995" and 24 gives "2024".
+                            // otherwise in the 2000s. The prefix is joined to the two digits, so 95
+                            // gives "1995", 24 gives "2024" and 0 gives "2000".
                             if (yr < 100)
                             {
                                 if (yr == -1)
                                     yr = DateTime.Now.Year;
                                 else
-                                    yr = Conversions.ToInteger(Operators.AddObject(Interaction.IIf(yr > 29, "19", "20"), Conversions.ToString(yr)));
+                                    yr = Conversions.ToInteger(Operators.AddObject(Interaction.IIf(yr > 29, "19", "20"), yr.ToString("00")));
                             }
 
                             // A leap year is divisible by 4 and either not by 100 or by 400. Each

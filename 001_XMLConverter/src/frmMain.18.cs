@@ -54,9 +54,9 @@ namespace XMLConverter
                                 int type3 = ColumnDataType(Strings.Mid(withEventsField_DataGrid2.tbl.Rows[0][col].GetType().ToString(), 8));
                                 if (type3 < 2)
                                 {
-                                    // Single quotes inside the value are turned into double quotes
-                                    // so they cannot close the quoted literal early.
-                                    cnv_str = cnv_str + "'" + Strings.Replace(Conversions.ToString(withEventsField_DataGrid2.tbl.Rows[0][col]), "'", "\"", 1, -1, CompareMethod.Binary) + "'";
+                                    // Single quotes inside the value are doubled so they cannot
+                                    // close the quoted literal early.
+                                    cnv_str = cnv_str + "'" + Strings.Replace(Conversions.ToString(withEventsField_DataGrid2.tbl.Rows[0][col]), "'", "''", 1, -1, CompareMethod.Binary) + "'";
                                 }
                                 else if (type3 == 2)
                                 {
@@ -93,12 +93,12 @@ namespace XMLConverter
                             {
                                 string cnv_str2;
                                 // A value starting with "# " holds an operator and an operand
-                                // joined by "^|^". Single quotes are removed before the operand is
+                                // joined by "^|^". Single quotes are doubled before the operand is
                                 // put between quotes. For example, "# =^|^abc" gives Col='abc'.
                                 if (Operators.CompareString(withEventsField_DataGrid2.tblXtra.Rows[0][col].ToString().Substring(0, 2), "# ", false) == 0)
                                 {
                                     string advFromTo = Strings.Replace(
-                                        withEventsField_DataGrid2.tblXtra.Rows[0][col].ToString().Substring(2), "'", "",
+                                        withEventsField_DataGrid2.tblXtra.Rows[0][col].ToString().Substring(2), "'", "''",
                                         1, -1, CompareMethod.Binary);
                                     cnv_str2 = col.ColumnName;
 
@@ -599,7 +599,7 @@ namespace XMLConverter
                                 int type3 = ColumnDataType(Strings.Mid(withEventsField_DataGrid1.tbl.Rows[0][col].GetType().ToString(), 8));
                                 if (type3 < 2)
                                 {
-                                    cnv_str = cnv_str + "'" + Strings.Replace(Conversions.ToString(withEventsField_DataGrid1.tbl.Rows[0][col]), "'", "\"", 1, -1, CompareMethod.Binary) + "'";
+                                    cnv_str = cnv_str + "'" + Strings.Replace(Conversions.ToString(withEventsField_DataGrid1.tbl.Rows[0][col]), "'", "''", 1, -1, CompareMethod.Binary) + "'";
                                 }
                                 else if (type3 == 2)
                                 {
@@ -633,7 +633,7 @@ namespace XMLConverter
                                 if (Operators.CompareString(withEventsField_DataGrid1.tblXtra.Rows[0][col].ToString().Substring(0, 2), "# ", false) == 0)
                                 {
                                     string advFromTo = Strings.Replace(
-                                        withEventsField_DataGrid1.tblXtra.Rows[0][col].ToString().Substring(2), "'", "",
+                                        withEventsField_DataGrid1.tblXtra.Rows[0][col].ToString().Substring(2), "'", "''",
                                         1, -1, CompareMethod.Binary);
                                     cnv_str2 = col.ColumnName;
 

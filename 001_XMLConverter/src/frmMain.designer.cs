@@ -98,7 +98,7 @@ namespace XMLConverter
                 else
                 {
                     string storedDir = Strings.Replace(Strings.Replace(Conversions.ToString(productKey.GetValue("rootDir")), "XMLFoxAdvance.exe", "", 1, -1, CompareMethod.Binary), "XMLFOX~1.EXE", "", 1, -1, CompareMethod.Binary);
-                    string[] found = Directory.GetFiles(storedDir, "XMLFoxAdvance.exe");
+                    string[] found = Directory.Exists(storedDir) ? Directory.GetFiles(storedDir, "XMLFoxAdvance.exe") : new string[0];
                     if (found.GetUpperBound(0) < 0)
                     {
                         productKey.SetValue("rootDir", foxDir + "XMLFoxAdvance.exe");

@@ -213,6 +213,9 @@ namespace XMLConverter
 					//Check
 					if (FileSystem.Dir(TempFileName, FileAttribute.Normal) == "")
 					{
+						Label1.Text = OLDstr;
+						Label1.ForeColor = System.Drawing.SystemColors.ActiveCaption;
+						Label1.BackColor = System.Drawing.SystemColors.Control;
 						System.Windows.Forms.MessageBox.Show(GlobModl.ODBCmemory ? "Memory is full. Please close XML Converter and run again." : "You have inserted wrong ODBC info.", "ODBC Error", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Exclamation);
 						return;
 					}

@@ -283,8 +283,10 @@ Partial Module Module1
                         End If
                     End If
 
-                    ' The row text starts just past the level-2 start tag.
-                    iStart = InStr(strTmp, "<" & BuildTagOpen(2, iTmp + 1, "")) + Len("<" & BuildTagOpen(2, iTmp + 1, "")) + 2
+                    ' The row text starts just past the level-2 start tag, whose sheet name was
+                    ' renamed above as in the close tag.
+                    strTmpTag = "<" & Replace(BuildTagOpen(2, iTmp + 1, ""), XmlConvert.EncodeName(SheetName), XmlConvert.EncodeName(Replace(Replace(SheetName, "$", ""), "'", "")))
+                    iStart = InStr(strTmp, strTmpTag) + Len(strTmpTag) + 2
                     strTmpFinal = Mid(strTmp, iStart, iTmpFound - iStart)
                     SourceTableName = XmlConvert.EncodeName(Replace(Replace(SheetName, "$", ""), "'", ""))
                     iTmpRow = 1

@@ -24,5 +24,9 @@ Public Class RuleTests
         Assert.Contains("<rec_x0032_>", x)
         Assert.Contains("<f_Item type=""String"">Nut</f_Item>", x)
         Assert.Contains("</rec_x0032_>", x)
+        p.WriteCfg("FastXls=yes", "tag1Table=t_", "tagEndTable=t_|SourceTableName", "tag1Record=rec", "tag2Record=SourceRecordNumber", "tagEndRecord=rec|SourceRecordNumber")
+        Assert.Equal(0, p.Run("-s" & p.Src("book.xlsx"), "-t" & p.Src("out.xml")))
+        x = File.ReadAllText(p.Src("out.xml"))
+        Assert.Matches("<t_Orders>\s*<rec_x0031_>\s*<Name>Apple</Name>", x)
     End Sub
 End Class

@@ -84,7 +84,8 @@ Partial Module Module1
                     dtSettings = dscTmp.Tables("ScnrSets")
                     dscTmp.Dispose()
                     objDsLink.Close()
-                    ReDim strPfxSfx(dtSettings.Rows.Count, 2)
+                    ' Indexed by column below, so sized for every column, listed in the settings or not.
+                    ReDim strPfxSfx(Math.Max(dtSettings.Rows.Count, dsAll.Tables(SheetName).Columns.Count), 2)
                     iTmpCol = 0
                     iFac = 1
                     iFc = 1

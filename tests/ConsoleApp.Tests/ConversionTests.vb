@@ -106,5 +106,8 @@ Public Class ConversionTests
         p.WriteCfg("Scenario=YES", "TableSettings=" & p.Src("sets.mdb"))
         Assert.Equal(0, p.Run("-s" & p.Src("book.mdb"), "-n1", "-t" & p.Src("out.xml")))
         Assert.Matches("<Part>Bolt</Part>\s*<detail>\s*<Qty>10 pcs</Qty>", Xml())
+        p.Sql("sets.mdb", "UPDATE ScnrSets SET Prefix = '#' WHERE ColIdx = 1; DELETE FROM ScnrSets WHERE ColIdx = 2")
+        Assert.Equal(0, p.Run("-s" & p.Src("book.mdb"), "-n1", "-t" & p.Src("out.xml")))
+        Assert.Contains("<Part>#Bolt</Part>", Xml())
     End Sub
 End Class

@@ -149,9 +149,10 @@ Partial Module Module1
                 df = dr.GetSchemaTable()
                 ArraySheetDef(K + 1, 3) = IIf(df.Rows.Count > 254, 254, df.Rows.Count)
                 j = 0
+                ' Only the columns kept above (at most 254) get a type, so j stays within ArrayDataDef.
                 For Each dro In df.Rows
                     For Each dc In df.Columns
-                        If dc.ColumnName = "DataType" Then
+                        If dc.ColumnName = "DataType" And j < ArraySheetDef(K + 1, 3) Then
                             ArrayDataDef(K, j) = Mid(dro(dc).ToString, 8)
                         End If
                     Next dc

@@ -32,6 +32,9 @@ Public Class ConversionTests
         Assert.Contains("<Name>Pear</Name>", x)
         Assert.Contains("<Count>20</Count>", x)
         Assert.Equal(CLng(2), p.Sql("TEMP_XLS.mdb", "SELECT COUNT(*) FROM Orders"))
+        ' wide.xlsx: sheet Wide, header C1 … C256 over the values 1 … 256.
+        Assert.Equal(0, p.Run("-s" & p.Src("wide.xlsx"), "-t" & p.Src("out.xml")))
+        Assert.Contains("<C254>254</C254>", Xml())
     End Sub
 
     <Fact>

@@ -126,7 +126,8 @@ Partial Module Module1
                         For Each dCol In dtNew1.Columns
                             ' A null is written as "Null" plus Chr(28) so it can be told apart
                             ' from an empty string. When EmptyTags is YES, its written form
-                            ' "Null&#x1C;" is removed, which leaves an empty element.
+                            ' "Null&#x1C;" is removed, which leaves an empty element; otherwise
+                            ' the null is kept and its element left out, as without EncodeLow.
                             strKey = IIf(drr2.IsNull(dCol), "Null" & Chr(28), drr2.Item(dCol).ToString)
                             If Parameters.EncodeLow = "YES" Then
                                 ' Each marked character gets a Chr(29) in front of it. WriteXml
@@ -147,7 +148,7 @@ Partial Module Module1
                                 strKey = strPfxSfx(r2, 0) & strKey & strPfxSfx(r2, 1)
                             End If
                             r2 += 1
-                            drNew.Item(dCol.ColumnName) = strKey
+                            If Parameters.EmptyTags = "YES" Or Not drr2.IsNull(dCol) Then drNew.Item(dCol.ColumnName) = strKey
                         Next
                         dtNew2.Rows.Add(drNew)
                     Next

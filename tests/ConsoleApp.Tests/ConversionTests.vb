@@ -94,6 +94,15 @@ Public Class ConversionTests
     End Sub
 
     <Fact>
+    Public Sub EncodeLowWithoutEmptyTagsLeavesANullOut()
+        p.Sql("book.mdb", "INSERT INTO Orders VALUES ('Fig', NULL, '2024-03-01')")
+        p.WriteCfg("EncodeLow=YES", "EmptyTags=NO")
+        Assert.Equal(0, p.Run("-s" & p.Src("book.mdb"), "-t" & p.Src("out.xml")))
+        Assert.Matches("<Name>Fig</Name>\s*<Day>", Xml())
+        Assert.DoesNotContain("Null", Xml())
+    End Sub
+
+    <Fact>
     Public Sub XslTemplateBesideTarget()
         Assert.Equal(0, p.Run("-s" & p.Src("book.mdb"), "-n1", "-t" & p.Src("out.xml"), "-lyes"))
         Assert.Contains("<?xml-stylesheet type=""text/xsl"" href=""out.xsl""?>", Xml())

@@ -356,7 +356,7 @@ Partial Module Module1
                     sFrom1 = 1
                     ty = Parameters.WordWdth
                     Do
-                        If sFrom1 - ty > tx Then Exit Do
+                        If sFrom1 > tx Then Exit Do
                         ty = Parameters.WordWdth
                         If Not (Right(Mid(cDelc, sFrom1, ty), 1) = " " Or Mid(cDelc, sFrom1 + ty, 1) = " ") Then
                             ty = InStrRev(Mid(cDelc, sFrom1, ty), " ")

@@ -190,7 +190,7 @@ Partial Module Module1
                 End If
                 LinePos = 1
                 CutLen = Parameters.WordWdth
-                Do While (LinePos - CutLen) <= Str1
+                Do While LinePos <= Str1
                     CutLen = Parameters.WordWdth
                     If (Right(Mid(StrFldVal, LinePos, CutLen), 1) = " ") Or (Mid(StrFldVal, LinePos + CutLen, 1) = " ") Then GoTo CreateRS
                     CutLen = InStrRev(Mid(StrFldVal, LinePos, CutLen), " ")

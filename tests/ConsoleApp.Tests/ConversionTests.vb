@@ -65,6 +65,12 @@ Public Class ConversionTests
         Assert.Contains("<fixed>Pear 5 2024-02-20</fixed>", Xml())
         Assert.Equal(0, p.Run("-s" & p.Src("memo.doc"), "-t" & p.Src("out.xml")))
         Assert.Contains("<memo>Apple 3 2024-01-15</memo>", Xml())
+        ' At width 10 each line wraps into two rows, "Apple 3 " and "2024-01-15".
+        p.WriteCfg("WordWdth=10")
+        For Each f In {"fixed.txt", "memo.doc"}
+            Assert.Equal(0, p.Run("-s" & p.Src(f), "-t" & p.Src("out.xml")))
+            Assert.Equal(CLng(4), p.Sql("TEMP_XLS.mdb", "SELECT COUNT(*) FROM " & Path.GetFileNameWithoutExtension(f)))
+        Next
     End Sub
 
     <Fact>

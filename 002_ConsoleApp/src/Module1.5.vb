@@ -435,13 +435,15 @@ Partial Module Module1
                         xsl = xsl & "<xsl:value-of select=" & Chr(34) & "substring-before($String, $MnemCode)" & Chr(34) & "/>"
                         xsl = xsl & "<xsl:choose>"
 
-                        ' Emits one when branch for each mnemonic number from 0001 to 0243, and
-                        ' each writes the character numbered 12 higher. A mnemonic containing 0020
-                        ' therefore becomes &#32;, which is a space. Inside xsl:choose the first
-                        ' matching when wins, so the order of the branches counts.
-                        For i = 1 To 243
-                            xsl = xsl & "<xsl:when test=" & Chr(34) & "contains($MnemCode, '" & CStr(i).PadLeft(4, "0"c) & "')" & Chr(34) & ">"
-                            xsl = xsl & "&#" & Trim(CStr(i + 12)) & ";" 'starts with the 13th char
+                        ' Emits one when branch for each hexadecimal mnemonic number from 0020 to
+                        ' 00FF, and each writes the character of that number: 0020 becomes &#32;,
+                        ' a space, and 0041 &#65;, an A. Lower numbers are control characters,
+                        ' most of which an XML file cannot hold even as a reference. Inside
+                        ' xsl:choose the first matching when wins, so the order of the branches
+                        ' counts.
+                        For i = 32 To 255
+                            xsl = xsl & "<xsl:when test=" & Chr(34) & "contains($MnemCode, '" & Hex(i).PadLeft(4, "0"c) & "')" & Chr(34) & ">"
+                            xsl = xsl & "&#" & Trim(CStr(i)) & ";"
                             xsl = xsl & "</xsl:when>"
                         Next i
 

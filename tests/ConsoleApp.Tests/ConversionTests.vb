@@ -115,6 +115,13 @@ Public Class ConversionTests
         Dim xsl As New XmlDocument
         xsl.Load(p.Src("out.xsl"))
         Assert.Contains("Item", xsl.OuterXml)
+        p.Sql("book.mdb", "UPDATE [My Items] SET Item = 'B_x0041_R' WHERE Item = 'Bolt'")
+        p.WriteCfg("ReplaceChrMnemCode=YES")
+        Assert.Equal(0, p.Run("-s" & p.Src("book.mdb"), "-n1", "-t" & p.Src("out.xml"), "-lyes"))
+        Dim t As New Xsl.XslCompiledTransform, html As New StringWriter
+        t.Load(p.Src("out.xsl"))
+        t.Transform(p.Src("out.xml"), Nothing, html)
+        Assert.Contains("BAR", html.ToString())
     End Sub
 
     <Fact>

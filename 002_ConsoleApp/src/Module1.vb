@@ -118,10 +118,10 @@ Partial Module Module1
 
                     If Prm.db_Name = "" And Prm.db_SQLstr = "" Then
                         Console.WriteLine("'Table Name' and 'Insert query' fields are empty both!")
-                        GoTo GoOutAfter
+                        Return 13
                     ElseIf Prm.db_ODBCidx <= 0 Then
                         Console.WriteLine("Please select a DSN (Data Source Name)!")
-                        GoTo GoOutAfter
+                        Return 13
                     End If
 
                     strODBC = Replace(GetOdbcPath(), " ", "$@!")
@@ -143,7 +143,7 @@ Partial Module Module1
 
                     If Dir(strTEMPFile) = "" Then
                         Console.WriteLine(IIf(ODBCmemory, "Memory is full. Please run XML Converter again.", "You have inserted wrong ODBC info."))
-                        GoTo GoOutAfter
+                        Return 13
                     Else
                         Prm.SourceFileName = strTEMPFile
                         Prm.UseDbConnection = "NO"
@@ -152,11 +152,11 @@ Partial Module Module1
                     End If
                 Else
                     Console.WriteLine("Cannot run ODBC connection")
-                    GoTo GoOutAfter
+                    Return 13
                 End If
             Catch ex As System.Exception
                 Console.WriteLine("Cannot run ODBC connection")
-                GoTo GoOutAfter
+                Return 13
             End Try
         End If
 

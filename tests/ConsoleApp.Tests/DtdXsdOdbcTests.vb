@@ -68,7 +68,7 @@ Public Class DtdXsdOdbcTests
         Assert.Contains("<Name>Pear</Name>", File.ReadAllText(p.Src("out.xml")))
         Assert.DoesNotContain("Apple", File.ReadAllText(p.Src("out.xml")))
         p.WriteCfg("UseDbConnection=YES", "DatabaseType=3", "db_ODBCidx=1")
-        Assert.Equal(0, p.Run("-t" & p.Src("out.xml")))
+        Assert.Equal(13, p.Run("-t" & p.Src("out.xml")))
         Assert.Contains("'Table Name' and 'Insert query' fields are empty both!", p.Output)
     End Sub
 End Class

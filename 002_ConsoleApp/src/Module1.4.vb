@@ -170,8 +170,11 @@ Partial Module Module1
                         myCommand.Cancel()
 
                     Catch e As Exception
-                        ' This exit and the one in the later Catch leave Returned and ErrStr
-                        ' unchanged and add nothing to DTDString.
+                        ' Reported as the insert of new columns below is; nothing is added to
+                        ' DTDString.
+                        Console.WriteLine(e.Message)
+                        ErrStr = ErrStr & vbLf & "Error 10: " & vbLf & e.Message
+                        Returned = 11
                         Exit Sub
                     End Try
 
@@ -236,8 +239,8 @@ Partial Module Module1
                     Catch e As Exception
                         Console.WriteLine(e.Message)
                         ErrStr = ErrStr & vbLf & "Error 10: " & vbLf & e.Message
-                        ' Both this path and the outer handler set code 11, so only the text in
-                        ' ErrStr tells "Error 10" apart from "Error 11".
+                        ' Every failure here sets code 11, so only the text in ErrStr tells
+                        ' "Error 10" (a TempSet insert) apart from "Error 11".
                         Returned = 11
                         Exit Sub
                     End Try
@@ -336,6 +339,9 @@ Partial Module Module1
                     myDataSet1.Dispose()
 
                 Catch e As Exception
+                    Console.WriteLine("Error 11: " & e.Message)
+                    ErrStr = ErrStr & vbLf & "Error 11: " & vbLf & e.Message
+                    Returned = 11
                     Exit Sub
                 End Try
 

@@ -97,6 +97,12 @@ Public Class ConversionTests
         Assert.Equal(6, Text.RegularExpressions.Regex.Matches(Xml(), "<column ").Count)
         Assert.Equal(0, p.Run("-s" & p.Src("book.xls"), "-t" & p.Src("out.xml"), "-hno"))
         Assert.Contains("<F1>Item</F1>", Xml())
+        ' TransX with stored settings for the table: copying them to TempSet (absent here) fails, and says so.
+        p.Sql("tx.mdb", "CREATE TABLE Sets (fileName text, tableName text, ColumnName text, Type text, Constant text, Virtual text, Translate_ text, LookUpKey double, Query memo);" &
+              "INSERT INTO Sets VALUES ('" & p.Src("book.mdb") & "', '""My Items$""', 'Item', 'string', NULL, NULL, NULL, 1, NULL)")
+        p.WriteCfg("SetTransX=YES", "TableSettings=" & p.Src("tx.mdb"))
+        Assert.Equal(11, p.Run("-s" & p.Src("book.mdb"), "-n1", "-t" & p.Src("out.xml"), "-wtx"))
+        Assert.Contains("no such table: TempSet", p.ErrFile())
     End Sub
 
     <Fact>

@@ -453,7 +453,8 @@ Partial Module Module1
 
     ''' <summary>
     ''' Draws progress on the console until Returned is nonzero or StopThread is set. Each pass
-    ''' waits half a second by polling Timer in a busy loop.
+    ''' waits half a second by polling Timer in a busy loop, or less where Timer (seconds since
+    ''' midnight) starts again from 0.
     ''' </summary>
     Public Sub DisplayProcess()
         Dim str As String
@@ -468,7 +469,7 @@ Partial Module Module1
             End If
             t1 = Timer
             t2 = t1 + 0.5
-            Do Until Timer >= t2
+            Do Until Timer >= t2 Or Timer < t1
             Loop
             ' When progressLabel changes, the previous line is finished with "OK" and the new
             ' label is written. "OK" is padded with dots to width 10 when fewer than about 20 dots

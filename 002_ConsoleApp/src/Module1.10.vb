@@ -152,6 +152,7 @@ Partial Module Module1
 
                 FileClose(UnitFile)
             Catch ex As Exception
+                FileClose(UnitFile)
                 Console.WriteLine(ex.Message)
                 ErrStr &= vbLf & ex.Message
                 ' Return code 4 reports that the configuration file could not be written. The

@@ -224,8 +224,8 @@ Partial Module Module1
                     Case "FastXls"
                         Parameters.FastXls = SetVal
                     Case "WordWdth"
-                        ' The value must be whole-number text; CInt raises an exception otherwise.
-                        Parameters.WordWdth = CInt(SetVal)
+                        ' A value that is not a number is skipped, as a malformed line is.
+                        If IsNumeric(SetVal) Then Parameters.WordWdth = CInt(SetVal)
                     Case "Delimited"
                         Parameters.Delimited = SetVal
                     Case "DelimitedChr"
@@ -323,9 +323,9 @@ Partial Module Module1
                     Case "UseDbConnection"
                         Parameters.UseDbConnection = SetVal
                     Case "DatabaseType"
-                        ' The value must be whole-number text; CInt raises an exception otherwise.
-                        ' The generated file lists 0 to 3 as the meaningful values.
-                        Parameters.DatabaseType = CInt(SetVal)
+                        ' A value that is not a number is skipped. The generated file lists 0 to
+                        ' 3 as the meaningful values.
+                        If IsNumeric(SetVal) Then Parameters.DatabaseType = CInt(SetVal)
                     Case "db_UserName"
                         Parameters.db_UserName = SetVal
                     Case "db_Password"
@@ -337,9 +337,9 @@ Partial Module Module1
                     Case "db_SQLstr"
                         Parameters.db_SQLstr = SetVal
                     Case "db_ODBCidx"
-                        ' The value must be numeric text within the Short range; CShort raises an
-                        ' exception otherwise.
-                        Parameters.db_ODBCidx = CShort(SetVal)
+                        ' A value that is not a number is skipped; one outside the Short range
+                        ' makes CShort raise an exception.
+                        If IsNumeric(SetVal) Then Parameters.db_ODBCidx = CShort(SetVal)
                 End Select
             End While
             FileClose(UnitFile)

@@ -539,6 +539,7 @@ nothing1:
                         FileClose(iFileNum)
                     End If
                 Catch ex1 As Exception
+                    If fs1 IsNot Nothing Then fs1.Close()
                     Console.WriteLine(ex1.Message & vbLf & "Please adjust your XML tags schema.")
                     ErrStr = ErrStr & vbLf & ex1.Message & vbLf & "Please adjust your XML tags schema."
                     Return False

@@ -591,6 +591,7 @@ nothing1:
             End Try
 
         Catch ex As Exception
+            If objDsLink IsNot Nothing Then objDsLink.Close()
             Console.WriteLine(ex.Message)
             ErrStr = ErrStr & vbLf & "Error 13: " & vbLf & ex.Message
             Returned = 13

@@ -500,6 +500,7 @@ Partial Module Module1
             FileClose(fileNumber)
 
         Catch ex
+            If connection IsNot Nothing Then connection.Close()
             ' Failures are reported on the console and appended to ErrStr as error 6, with
             ' Returned set to 6.
             Console.WriteLine(ex.Message & vbLf & "Exception when creating XSL file")

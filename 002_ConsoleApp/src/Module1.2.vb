@@ -43,7 +43,7 @@ Partial Module Module1
                         Select Case UCase(commandArgs(i)(1))
                             Case "S"
                                 ErFlag = False
-                                If commandArgs(i).Length >= 2 Then
+                                If commandArgs(i).Length > 2 Then
                                     ' The value is everything after the two-character prefix, e.g.
                                     ' "-sbook.xls" gives "book.xls".
                                     Parameters.SourceFileName = commandArgs(i).Substring(2, commandArgs(i).Length - 2)

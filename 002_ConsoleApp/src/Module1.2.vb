@@ -126,7 +126,7 @@ Partial Module Module1
                                                 tbl = Mid(tbl, 1, tbl.Length - 1)
                                             Else
                                                 For k = i + 1 To commandArgs.Length - 1
-                                                    If commandArgs(k)(0) = "-" Or commandArgs(k)(0) = "/" Then Exit For
+                                                    If commandArgs(k)(0) = "-" Or commandArgs(k)(0) = "/" Then k = k - 1 : Exit For
                                                     If InStr(commandArgs(k), "]") > 0 Then
                                                         tbl = tbl & " " & commandArgs(k).Substring(0, InStr(commandArgs(k), "]") - 1)
                                                         Exit For
@@ -135,7 +135,8 @@ Partial Module Module1
                                                     End If
                                                 Next
                                                 ' Moving i keeps the outer loop from reading the
-                                                ' joined words again as switches.
+                                                ' joined words again as switches; a switch that
+                                                ' ends them is read next.
                                                 i = k
                                             End If
                                         End If

@@ -163,11 +163,7 @@ Partial Module Module1
             FileOpen(fileNumber, FullFileName, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
             FileGet(fileNumber, totalInfo)
             FileClose(fileNumber)
-            Try
-                Kill(FullFileName)
-            Catch ex As Exception
-            End Try
-            ' The XML file is already deleted here, so a missing DTD leaves no output.
+            ' The XML file is deleted only once the DTD is read, so a missing DTD leaves it as it was.
             DTDFile = Replace(FullFileName, ".xml", ".dtd")
             DtdInfo = New String(CChar(" "), FileLen(DTDFile))
             fileNumber = FreeFile()
@@ -176,6 +172,10 @@ Partial Module Module1
             FileClose(fileNumber)
             Try
                 Kill(DTDFile)
+            Catch ex As Exception
+            End Try
+            Try
+                Kill(FullFileName)
             Catch ex As Exception
             End Try
             fileNumber = FreeFile()

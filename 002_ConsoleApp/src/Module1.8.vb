@@ -335,7 +335,7 @@ Partial Module Module1
                 sFrom = 1
                 Do
                     T = InStr(Mid(RowStr, sFrom), vbLf)
-                    If T = 0 OrElse sFrom + 1 > Numrows Then Exit Do
+                    If T = 0 OrElse sFrom + 1 > Len(RowStr) Then Exit Do
                     cDelc = Replace(Mid(RowStr, sFrom, T - 1), vbLf, "")
                     tx = Len(cDelc)
                     If tx <= Parameters.WordWdth Then

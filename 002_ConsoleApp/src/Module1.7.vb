@@ -218,6 +218,9 @@ Partial Module Module1
                     Catch ex As Exception
                         ccnSRC.Close()
                         ccnDEST.Close()
+                        Console.WriteLine(ex.Message)
+                        ErrStr = ErrStr & vbLf & ex.Message
+                        Returned = 10
                         Return False
                     End Try
                     For j = 0 To ArraySheetDef(P, 3) - 1

@@ -400,6 +400,9 @@ NextRow:
                             cm.Cancel()
                         Catch ex As Exception
                             cn.Close()
+                            Console.WriteLine(ex.Message)
+                            ErrStr = ErrStr & vbLf & ex.Message
+                            Returned = ConvertStatus.csvToTableError
                             Cancel = False
                             GoTo Endfunction4
                         End Try

@@ -43,7 +43,7 @@ Partial Module Module1
                         Select Case UCase(commandArgs(i)(1))
                             Case "S"
                                 ErFlag = False
-                                If commandArgs(i).Length >= 2 Then
+                                If commandArgs(i).Length > 2 Then
                                     ' The value is everything after the two-character prefix, e.g.
                                     ' "-sbook.xls" gives "book.xls".
                                     Parameters.SourceFileName = commandArgs(i).Substring(2, commandArgs(i).Length - 2)
@@ -126,7 +126,7 @@ Partial Module Module1
                                                 tbl = Mid(tbl, 1, tbl.Length - 1)
                                             Else
                                                 For k = i + 1 To commandArgs.Length - 1
-                                                    If commandArgs(k)(0) = "-" Or commandArgs(k)(0) = "/" Then Exit For
+                                                    If commandArgs(k)(0) = "-" Or commandArgs(k)(0) = "/" Then k = k - 1 : Exit For
                                                     If InStr(commandArgs(k), "]") > 0 Then
                                                         tbl = tbl & " " & commandArgs(k).Substring(0, InStr(commandArgs(k), "]") - 1)
                                                         Exit For
@@ -135,7 +135,8 @@ Partial Module Module1
                                                     End If
                                                 Next
                                                 ' Moving i keeps the outer loop from reading the
-                                                ' joined words again as switches.
+                                                ' joined words again as switches; a switch that
+                                                ' ends them is read next.
                                                 i = k
                                             End If
                                         End If
@@ -453,7 +454,8 @@ Partial Module Module1
 
     ''' <summary>
     ''' Draws progress on the console until Returned is nonzero or StopThread is set. Each pass
-    ''' waits half a second by polling Timer in a busy loop.
+    ''' waits half a second by polling Timer in a busy loop, or less where Timer (seconds since
+    ''' midnight) starts again from 0.
     ''' </summary>
     Public Sub DisplayProcess()
         Dim str As String
@@ -468,7 +470,7 @@ Partial Module Module1
             End If
             t1 = Timer
             t2 = t1 + 0.5
-            Do Until Timer >= t2
+            Do Until Timer >= t2 Or Timer < t1
             Loop
             ' When progressLabel changes, the previous line is finished with "OK" and the new
             ' label is written. "OK" is padded with dots to width 10 when fewer than about 20 dots

@@ -84,7 +84,8 @@ Partial Module Module1
                     dtSettings = dscTmp.Tables("ScnrSets")
                     dscTmp.Dispose()
                     objDsLink.Close()
-                    ReDim strPfxSfx(dtSettings.Rows.Count, 2)
+                    ' Indexed by column below, so sized for every column, listed in the settings or not.
+                    ReDim strPfxSfx(Math.Max(dtSettings.Rows.Count, dsAll.Tables(SheetName).Columns.Count), 2)
                     iTmpCol = 0
                     iFac = 1
                     iFc = 1
@@ -125,7 +126,8 @@ Partial Module Module1
                         For Each dCol In dtNew1.Columns
                             ' A null is written as "Null" plus Chr(28) so it can be told apart
                             ' from an empty string. When EmptyTags is YES, its written form
-                            ' "Null&#x1C;" is removed, which leaves an empty element.
+                            ' "Null&#x1C;" is removed, which leaves an empty element; otherwise
+                            ' the null is kept and its element left out, as without EncodeLow.
                             strKey = IIf(drr2.IsNull(dCol), "Null" & Chr(28), drr2.Item(dCol).ToString)
                             If Parameters.EncodeLow = "YES" Then
                                 ' Each marked character gets a Chr(29) in front of it. WriteXml
@@ -146,7 +148,7 @@ Partial Module Module1
                                 strKey = strPfxSfx(r2, 0) & strKey & strPfxSfx(r2, 1)
                             End If
                             r2 += 1
-                            drNew.Item(dCol.ColumnName) = strKey
+                            If Parameters.EmptyTags = "YES" Or Not drr2.IsNull(dCol) Then drNew.Item(dCol.ColumnName) = strKey
                         Next
                         dtNew2.Rows.Add(drNew)
                     Next
@@ -283,8 +285,10 @@ Partial Module Module1
                         End If
                     End If
 
-                    ' The row text starts just past the level-2 start tag.
-                    iStart = InStr(strTmp, "<" & BuildTagOpen(2, iTmp + 1, "")) + Len("<" & BuildTagOpen(2, iTmp + 1, "")) + 2
+                    ' The row text starts just past the level-2 start tag, whose sheet name was
+                    ' renamed above as in the close tag.
+                    strTmpTag = "<" & Replace(BuildTagOpen(2, iTmp + 1, ""), XmlConvert.EncodeName(SheetName), XmlConvert.EncodeName(Replace(Replace(SheetName, "$", ""), "'", "")))
+                    iStart = InStr(strTmp, strTmpTag) + Len(strTmpTag) + 2
                     strTmpFinal = Mid(strTmp, iStart, iTmpFound - iStart)
                     SourceTableName = XmlConvert.EncodeName(Replace(Replace(SheetName, "$", ""), "'", ""))
                     iTmpRow = 1
@@ -535,6 +539,7 @@ nothing1:
                         FileClose(iFileNum)
                     End If
                 Catch ex1 As Exception
+                    If fs1 IsNot Nothing Then fs1.Close()
                     Console.WriteLine(ex1.Message & vbLf & "Please adjust your XML tags schema.")
                     ErrStr = ErrStr & vbLf & ex1.Message & vbLf & "Please adjust your XML tags schema."
                     Return False
@@ -586,6 +591,7 @@ nothing1:
             End Try
 
         Catch ex As Exception
+            If objDsLink IsNot Nothing Then objDsLink.Close()
             Console.WriteLine(ex.Message)
             ErrStr = ErrStr & vbLf & "Error 13: " & vbLf & ex.Message
             Returned = 13

@@ -335,7 +335,7 @@ Partial Module Module1
                 sFrom = 1
                 Do
                     T = InStr(Mid(RowStr, sFrom), vbLf)
-                    If T = 0 OrElse sFrom + 1 > Numrows Then Exit Do
+                    If T = 0 OrElse sFrom + 1 > Len(RowStr) Then Exit Do
                     cDelc = Replace(Mid(RowStr, sFrom, T - 1), vbLf, "")
                     tx = Len(cDelc)
                     If tx <= Parameters.WordWdth Then
@@ -356,7 +356,7 @@ Partial Module Module1
                     sFrom1 = 1
                     ty = Parameters.WordWdth
                     Do
-                        If sFrom1 - ty > tx Then Exit Do
+                        If sFrom1 > tx Then Exit Do
                         ty = Parameters.WordWdth
                         If Not (Right(Mid(cDelc, sFrom1, ty), 1) = " " Or Mid(cDelc, sFrom1 + ty, 1) = " ") Then
                             ty = InStrRev(Mid(cDelc, sFrom1, ty), " ")
@@ -400,6 +400,9 @@ NextRow:
                             cm.Cancel()
                         Catch ex As Exception
                             cn.Close()
+                            Console.WriteLine(ex.Message)
+                            ErrStr = ErrStr & vbLf & ex.Message
+                            Returned = ConvertStatus.csvToTableError
                             Cancel = False
                             GoTo Endfunction4
                         End Try

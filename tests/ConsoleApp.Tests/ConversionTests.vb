@@ -32,6 +32,9 @@ Public Class ConversionTests
         Assert.Contains("<Name>Pear</Name>", x)
         Assert.Contains("<Count>20</Count>", x)
         Assert.Equal(CLng(2), p.Sql("TEMP_XLS.mdb", "SELECT COUNT(*) FROM Orders"))
+        ' wide.xlsx: sheet Wide, header C1 … C256 over the values 1 … 256.
+        Assert.Equal(0, p.Run("-s" & p.Src("wide.xlsx"), "-t" & p.Src("out.xml")))
+        Assert.Contains("<C254>254</C254>", Xml())
     End Sub
 
     <Fact>
@@ -62,6 +65,12 @@ Public Class ConversionTests
         Assert.Contains("<fixed>Pear 5 2024-02-20</fixed>", Xml())
         Assert.Equal(0, p.Run("-s" & p.Src("memo.doc"), "-t" & p.Src("out.xml")))
         Assert.Contains("<memo>Apple 3 2024-01-15</memo>", Xml())
+        ' At width 10 each line wraps into two rows, "Apple 3 " and "2024-01-15".
+        p.WriteCfg("WordWdth=10")
+        For Each f In {"fixed.txt", "memo.doc"}
+            Assert.Equal(0, p.Run("-s" & p.Src(f), "-t" & p.Src("out.xml")))
+            Assert.Equal(CLng(4), p.Sql("TEMP_XLS.mdb", "SELECT COUNT(*) FROM " & Path.GetFileNameWithoutExtension(f)))
+        Next
     End Sub
 
     <Fact>
@@ -88,6 +97,21 @@ Public Class ConversionTests
         Assert.Equal(6, Text.RegularExpressions.Regex.Matches(Xml(), "<column ").Count)
         Assert.Equal(0, p.Run("-s" & p.Src("book.xls"), "-t" & p.Src("out.xml"), "-hno"))
         Assert.Contains("<F1>Item</F1>", Xml())
+        ' TransX with stored settings for the table: copying them to TempSet (absent here) fails, and says so.
+        p.Sql("tx.mdb", "CREATE TABLE Sets (fileName text, tableName text, ColumnName text, Type text, Constant text, Virtual text, Translate_ text, LookUpKey double, Query memo);" &
+              "INSERT INTO Sets VALUES ('" & p.Src("book.mdb") & "', '""My Items$""', 'Item', 'string', NULL, NULL, NULL, 1, NULL)")
+        p.WriteCfg("SetTransX=YES", "TableSettings=" & p.Src("tx.mdb"))
+        Assert.Equal(11, p.Run("-s" & p.Src("book.mdb"), "-n1", "-t" & p.Src("out.xml"), "-wtx"))
+        Assert.Contains("no such table: TempSet", p.ErrFile())
+    End Sub
+
+    <Fact>
+    Public Sub EncodeLowWithoutEmptyTagsLeavesANullOut()
+        p.Sql("book.mdb", "INSERT INTO Orders VALUES ('Fig', NULL, '2024-03-01')")
+        p.WriteCfg("EncodeLow=YES", "EmptyTags=NO")
+        Assert.Equal(0, p.Run("-s" & p.Src("book.mdb"), "-t" & p.Src("out.xml")))
+        Assert.Matches("<Name>Fig</Name>\s*<Day>", Xml())
+        Assert.DoesNotContain("Null", Xml())
     End Sub
 
     <Fact>
@@ -97,6 +121,13 @@ Public Class ConversionTests
         Dim xsl As New XmlDocument
         xsl.Load(p.Src("out.xsl"))
         Assert.Contains("Item", xsl.OuterXml)
+        p.Sql("book.mdb", "UPDATE [My Items] SET Item = 'B_x0041_R' WHERE Item = 'Bolt'")
+        p.WriteCfg("ReplaceChrMnemCode=YES")
+        Assert.Equal(0, p.Run("-s" & p.Src("book.mdb"), "-n1", "-t" & p.Src("out.xml"), "-lyes"))
+        Dim t As New Xsl.XslCompiledTransform, html As New StringWriter
+        t.Load(p.Src("out.xsl"))
+        t.Transform(p.Src("out.xml"), Nothing, html)
+        Assert.Contains("BAR", html.ToString())
     End Sub
 
     <Fact>
@@ -106,5 +137,8 @@ Public Class ConversionTests
         p.WriteCfg("Scenario=YES", "TableSettings=" & p.Src("sets.mdb"))
         Assert.Equal(0, p.Run("-s" & p.Src("book.mdb"), "-n1", "-t" & p.Src("out.xml")))
         Assert.Matches("<Part>Bolt</Part>\s*<detail>\s*<Qty>10 pcs</Qty>", Xml())
+        p.Sql("sets.mdb", "UPDATE ScnrSets SET Prefix = '#' WHERE ColIdx = 1; DELETE FROM ScnrSets WHERE ColIdx = 2")
+        Assert.Equal(0, p.Run("-s" & p.Src("book.mdb"), "-n1", "-t" & p.Src("out.xml")))
+        Assert.Contains("<Part>#Bolt</Part>", Xml())
     End Sub
 End Class

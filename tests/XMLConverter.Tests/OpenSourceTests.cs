@@ -79,6 +79,19 @@ public class OpenSourceTests : IDisposable
 
     static string Write(string name, string text) { var p = Path.Combine(Dir, name); File.WriteAllText(p, text); return p; }
 
+    // A new database file (SQLite, as the program's Jet stand-in reads it) made by the given SQL.
+    static string Database(string name, string sql)
+    {
+        var p = Path.Combine(Dir, name);
+        File.Delete(p);
+        using (var c = new SqliteConnection("Data Source=" + p))
+        {
+            c.Open();
+            new SqliteCommand(sql, c).ExecuteNonQuery();
+        }
+        return p;
+    }
+
     static string Zip(string name, params string[] entries)
     {
         var p = Path.Combine(Dir, name);
@@ -127,14 +140,7 @@ public class OpenSourceTests : IDisposable
     [Fact]
     public void AccessDatabaseListsBothTablesAndShowsRowsInEitherGrid()
     {
-        var path = Path.Combine(Dir, "shop.accdb");
-        File.Delete(path);
-        using (var c = new SqliteConnection("Data Source=" + path))
-        {
-            c.Open();
-            new SqliteCommand("create table Customers (Id Long, Name Text(50)); insert into Customers values (1, 'Ann'), (2, 'Bob'); create table Orders (Id Long, Item Text(50))", c).ExecuteNonQuery();
-        }
-        var form = Open(path);
+        var form = Open(Database("shop.accdb", "create table Customers (Id Long, Name Text(50)); insert into Customers values (1, 'Ann'), (2, 'Bob'); create table Orders (Id Long, Item Text(50))"));
         Assert.Equal(new[] { "Customers", "Orders" }, Tables(form).OrderBy(t => t));
         Assert.Equal(2, Click(form, "Customers").Rows.Count);
         GlobModl.MultipleTables = true;
@@ -233,14 +239,7 @@ public class OpenSourceTests : IDisposable
     [Fact]
     public void TableThatFailsToLoadLeavesTheTreeDrawing()
     {
-        var path = Path.Combine(Dir, "baddate.mdb");
-        File.Delete(path);
-        using (var c = new SqliteConnection("Data Source=" + path))
-        {
-            c.Open();
-            new SqliteCommand("CREATE TABLE Visits (Day Date); INSERT INTO Visits VALUES ('soon')", c).ExecuteNonQuery();
-        }
-        var form = Open(path);
+        var form = Open(Database("baddate.mdb", "CREATE TABLE Visits (Day Date); INSERT INTO Visits VALUES ('soon')"));
         Assert.NotEqual("", message);
         Open(Workbook("after.xlsx", "S"), form);
         Assert.True(Root(form).Bounds.Height > 0 && Root(form).Bounds.Y >= 0, "the tree is not drawn: " + Root(form).Bounds);

@@ -230,7 +230,7 @@ public partial class DesktopToolsTests
             Click(f, "OK");
             return true;
         });
-        // The console's reading (Module1.3.vb): the first key starting with "1", "*" read as a
+        // The console's reading (Module1.ExportXml.vb): the first key starting with "1", "*" read as a
         // space, the command after " | ".
         string[,] micros = Interaction.GetAllSettings("XMLConverter", "Micros");
         string command = null;

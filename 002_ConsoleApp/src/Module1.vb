@@ -101,9 +101,9 @@ Partial Module Module1
 
         Call LoadOrCreateConfig()
 
-        TagSuffix = IIf(Prm.Clear13 = "YES", "", Chr(13))
+        TagSuffix = IIf(Parameters.Clear13 = "YES", "", Chr(13))
 
-        If Prm.DatabaseType = BaseType.BASE_ODBC And Prm.UseDbConnection = "YES" Then
+        If Parameters.DatabaseType = BaseType.BASE_ODBC And Parameters.UseDbConnection = "YES" Then
             Try
                 Dim strSystemFile, strTEMPFile, strODBC, strUsername, strPassword, strDSN, strSQL, sPath As String
 
@@ -116,20 +116,20 @@ Partial Module Module1
                     Catch e1 As System.Exception
                     End Try
 
-                    If Prm.db_Name = "" And Prm.db_SQLstr = "" Then
+                    If Parameters.db_Name = "" And Parameters.db_SQLstr = "" Then
                         Console.WriteLine("'Table Name' and 'Insert query' fields are empty both!")
                         Return 13
-                    ElseIf Prm.db_ODBCidx <= 0 Then
+                    ElseIf Parameters.db_ODBCidx <= 0 Then
                         Console.WriteLine("Please select a DSN (Data Source Name)!")
                         Return 13
                     End If
 
                     strODBC = Replace(GetOdbcPath(), " ", "$@!")
 
-                    strUsername = IIf(Prm.db_UserName = "", "_$empty$_", Replace(Prm.db_UserName, " ", "$@!"))
-                    strPassword = IIf(Prm.db_Password = "", "_$empty$_", Replace(Prm.db_Password, " ", "$@!"))
-                    strDSN = IIf(Prm.db_Name = "", "_$empty$_", Replace(Prm.db_Name, " ", "$@!"))
-                    strSQL = IIf(Prm.db_SQLstr = "", "_$empty$_", Replace(Prm.db_SQLstr, " ", "$@!"))
+                    strUsername = IIf(Parameters.db_UserName = "", "_$empty$_", Replace(Parameters.db_UserName, " ", "$@!"))
+                    strPassword = IIf(Parameters.db_Password = "", "_$empty$_", Replace(Parameters.db_Password, " ", "$@!"))
+                    strDSN = IIf(Parameters.db_Name = "", "_$empty$_", Replace(Parameters.db_Name, " ", "$@!"))
+                    strSQL = IIf(Parameters.db_SQLstr = "", "_$empty$_", Replace(Parameters.db_SQLstr, " ", "$@!"))
 
                     sPath = Replace(Mid(AppPath, 1, Len(AppPath) - 1), " ", "*")
 
@@ -145,9 +145,9 @@ Partial Module Module1
                         Console.WriteLine(IIf(ODBCmemory, "Memory is full. Please run XML Converter again.", "You have inserted wrong ODBC info."))
                         Return 13
                     Else
-                        Prm.SourceFileName = strTEMPFile
-                        Prm.UseDbConnection = "NO"
-                        Prm.Delimited = "YES"
+                        Parameters.SourceFileName = strTEMPFile
+                        Parameters.UseDbConnection = "NO"
+                        Parameters.Delimited = "YES"
                         bUseDbConnection = True
                     End If
                 Else
@@ -162,8 +162,8 @@ Partial Module Module1
 
 
         If args.Length = 0 Then
-            If Prm.NeedLogo = "YES" Then Call PrintBanner()
-            If Prm.IsEmpty Then
+            If Parameters.NeedLogo = "YES" Then Call PrintBanner()
+            If Parameters.IsEmpty Then
                 Returned = 13
             End If
         End If
@@ -227,7 +227,7 @@ Partial Module Module1
                 End If
             Next i
 
-            ii = IIf(useSourceTableList = True, 1, IIf(Prm.SourceTblName_Num = "¤¤¤¤¤", 1, 0))
+            ii = IIf(useSourceTableList = True, 1, IIf(Parameters.SourceTblName_Num = "¤¤¤¤¤", 1, 0))
 
             ReDim commandArgs(args.Length - ii)
 
@@ -235,11 +235,11 @@ Partial Module Module1
                 commandArgs(i) = args(i)
             Next i
 
-            If useSourceTableList = False AndAlso Prm.SourceTblName_Num <> "¤¤¤¤¤" Then commandArgs(args.Length) = "-n" & Prm.SourceTblName_Num : useSourceTableList = True
+            If useSourceTableList = False AndAlso Parameters.SourceTblName_Num <> "¤¤¤¤¤" Then commandArgs(args.Length) = "-n" & Parameters.SourceTblName_Num : useSourceTableList = True
         Else
-            If useSourceTableList = False AndAlso Prm.SourceTblName_Num <> "¤¤¤¤¤" Then
+            If useSourceTableList = False AndAlso Parameters.SourceTblName_Num <> "¤¤¤¤¤" Then
                 ReDim commandArgs(0)
-                commandArgs(0) = "-n" & Prm.SourceTblName_Num
+                commandArgs(0) = "-n" & Parameters.SourceTblName_Num
                 useSourceTableList = True
             End If
         End If
@@ -254,7 +254,7 @@ Partial Module Module1
             Thread1 = New System.Threading.Thread(AddressOf Work)
             Thread1.Priority = ThreadPriority.Normal
             Thread1.Start()
-            If Prm.NeedProgresBar = "YES" Then
+            If Parameters.NeedProgresBar = "YES" Then
                 Thread2 = New System.Threading.Thread(AddressOf DisplayProcess)
                 Thread2.Priority = ThreadPriority.Normal
                 Thread2.IsBackground = True

@@ -109,7 +109,7 @@ Public Class Unlicensed
         ConsoleApp.Module1.Parameters = ConsoleApp.Module1.Prm
         m.GetField("startTime", flags).SetValue(Nothing, DateAndTime.Timer)
         m.GetMethod("LoadOrCreateConfig", flags).Invoke(Nothing, Nothing)
-        m.GetField("TagSuffix", flags).SetValue(Nothing, If(ConsoleApp.Module1.Prm.Clear13 = "YES", "", vbCr))
+        m.GetField("TagSuffix", flags).SetValue(Nothing, If(ConsoleApp.Module1.Parameters.Clear13 = "YES", "", vbCr))
         m.GetField("commandArgs", flags).SetValue(Nothing, args)
         m.GetField("useSourceTableList", flags).SetValue(Nothing, args.Any(Function(a) UCase(Mid(a, 2, 1)) = "N"))
         ConsoleApp.Module1.IsDemo = False

@@ -237,7 +237,7 @@ Partial Module Module1
     ''' ODBCINI names, else ~/.odbc.ini, else odbc.ini in ODBCSYSINI or /etc; unixODBC's own sections
     ''' [ODBC Data Sources] and [ODBC] are no DSNs.
     ''' </summary>
-    Public Function GetOdbcPath() As String
+    Public Function GetOdbcDsnName() As String
         Dim ini As String = Environ("ODBCINI"), n As Integer = 0
         If ini = "" Then ini = Environment.GetFolderPath(Environment.SpecialFolder.UserProfile) & "/.odbc.ini"
         If Not IO.File.Exists(ini) Then ini = If(Environ("ODBCSYSINI") = "", "/etc", Environ("ODBCSYSINI")) & "/odbc.ini"

@@ -124,7 +124,7 @@ Partial Module Module1
                         Return 13
                     End If
 
-                    strODBC = Replace(GetOdbcPath(), " ", "$@!")
+                    strODBC = Replace(GetOdbcDsnName(), " ", "$@!")
 
                     strUsername = IIf(Parameters.db_UserName = "", "_$empty$_", Replace(Parameters.db_UserName, " ", "$@!"))
                     strPassword = IIf(Parameters.db_Password = "", "_$empty$_", Replace(Parameters.db_Password, " ", "$@!"))

@@ -12,7 +12,7 @@ Partial Module Module1
     ''' Appends the lookup-key and columns fragment for SheetName to DTDString, taking it from the
     ''' Sets settings when SetTransX is "YES" and from the source schema otherwise.
     ''' </summary>
-    Private Sub BuildTableDtd(ByVal fieldType As String)
+    Private Sub BuildTableDtd(ByVal tableName As String)
 
         Dim TableInfo As DataTable
         Dim row As DataRow

@@ -59,7 +59,7 @@ Public Class Program
         End Using
     End Function
 
-    ''' <summary>Runs Work as Main starts it, with the demo limits off (jobs behind the licence check), in an AppDomain of its own.</summary>
+    ''' <summary>Runs Work as Main starts it, with the demo limits off (what the licence check holds back), in an AppDomain of its own.</summary>
     Public Function RunUnlicensed(ParamArray args() As String) As Integer
         Dim d = AppDomain.CreateDomain("run", Nothing, New AppDomainSetup With {.ApplicationBase = Folder})
         Try

@@ -19,7 +19,7 @@ Partial Module Module1
         Dim drNew As DataRow
         Dim iTmpBackLvl As Integer
         Dim iScnrCnt As Integer
-        Dim iOleDbCmdScnr As String
+        Dim strOleDbCmdScnr As String
         Dim oleDBcmdScnr As OleDbCommand
         Dim objDsLink As OleDbConnection
         Dim oleDAScnr As OleDbDataAdapter
@@ -68,8 +68,8 @@ Partial Module Module1
                     oleDAScnr = New OleDbDataAdapter
                     strPath = Parameters.SourceFileName
                     oleDAScnr.TableMappings.Add("Table", "ScnrSets")
-                    iOleDbCmdScnr = "Select * from ScnrSets where fileName=? and tableName=? order by ColIdx"
-                    oleDBcmdScnr = New OleDbCommand(iOleDbCmdScnr, objDsLink)
+                    strOleDbCmdScnr = "Select * from ScnrSets where fileName=? and tableName=? order by ColIdx"
+                    oleDBcmdScnr = New OleDbCommand(strOleDbCmdScnr, objDsLink)
                     oleDBcmdScnr.CommandType = CommandType.Text
                     oleDBcmdScnr.Parameters.AddWithValue("@fileName", If(strPath, ""))
                     ' Apostrophes in the sheet name are replaced by double quotes to form the

@@ -14,7 +14,7 @@ Partial Module Module1
         Dim i2 As Integer
         ' FileGet reads as many characters as the string already holds, so the buffer is sized to
         ' the file length to read the whole file.
-        s = New String(CChar(" "), FileLen(FullFileName))
+        s = New String(" "c, FileLen(FullFileName))
         Try
             fileNumber = FreeFile()
             FileOpen(fileNumber, FullFileName, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
@@ -122,7 +122,7 @@ Partial Module Module1
             If InStr(SheetName, "$") = 0 Then Return
 
 
-            s = New String(CChar(" "), FileLen(FullFileName))
+            s = New String(" "c, FileLen(FullFileName))
 
             fileNumber = FreeFile()
             FileOpen(fileNumber, FullFileName, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
@@ -157,7 +157,7 @@ Partial Module Module1
         Dim DTDFile As String
         Dim i As Integer
         Dim DtdInfo As String
-        totalInfo = New String(CChar(" "), FileLen(FullFileName))
+        totalInfo = New String(" "c, FileLen(FullFileName))
         Try
             fileNumber = FreeFile()
             FileOpen(fileNumber, FullFileName, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
@@ -165,7 +165,7 @@ Partial Module Module1
             FileClose(fileNumber)
             ' The XML file is deleted only once the DTD is read, so a missing DTD leaves it as it was.
             DTDFile = Replace(FullFileName, ".xml", ".dtd")
-            DtdInfo = New String(CChar(" "), FileLen(DTDFile))
+            DtdInfo = New String(" "c, FileLen(DTDFile))
             fileNumber = FreeFile()
             FileOpen(fileNumber, DTDFile, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
             FileGet(fileNumber, DtdInfo)

@@ -374,8 +374,8 @@ namespace XMLConverter
                 XmlNode xmlNode = Newtonsoft.Json.JsonConvert.DeserializeXmlNode(buffer, this.akg);
                 XmlTextReader xmlReader = new XmlTextReader(xmlNode.OuterXml, XmlNodeType.Element, null);
                 xmlReader.XmlResolver = null;
-                this.akp = new DataSet();
-                this.akp.ReadXml(xmlReader);
+                this.dsSource = new DataSet();
+                this.dsSource.ReadXml(xmlReader);
                 GlobModl.tableName = null;
                 this.DataGridView1.Visible = false;
                 this.BindingNavigator1.Visible = false;
@@ -385,7 +385,7 @@ namespace XMLConverter
                 dataGrid1.PreferredRowHeight = 30;
                 dataGrid1.Visible = true;
                 dataGrid1.TableStyles.Clear();
-                dataGrid1.DataSource = this.akp;
+                dataGrid1.DataSource = this.dsSource;
                 dataGrid1.Refresh();
                 dataGrid1.BackgroundColor = Color.Lavender;
                 dataGrid1.CaptionBackColor = Color.SlateBlue;

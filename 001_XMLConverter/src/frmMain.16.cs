@@ -445,7 +445,7 @@ namespace XMLConverter {
             }
 
             // Only Oracle tables are saved here
-            if (!(GlobModl.fType > 4 & Operators.CompareString(akp.Tables[GlobModl.tableName].Prefix, "Table", false) == 0))
+            if (!(GlobModl.fType > 4 & Operators.CompareString(dsSource.Tables[GlobModl.tableName].Prefix, "Table", false) == 0))
             {
                 return ActionSucceeded;
             }
@@ -472,7 +472,7 @@ namespace XMLConverter {
             }
 
             // If wasn't a modification
-            if (aky & akv == (akp.Tables[0].Rows.Count > 0 ? DataGrid1.CurrentRowIndex : 0))
+            if (aky & akv == (dsSource.Tables[0].Rows.Count > 0 ? DataGrid1.CurrentRowIndex : 0))
             {
                 // == binds tighter than &. This is reached when aky is set and akv equals the
                 // current row, or 0 for an empty table.
@@ -483,7 +483,7 @@ namespace XMLConverter {
             // Check if data was not really edited
             try
             {
-                if ((this.akp.Tables[GlobModl.tableName].Rows.Count == 0))
+                if ((this.dsSource.Tables[GlobModl.tableName].Rows.Count == 0))
                 {
                     ColVal = null;
                 }
@@ -513,7 +513,7 @@ namespace XMLConverter {
                 return ActionSucceeded;
             }
             // Try to save it
-            dTbl = this.akp.Tables[0];
+            dTbl = this.dsSource.Tables[0];
             cS = DataGrid1.TableStyles[0].GridColumnStyles[aku];
             success = false;
 
@@ -681,7 +681,7 @@ namespace XMLConverter {
                 if (success)
                 {
                     ធᙆ();
-                    DataGrid1.SetDataBinding(akp, GlobModl.tableName);
+                    DataGrid1.SetDataBinding(dsSource, GlobModl.tableName);
                     DataGrid1.Refresh();
                     DataGrid1.CurrentRowIndex = akt;
                 }
@@ -712,9 +712,9 @@ namespace XMLConverter {
                         }
                         cRow.Delete();
                         dTbl.AcceptChanges();
-                        akp.AcceptChanges();
-                        akp.GetChanges();
-                        DataGrid1.SetDataBinding(akp, GlobModl.tableName);
+                        dsSource.AcceptChanges();
+                        dsSource.GetChanges();
+                        DataGrid1.SetDataBinding(dsSource, GlobModl.tableName);
                         DataGrid1.Refresh();
                     }
                     catch (Exception e8)
@@ -734,8 +734,8 @@ namespace XMLConverter {
                         cRow.BeginEdit();
                         cRow[aku] = System.Runtime.CompilerServices.RuntimeHelpers.GetObjectValue(Interaction.IIf(Operators.CompareString(this.akx, string.Empty, false) == 0, System.DBNull.Value, akx));
                         cRow.AcceptChanges();
-                        akp.AcceptChanges();
-                        akp.GetChanges();
+                        dsSource.AcceptChanges();
+                        dsSource.GetChanges();
                         DataGrid1.Refresh();
                     }
                     catch (Exception e9)

@@ -83,8 +83,8 @@ namespace XMLConverter
                             OleDbCommand oleDbCommand = new OleDbCommand(this.rchScript.Text, this.akr);
                             oleDbCommand.CommandType = CommandType.Text;
                             oleDbDataAdapter.SelectCommand = oleDbCommand;
-                            this.akp = new DataSet(GlobModl.tableName);
-                            oleDbDataAdapter.Fill(this.akp);
+                            this.dsSource = new DataSet(GlobModl.tableName);
+                            oleDbDataAdapter.Fill(this.dsSource);
                             DataGrid dataGrid = this.DataGrid1;
                             this.prgrBar.Visible = true;
                             this.lblPrg.Visible = true;
@@ -95,7 +95,7 @@ namespace XMLConverter
                             flag = GlobModl.MultipleTables;
                             if (flag)
                             {
-                                dataGrid.SetDataBinding(this.akp, GlobModl.tableName);
+                                dataGrid.SetDataBinding(this.dsSource, GlobModl.tableName);
                                 dataGrid.Dock = DockStyle.Fill;
                                 this.DataGridView1.Dock = DockStyle.None;
                                 this.btnOptions.Enabled = false;
@@ -116,7 +116,7 @@ namespace XMLConverter
                                 Array.Clear(this.ᠵᙆ, 0, 256);
                                 this.akn = -1;
                                 this.DataGrid1.TableStyles.Clear();
-                                CurrencyManager currencyManager = (CurrencyManager)base.BindingContext[this.akp.Tables[GlobModl.tableName]];
+                                CurrencyManager currencyManager = (CurrencyManager)base.BindingContext[this.dsSource.Tables[GlobModl.tableName]];
                                 DataGridTableStyle tableStyle = new DataGridTableStyle();
                                 tableStyle.MappingName = GlobModl.tableName;
                                 tableStyle.BackColor = Color.White;
@@ -127,7 +127,7 @@ namespace XMLConverter
                                 tableStyle.AlternatingBackColor = Color.LightGray;
                                 tableStyle.RowHeaderWidth = 10;
                                 GridColumnStylesCollection gridColumnStyles = tableStyle.GridColumnStyles;
-                                DataTable dataTable = this.akp.Tables[GlobModl.tableName];
+                                DataTable dataTable = this.dsSource.Tables[GlobModl.tableName];
                                 int num = 0;
                                 IEnumerator enumerator = dataTable.Columns.GetEnumerator();
                                 while (enumerator.MoveNext())
@@ -177,7 +177,7 @@ namespace XMLConverter
                                     this.aku = 0;
                                     // The first cell is read only when a row exists. An empty
                                     // table sets the fields without touching the grid.
-                                    flag = (this.akp.Tables[GlobModl.tableName].Rows.Count == 0);
+                                    flag = (this.dsSource.Tables[GlobModl.tableName].Rows.Count == 0);
                                     if (flag)
                                     {
                                         this.akx = null;
@@ -205,7 +205,7 @@ namespace XMLConverter
                             {
                                 // Unbound first (see tvwData_AfterSelect).
                                 this.DataGridView1.DataSource = null;
-                                this.BindingSource1.DataSource = this.akp.Tables[GlobModl.tableName];
+                                this.BindingSource1.DataSource = this.dsSource.Tables[GlobModl.tableName];
                                 this.BindingNavigator1.BindingSource = this.BindingSource1;
                                 this.DataGridView1.DataSource = this.BindingSource1;
                                 dataGrid.Dock = DockStyle.None;

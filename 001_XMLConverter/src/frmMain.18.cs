@@ -222,7 +222,7 @@ namespace XMLConverter
                     Exception exBinding = ex;
                     try
                     {
-                        var getBindingCol = (CurrencyManager)BindingContext[akp.Tables[GlobModl.tableName], DataGridView1.DataMember];
+                        var getBindingCol = (CurrencyManager)BindingContext[dsSource.Tables[GlobModl.tableName], DataGridView1.DataMember];
                         getDataGridView = ((DataView)getBindingCol.List).Table;
                     }
                     catch (Exception exbC)

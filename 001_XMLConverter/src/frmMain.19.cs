@@ -55,7 +55,7 @@ namespace XMLConverter
         private string akh, aki, akj, akx, dbName;
         private string[] akq;
         private bool[] ᠵᙆ;
-        private DataSet akp, scriptData;
+        private DataSet dsSource, scriptData;
         // dbConnection serves the tree's catalog queries; akr stays open for a table's edits.
         private OleDbConnection akr, aks, ADOAccess, ADODataBase, dbConnection;
 
@@ -71,7 +71,6 @@ namespace XMLConverter
         private string currentCellValue { get => akx; set => akx = value; }
         private bool isTableEmpty { get => aky; set => aky = value; }
         private int lastColumnIndex { get => akn; set => akn = value; }
-        private DataSet dsSource { get => akp; set => akp = value; }
         private ImagingVariables imagingVars { get => _imagingVariables; set => _imagingVariables = value; }
         private ImagingVariables ImageResources => _imagingVariables;
         private DBTreeView XMLTrVw => XMLVw.XMLTrVw;

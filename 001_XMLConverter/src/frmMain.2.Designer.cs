@@ -17,11 +17,11 @@ namespace XMLConverter
 			{
 				return;
 			}
-			if (GlobModl.fType > 4 & Operators.CompareString(akp.Tables[GlobModl.tableName].Prefix, "Table", false) == 0)
+			if (GlobModl.fType > 4 & Operators.CompareString(dsSource.Tables[GlobModl.tableName].Prefix, "Table", false) == 0)
 			{
 				try
 				{
-					if (akd <= akp.Tables[0].Rows.Count)
+					if (akd <= dsSource.Tables[0].Rows.Count)
 					{
 						DataGrid1.UnSelect(akd);
 					}
@@ -31,7 +31,7 @@ namespace XMLConverter
 					{
 						flag = ឭᙆ();
 					}
-					if (akp.Tables[0].Rows.Count > 0)
+					if (dsSource.Tables[0].Rows.Count > 0)
 					{
 						if (!flag)
 						{
@@ -50,7 +50,7 @@ namespace XMLConverter
 						}
 						try
 						{
-							string text = akp.Tables[0].Rows[akt].RowState.ToString();
+							string text = dsSource.Tables[0].Rows[akt].RowState.ToString();
 							aky = false;
 						}
 						catch (Exception exception)
@@ -83,7 +83,7 @@ namespace XMLConverter
 			{
 				return;
 			}
-			if (GlobModl.fType > 4 & Operators.CompareString(akp.Tables[GlobModl.tableName].Prefix, "Table", false) == 0)
+			if (GlobModl.fType > 4 & Operators.CompareString(dsSource.Tables[GlobModl.tableName].Prefix, "Table", false) == 0)
 			{
 				try
 				{
@@ -114,7 +114,7 @@ namespace XMLConverter
 						DataGrid dataGrid2 = dataGrid;
 						ᠵᙆ[hitTestInfo.Column] = Conversions.ToBoolean(Interaction.IIf(akn == hitTestInfo.Column, !ᠵᙆ[hitTestInfo.Column], true));
 						akn = hitTestInfo.Column;
-						dataGrid2.CaptionText = Conversions.ToString(Operators.AddObject(string.Concat(string.Concat(string.Concat(GlobModl.tableName, " - Sorted by "), akp.Tables[0].Columns[hitTestInfo.Column].ColumnName), " column ["), RuntimeHelpers.GetObjectValue(Interaction.IIf(ᠵᙆ[hitTestInfo.Column], "Ascending ^]", "Descending v]"))));
+						dataGrid2.CaptionText = Conversions.ToString(Operators.AddObject(string.Concat(string.Concat(string.Concat(GlobModl.tableName, " - Sorted by "), dsSource.Tables[0].Columns[hitTestInfo.Column].ColumnName), " column ["), RuntimeHelpers.GetObjectValue(Interaction.IIf(ᠵᙆ[hitTestInfo.Column], "Ascending ^]", "Descending v]"))));
 						dataGrid2.Tag = "sort";
 						dataGrid2.ReadOnly = true;
 					}
@@ -135,7 +135,7 @@ namespace XMLConverter
 			{
 				return;
 			}
-			if (!(GlobModl.fType > 4 & Operators.CompareString(akp.Tables[GlobModl.tableName].Prefix, "Table", false) == 0))
+			if (!(GlobModl.fType > 4 & Operators.CompareString(dsSource.Tables[GlobModl.tableName].Prefix, "Table", false) == 0))
 			{
 				return;
 			}
@@ -153,7 +153,7 @@ namespace XMLConverter
 					return;
 				}
 			}
-			if (!Conversions.ToBoolean(Operators.AndObject(Operators.AndObject(RuntimeHelpers.GetObjectValue(Interaction.IIf(e.KeyValue == 46, true, false)), Operators.CompareObjectEqual(DataGrid1.Tag, "", false)), akp.Tables[0].Rows.Count > 0)))
+			if (!Conversions.ToBoolean(Operators.AndObject(Operators.AndObject(RuntimeHelpers.GetObjectValue(Interaction.IIf(e.KeyValue == 46, true, false)), Operators.CompareObjectEqual(DataGrid1.Tag, "", false)), dsSource.Tables[0].Rows.Count > 0)))
 			{
 				return;
 			}
@@ -163,7 +163,7 @@ namespace XMLConverter
 			}
 			else
 			{
-				DataRow dataRow = akp.Tables[0].Rows[DataGrid1.CurrentRowIndex];
+				DataRow dataRow = dsSource.Tables[0].Rows[DataGrid1.CurrentRowIndex];
 				try
 				{
 					string sQLstatement_ = string.Concat("DELETE from " + GlobModl.tableName, " where ROWID=?");
@@ -188,12 +188,12 @@ namespace XMLConverter
 				try
 				{
 					dataRow.Delete();
-					akp.Tables[0].AcceptChanges();
-					akp.AcceptChanges();
-					akp.GetChanges();
-					DataGrid1.SetDataBinding(akp, GlobModl.tableName);
+					dsSource.Tables[0].AcceptChanges();
+					dsSource.AcceptChanges();
+					dsSource.GetChanges();
+					DataGrid1.SetDataBinding(dsSource, GlobModl.tableName);
 					DataGrid1.Refresh();
-					if (akp.Tables[GlobModl.tableName].Rows.Count == 0)
+					if (dsSource.Tables[GlobModl.tableName].Rows.Count == 0)
 					{
 						akt = 0;
 						aku = 0;

@@ -394,7 +394,7 @@ namespace XMLConverter
                     try
                     {
                         // Clone copies the schema without rows; a JSON file's data is one set.
-                        set1 = (GlobModl.fType == 8 ? this.akp : this.DataGridView1_DataTable().DataSet).Clone();
+                        set1 = (GlobModl.fType == 8 ? this.dsSource : this.DataGridView1_DataTable().DataSet).Clone();
                     }
                     catch (Exception exception3)
                     {

@@ -96,7 +96,7 @@ namespace XMLConverter
         {
             try
             {
-                DataTable[] tables = tableName == "" ? this.OutputTables() : new[] { this.akp.Tables[tableName] };
+                DataTable[] tables = tableName == "" ? this.OutputTables() : new[] { this.dsSource.Tables[tableName] };
                 if (tables == null) return;
                 this.ShowBar(10, "Create DTD");
                 this.ShowOutput(DtdOf(this.BuildXml(tables, GlobModl.WritMeth == 5 ? 5 : 1)), "dtd");
@@ -151,8 +151,8 @@ namespace XMLConverter
             int num = this.OutputTableCount();
             if (num < 0) return null;
             if (GlobModl.MultipleTables) return this.CheckedTables(num);
-            if (GlobModl.fType == 8) return this.akp.Tables.Cast<DataTable>().ToArray();
-            return new[] { this.DataGridView1_DataTable() ?? this.akp.Tables[GlobModl.tableName] };
+            if (GlobModl.fType == 8) return this.dsSource.Tables.Cast<DataTable>().ToArray();
+            return new[] { this.DataGridView1_DataTable() ?? this.dsSource.Tables[GlobModl.tableName] };
         }
 
         /// <summary>A table name as the XML has it: Excel's $ and ' dropped ("Sheet1$" gives "Sheet1").</summary>
@@ -165,7 +165,7 @@ namespace XMLConverter
         /// FillTable, as a click on it would.</summary>
         private DataTable[] CheckedTables(int num)
         {
-            DataSet shown = this.akp;
+            DataSet shown = this.dsSource;
             string name = GlobModl.tableName;
             var tables = new List<DataTable>();
             try
@@ -174,12 +174,12 @@ namespace XMLConverter
                 {
                     GlobModl.tableName = n;
                     if (shown == null || !shown.Tables.Contains(n)) this.FillTable();
-                    tables.Add(shown != null && shown.Tables.Contains(n) ? shown.Tables[n] : this.akp.Tables[n]);
+                    tables.Add(shown != null && shown.Tables.Contains(n) ? shown.Tables[n] : this.dsSource.Tables[n]);
                 }
             }
             finally
             {
-                this.akp = shown;
+                this.dsSource = shown;
                 GlobModl.tableName = name;
             }
             return tables.ToArray();

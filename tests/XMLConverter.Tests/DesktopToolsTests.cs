@@ -110,7 +110,7 @@ public partial class DesktopToolsTests
     {
         var ds = new DataSet();
         ds.Tables.Add(Prices());
-        main.GetType().GetField("akp", Any).SetValue(main, ds);
+        main.GetType().GetField("dsSource", Any).SetValue(main, ds);
         GlobModl.tableName = "Prices";
         main.BindingSource1.DataSource = ds.Tables["Prices"];
         main.DataGridView1.DataSource = main.BindingSource1;

@@ -56,7 +56,7 @@ public class GridTests : IDisposable
         t.Rows.Add("Dan", new DateTime(2001, 1, 2), 5.0, "Oslo");
         var ds = new DataSet("people.xlsx");
         ds.Tables.Add(t);
-        Set(f, "akp", ds);
+        Set(f, "dsSource", ds);
         ((TreeView)Get(f, "tvwData")).Nodes.Add("people.xlsx").Nodes.Add("People");
         GlobModl.tableName = "People";
         var bs = (BindingSource)Get(f, "BindingSource1");

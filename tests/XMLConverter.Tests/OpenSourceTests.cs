@@ -211,7 +211,7 @@ public class OpenSourceTests : IDisposable
         var form = Open(Write("orders.json", "{\"order\":[{\"id\":1,\"item\":\"Pen\"},{\"id\":2,\"item\":\"Ink\"}]}"));
         Assert.True(message == "", message);
         Assert.Equal("File Type=JSON", Root(form).Nodes[0].Nodes[0].Text);
-        Assert.Equal(2, ((DataSet)M(form, "akp")).Tables["order"].Rows.Count);
+        Assert.Equal(2, ((DataSet)M(form, "dsSource")).Tables["order"].Rows.Count);
         GlobModl.MappMeth = 1; // elements, whatever tags and writing method earlier tests left
         GlobModl.XSD = false;
         Answered(form, "ToolStripMenuItem11_Click"); // Create XML

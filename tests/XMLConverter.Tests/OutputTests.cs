@@ -55,14 +55,14 @@ public class OutputTests : IDisposable
         return t;
     }
 
-    // A source as Load_Data leaves it: the tree's root with a node per table, the tables in akp, the
+    // A source as Load_Data leaves it: the tree's root with a node per table, the tables in dsSource, the
     // first one in the grid; the grid sits on a shown form so that it counts as visible.
     void Open(params DataTable[] tables)
     {
         Set(f, "akg", "book.xlsx");
         var ds = new DataSet();
         foreach (var t in tables) ds.Tables.Add(t);
-        Set(f, "akp", ds);
+        Set(f, "dsSource", ds);
         var tree = (TreeView)Get(f, "tvwData");
         var root = tree.Nodes.Add("book.xlsx");
         root.Nodes.Add("PROPERTIES");

@@ -472,9 +472,9 @@ namespace XMLConverter {
             }
 
             // If wasn't a modification
-            if (aky & akv == (dsSource.Tables[0].Rows.Count > 0 ? DataGrid1.CurrentRowIndex : 0))
+            if (isTableEmpty & editedRow == (dsSource.Tables[0].Rows.Count > 0 ? DataGrid1.CurrentRowIndex : 0))
             {
-                // == binds tighter than &. This is reached when aky is set and akv equals the
+                // == binds tighter than &. This is reached when isTableEmpty is set and editedRow equals the
                 // current row, or 0 for an empty table.
                 ActionSucceeded = true;
                 return ActionSucceeded;
@@ -487,17 +487,17 @@ namespace XMLConverter {
                 {
                     ColVal = null;
                 }
-                else if ((Information.IsDBNull(DataGrid1[akt, aku])))
+                else if ((Information.IsDBNull(DataGrid1[currentRow, currentColumn])))
                 {
                     ColVal = null;
                 }
                 else
                 {
-                    ColVal = Conversions.ToString(DataGrid1[akt, aku]);
+                    ColVal = Conversions.ToString(DataGrid1[currentRow, currentColumn]);
                 }
                 // CompareString treats null and "" as equal, so a change between empty and DBNull
                 // counts as no edit.
-                if (Operators.CompareString(ColVal, akx, false) == 0)
+                if (Operators.CompareString(ColVal, currentCellValue, false) == 0)
                 {
                     ActionSucceeded = true;
                     return ActionSucceeded;
@@ -514,7 +514,7 @@ namespace XMLConverter {
             }
             // Try to save it
             dTbl = this.dsSource.Tables[0];
-            cS = DataGrid1.TableStyles[0].GridColumnStyles[aku];
+            cS = DataGrid1.TableStyles[0].GridColumnStyles[currentColumn];
             success = false;
 
             try
@@ -539,13 +539,13 @@ namespace XMLConverter {
                 string[] svValue = new string[tempTbl.Columns.Count + 1];
                 int imax;
                 // A grid row at or beyond the database row count is new, so every column is
-                // prepared for an INSERT. Otherwise only column aku is prepared for an UPDATE.
-                i = RCount <= this.akt ? 0 : aku;
-                imax = RCount <= this.akt ? tempTbl.Columns.Count - 1 : aku;
+                // prepared for an INSERT. Otherwise only column currentColumn is prepared for an UPDATE.
+                i = RCount <= this.currentRow ? 0 : currentColumn;
+                imax = RCount <= this.currentRow ? tempTbl.Columns.Count - 1 : currentColumn;
                 while (i <= imax)
                 {
                     // For empty value then NULL element
-                    if ((Information.IsDBNull(DataGrid1[akt, i])))
+                    if ((Information.IsDBNull(DataGrid1[currentRow, i])))
                     {
                         // svString holds each column's SQL fragment and svValue its parameter.
                         // Every "?" fragment comes with a non-null svValue, and "Null" comes
@@ -557,14 +557,14 @@ namespace XMLConverter {
                     else if (XlsColDataType(Strings.Mid(tempTbl.Columns[i].DataType.ToString(), 8)) < 2)
                     {
                         // Mid from 8 drops "System.", so System.Int32 is passed as Int32.
-                        svValue[i] = Conversions.ToString(DataGrid1[akt, i]);
+                        svValue[i] = Conversions.ToString(DataGrid1[currentRow, i]);
                         svString[i] = "?";
                         // Date time
                     }
                     else if (XlsColDataType(Strings.Mid(tempTbl.Columns[i].DataType.ToString(), 8)) == 2)
                     {
                         // Written as mm/dd/yyyy HH24:MI:SS whatever the culture, for the first to_date below.
-                        svValue[i] = Conversions.ToDate(DataGrid1[akt, i]).ToString("MM/dd/yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture);
+                        svValue[i] = Conversions.ToDate(DataGrid1[currentRow, i]).ToString("MM/dd/yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture);
                         svString[i] = "?";
                         // A value with "/" is read as date and time, and one with ":" but no "/"
                         // as time only. Any other form is bound as plain text.
@@ -580,7 +580,7 @@ namespace XMLConverter {
                     }
                     else if (XlsColDataType(Strings.Mid(tempTbl.Columns[i].DataType.ToString(), 8)) == 3)
                     {
-                        svValue[i] = Conversions.ToString(DataGrid1[akt, i]);
+                        svValue[i] = Conversions.ToString(DataGrid1[currentRow, i]);
                         svString[i] = "?";
                         // MoneyCurrency
                     }
@@ -592,32 +592,32 @@ namespace XMLConverter {
                     }
                     else if (XlsColDataType(Strings.Mid(tempTbl.Columns[i].DataType.ToString(), 8)) == 6)
                     {
-                        svValue[i] = Conversions.ToString(DataGrid1[akt, i]);
+                        svValue[i] = Conversions.ToString(DataGrid1[currentRow, i]);
                         svString[i] = "?";
                         // Long Number
                     }
                     else if (XlsColDataType(Strings.Mid(tempTbl.Columns[i].DataType.ToString(), 8)) == 7)
                     {
-                        svValue[i] = Conversions.ToString(DataGrid1[akt, i]);
+                        svValue[i] = Conversions.ToString(DataGrid1[currentRow, i]);
                         svString[i] = "?";
                         // Float Number
                     }
                     else if (XlsColDataType(Strings.Mid(tempTbl.Columns[i].DataType.ToString(), 8)) == 8)
                     {
-                        svValue[i] = Conversions.ToString(DataGrid1[akt, i]);
+                        svValue[i] = Conversions.ToString(DataGrid1[currentRow, i]);
                         svString[i] = "?";
                         // Decimal Number
                     }
                     else if (XlsColDataType(Strings.Mid(tempTbl.Columns[i].DataType.ToString(), 8)) == 9)
                     {
-                        svValue[i] = Conversions.ToString(DataGrid1[akt, i]);
+                        svValue[i] = Conversions.ToString(DataGrid1[currentRow, i]);
                         svString[i] = "?";
                     }
                     // All the others none
                     i = i + 1;
                 }
                 // Add or update the row
-                if (RCount <= this.akt)
+                if (RCount <= this.currentRow)
                 {
                     success = true;
                     // Insert a new row
@@ -648,7 +648,7 @@ namespace XMLConverter {
                     // Update an old row
                     try
                     {
-                        cRow = dTbl.Rows[this.akt];
+                        cRow = dTbl.Rows[this.currentRow];
                     }
                     catch (Exception e4)
                     {
@@ -657,13 +657,13 @@ namespace XMLConverter {
                         ProjectData.ClearProjectError();
                     }
                     // The row is addressed by its ROWID from dTbl, so dTbl must include a ROWID
-                    // column. Only column aku changes.
-                    newSql = "UPDATE " + GlobModl.tableName + " SET " + dTbl.Columns[aku].ColumnName + "=" + svString[aku] + " where ROWID=?";
+                    // column. Only column currentColumn changes.
+                    newSql = "UPDATE " + GlobModl.tableName + " SET " + dTbl.Columns[currentColumn].ColumnName + "=" + svString[currentColumn] + " where ROWID=?";
                     string rowId = Conversions.ToString(cRow["ROWID"]);
                     updtCmd = new System.Data.OleDb.OleDbCommand(newSql, this.akr);
-                    if (svValue[aku] != null)
+                    if (svValue[currentColumn] != null)
                     {
-                        updtCmd.Parameters.AddWithValue("?", svValue[aku]);
+                        updtCmd.Parameters.AddWithValue("?", svValue[currentColumn]);
                     }
                     updtCmd.Parameters.AddWithValue("?", rowId);
                     updtCmd.ExecuteNonQuery();
@@ -677,13 +677,13 @@ namespace XMLConverter {
                 updtCmd.Cancel();
 
                 // success is set only on the INSERT path. After an insert the grid is rebound and
-                // the cursor returns to row akt.
+                // the cursor returns to row currentRow.
                 if (success)
                 {
                     ធᙆ();
                     DataGrid1.SetDataBinding(dsSource, GlobModl.tableName);
                     DataGrid1.Refresh();
-                    DataGrid1.CurrentRowIndex = akt;
+                    DataGrid1.CurrentRowIndex = currentRow;
                 }
 
                 ActionSucceeded = true;
@@ -694,7 +694,7 @@ namespace XMLConverter {
                 err = e6;
                 MessageBox.Show(err.Message, "Oracle Database Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                 // After a failed INSERT the unsaved row is removed locally. After a failed UPDATE
-                // the cell is reset to akx, with an empty akx restored as DBNull. AcceptChanges
+                // the cell is reset to currentCellValue, with an empty currentCellValue restored as DBNull. AcceptChanges
                 // leaves neither pending. Errors here also return false.
                 if (success)
                 {
@@ -702,7 +702,7 @@ namespace XMLConverter {
                     {
                         try
                         {
-                            cRow = dTbl.Rows[this.akt];
+                            cRow = dTbl.Rows[this.currentRow];
                         }
                         catch (Exception e7)
                         {
@@ -730,9 +730,9 @@ namespace XMLConverter {
                 {
                     try
                     {
-                        cRow = dTbl.Rows[this.akt];
+                        cRow = dTbl.Rows[this.currentRow];
                         cRow.BeginEdit();
-                        cRow[aku] = System.Runtime.CompilerServices.RuntimeHelpers.GetObjectValue(Interaction.IIf(Operators.CompareString(this.akx, string.Empty, false) == 0, System.DBNull.Value, akx));
+                        cRow[currentColumn] = System.Runtime.CompilerServices.RuntimeHelpers.GetObjectValue(Interaction.IIf(Operators.CompareString(this.currentCellValue, string.Empty, false) == 0, System.DBNull.Value, currentCellValue));
                         cRow.AcceptChanges();
                         dsSource.AcceptChanges();
                         dsSource.GetChanges();

@@ -173,30 +173,30 @@ namespace XMLConverter
                                 flag = (GlobModl.fType > 4);
                                 if (flag)
                                 {
-                                    this.akt = 0;
-                                    this.aku = 0;
+                                    this.currentRow = 0;
+                                    this.currentColumn = 0;
                                     // The first cell is read only when a row exists. An empty
                                     // table sets the fields without touching the grid.
                                     flag = (this.dsSource.Tables[GlobModl.tableName].Rows.Count == 0);
                                     if (flag)
                                     {
-                                        this.akx = null;
-                                        this.aky = true;
-                                        this.akv = this.akt;
+                                        this.currentCellValue = null;
+                                        this.isTableEmpty = true;
+                                        this.editedRow = this.currentRow;
                                     }
                                     else
                                     {
-                                        this.aky = false;
+                                        this.isTableEmpty = false;
                                         // A DBNull cell is stored as null; any other value is
                                         // stored as its string form.
-                                        flag = Information.IsDBNull(RuntimeHelpers.GetObjectValue(this.DataGrid1[this.akt, this.aku]));
+                                        flag = Information.IsDBNull(RuntimeHelpers.GetObjectValue(this.DataGrid1[this.currentRow, this.currentColumn]));
                                         if (flag)
                                         {
-                                            this.akx = null;
+                                            this.currentCellValue = null;
                                         }
                                         else
                                         {
-                                            this.akx = Conversions.ToString(this.DataGrid1[this.akt, this.aku]);
+                                            this.currentCellValue = Conversions.ToString(this.DataGrid1[this.currentRow, this.currentColumn]);
                                         }
                                     }
                                 }

@@ -50,9 +50,9 @@ namespace XMLConverter
         internal PageSetupDialog PageSetupDialog1;
 
         // State. akg is the source file or database name, akh the output extension.
-        private int akd, akn, akt, aku, akv, akw, akz, ᠲᙆ, editState, headerHeight, splitStart, objectCount, SheetsInWBk;
-        private bool ake, akk, akl, akm, aky, isBusy, isModified;
-        private string akh, aki, akj, akx, dbName;
+        private int akd, akn, currentRow, currentColumn, editedRow, akw, akz, ᠲᙆ, editState, headerHeight, splitStart, objectCount, SheetsInWBk;
+        private bool ake, akk, akl, akm, isTableEmpty, isBusy, isModified;
+        private string akh, aki, akj, currentCellValue, dbName;
         private string[] akq;
         private bool[] ᠵᙆ;
         private DataSet dsSource, scriptData;
@@ -65,11 +65,6 @@ namespace XMLConverter
         private bool[] keyStates { get => ᠵᙆ; set => ᠵᙆ = value; }
         private bool[] arrColumnState { get => ᠵᙆ; set => ᠵᙆ = value; }
         private string[] selectedColumns { get => akq; set => akq = value; }
-        private int currentRow { get => akt; set => akt = value; }
-        private int currentColumn { get => aku; set => aku = value; }
-        private int editedRow { get => akv; set => akv = value; }
-        private string currentCellValue { get => akx; set => akx = value; }
-        private bool isTableEmpty { get => aky; set => aky = value; }
         private int lastColumnIndex { get => akn; set => akn = value; }
         private ImagingVariables imagingVars { get => _imagingVariables; set => _imagingVariables = value; }
         private ImagingVariables ImageResources => _imagingVariables;

@@ -35,39 +35,39 @@ namespace XMLConverter
 					{
 						if (!flag)
 						{
-							DataGrid1.CurrentCell = new DataGridCell(akt, aku);
+							DataGrid1.CurrentCell = new DataGridCell(currentRow, currentColumn);
 							DataGrid1.Refresh();
 						}
-						akt = DataGrid1.CurrentRowIndex;
-						aku = DataGrid1.CurrentCell.ColumnNumber;
-						if (Information.IsDBNull(RuntimeHelpers.GetObjectValue(DataGrid1[akt, aku])))
+						currentRow = DataGrid1.CurrentRowIndex;
+						currentColumn = DataGrid1.CurrentCell.ColumnNumber;
+						if (Information.IsDBNull(RuntimeHelpers.GetObjectValue(DataGrid1[currentRow, currentColumn])))
 						{
-							akx = null;
+							currentCellValue = null;
 						}
 						else
 						{
-							akx = Conversions.ToString(DataGrid1[akt, aku]);
+							currentCellValue = Conversions.ToString(DataGrid1[currentRow, currentColumn]);
 						}
 						try
 						{
-							string text = dsSource.Tables[0].Rows[akt].RowState.ToString();
-							aky = false;
+							string text = dsSource.Tables[0].Rows[currentRow].RowState.ToString();
+							isTableEmpty = false;
 						}
 						catch (Exception exception)
 						{
 							ProjectData.SetProjectError(exception);
-							aky = true;
-							akv = akt;
+							isTableEmpty = true;
+							editedRow = currentRow;
 							ProjectData.ClearProjectError();
 						}
 					}
 					else
 					{
-						akt = 0;
-						aku = 0;
-						akx = null;
-						aky = true;
-						akv = akt;
+						currentRow = 0;
+						currentColumn = 0;
+						currentCellValue = null;
+						isTableEmpty = true;
+						editedRow = currentRow;
 					}
 				}
 				catch (Exception exception2)
@@ -195,11 +195,11 @@ namespace XMLConverter
 					DataGrid1.Refresh();
 					if (dsSource.Tables[GlobModl.tableName].Rows.Count == 0)
 					{
-						akt = 0;
-						aku = 0;
-						akx = null;
-						aky = true;
-						akv = akt;
+						currentRow = 0;
+						currentColumn = 0;
+						currentCellValue = null;
+						isTableEmpty = true;
+						editedRow = currentRow;
 					}
 				}
 				catch (Exception exception2)

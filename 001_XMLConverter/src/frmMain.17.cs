@@ -113,8 +113,8 @@ namespace XMLConverter
                                 dataGrid.CaptionText = GlobModl.tableName;
                                 // This clears the first 256 entries. The array must be at least
                                 // that long, or Array.Clear throws.
-                                Array.Clear(this.ᠵᙆ, 0, 256);
-                                this.akn = -1;
+                                Array.Clear(this.arrColumnState, 0, 256);
+                                this.lastColumnIndex = -1;
                                 this.DataGrid1.TableStyles.Clear();
                                 CurrencyManager currencyManager = (CurrencyManager)base.BindingContext[this.dsSource.Tables[GlobModl.tableName]];
                                 DataGridTableStyle tableStyle = new DataGridTableStyle();

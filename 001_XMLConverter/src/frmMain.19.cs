@@ -50,11 +50,11 @@ namespace XMLConverter
         internal PageSetupDialog PageSetupDialog1;
 
         // State. akg is the source file or database name, akh the output extension.
-        private int akd, akn, currentRow, currentColumn, editedRow, akw, akz, ᠲᙆ, editState, headerHeight, splitStart, objectCount, SheetsInWBk;
+        private int selectedRow, lastColumnIndex, currentRow, currentColumn, editedRow, akw, akz, ᠲᙆ, editState, headerHeight, splitStart, objectCount, SheetsInWBk;
         private bool ake, akk, akl, akm, isTableEmpty, isBusy, isModified;
         private string akh, aki, akj, currentCellValue, dbName;
         private string[] akq;
-        private bool[] ᠵᙆ;
+        private bool[] arrColumnState;
         private DataSet dsSource, scriptData;
         // dbConnection serves the tree's catalog queries; akr stays open for a table's edits.
         private OleDbConnection akr, aks, ADOAccess, ADODataBase, dbConnection;
@@ -62,10 +62,7 @@ namespace XMLConverter
         // The same state under the names the other copy of the code uses.
         private bool isSplitting { get => ake; set => ake = value; }
         private bool isLoading { get => _isLoading; set => _isLoading = value; }
-        private bool[] keyStates { get => ᠵᙆ; set => ᠵᙆ = value; }
-        private bool[] arrColumnState { get => ᠵᙆ; set => ᠵᙆ = value; }
         private string[] selectedColumns { get => akq; set => akq = value; }
-        private int lastColumnIndex { get => akn; set => akn = value; }
         private ImagingVariables imagingVars { get => _imagingVariables; set => _imagingVariables = value; }
         private ImagingVariables ImageResources => _imagingVariables;
         private DBTreeView XMLTrVw => XMLVw.XMLTrVw;

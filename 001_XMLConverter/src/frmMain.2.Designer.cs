@@ -21,9 +21,9 @@ namespace XMLConverter
 			{
 				try
 				{
-					if (akd <= dsSource.Tables[0].Rows.Count)
+					if (selectedRow <= dsSource.Tables[0].Rows.Count)
 					{
-						DataGrid1.UnSelect(akd);
+						DataGrid1.UnSelect(selectedRow);
 					}
 					DataGrid1.ReadOnly = Operators.ConditionalCompareObjectNotEqual(DataGrid1.Tag, "", false);
 					flag = true;
@@ -87,12 +87,12 @@ namespace XMLConverter
 			{
 				try
 				{
-					if (akd != DataGrid1.CurrentRowIndex)
+					if (selectedRow != DataGrid1.CurrentRowIndex)
 					{
-						DataGrid1.UnSelect(akd);
+						DataGrid1.UnSelect(selectedRow);
 					}
 					DataGrid1.ReadOnly = DataGrid1.IsSelected(DataGrid1.CurrentRowIndex);
-					akd = DataGrid1.CurrentRowIndex;
+					selectedRow = DataGrid1.CurrentRowIndex;
 				}
 				catch (Exception exception)
 				{
@@ -112,9 +112,9 @@ namespace XMLConverter
 					if (hitTestInfo.Type == DataGrid.HitTestType.ColumnHeader)
 					{
 						DataGrid dataGrid2 = dataGrid;
-						ᠵᙆ[hitTestInfo.Column] = Conversions.ToBoolean(Interaction.IIf(akn == hitTestInfo.Column, !ᠵᙆ[hitTestInfo.Column], true));
-						akn = hitTestInfo.Column;
-						dataGrid2.CaptionText = Conversions.ToString(Operators.AddObject(string.Concat(string.Concat(string.Concat(GlobModl.tableName, " - Sorted by "), dsSource.Tables[0].Columns[hitTestInfo.Column].ColumnName), " column ["), RuntimeHelpers.GetObjectValue(Interaction.IIf(ᠵᙆ[hitTestInfo.Column], "Ascending ^]", "Descending v]"))));
+						arrColumnState[hitTestInfo.Column] = Conversions.ToBoolean(Interaction.IIf(lastColumnIndex == hitTestInfo.Column, !arrColumnState[hitTestInfo.Column], true));
+						lastColumnIndex = hitTestInfo.Column;
+						dataGrid2.CaptionText = Conversions.ToString(Operators.AddObject(string.Concat(string.Concat(string.Concat(GlobModl.tableName, " - Sorted by "), dsSource.Tables[0].Columns[hitTestInfo.Column].ColumnName), " column ["), RuntimeHelpers.GetObjectValue(Interaction.IIf(arrColumnState[hitTestInfo.Column], "Ascending ^]", "Descending v]"))));
 						dataGrid2.Tag = "sort";
 						dataGrid2.ReadOnly = true;
 					}
@@ -159,7 +159,7 @@ namespace XMLConverter
 			}
 			if (MessageBox.Show("Would you like to delete this record?", "XML Converter", MessageBoxButtons.OKCancel, MessageBoxIcon.Question) != DialogResult.OK)
 			{
-				DataGrid1.UnSelect(akd);
+				DataGrid1.UnSelect(selectedRow);
 			}
 			else
 			{

@@ -30,7 +30,7 @@ namespace XMLConverter
             isModified = false;
             // 257 entries allow indices 0 through 256; an index outside that range throws
             // IndexOutOfRangeException.
-            keyStates = new bool[257];
+            arrColumnState = new bool[257];
             mnutvwData = new ContextMenuStrip();
             scriptData = new DataSet();
             // One slot to start with, and that slot stays null until something writes to it.

@@ -51,7 +51,7 @@ namespace XMLConverter
 
         // State. akg is the source file or database name, akh the output extension.
         private int selectedRow, lastColumnIndex, currentRow, currentColumn, editedRow, akw, akz, ᠲᙆ, editState, headerHeight, splitStart, objectCount, SheetsInWBk;
-        private bool ake, akk, akl, akm, isTableEmpty, isBusy, isModified;
+        private bool isSplitting, akk, akl, akm, isTableEmpty, isBusy, isModified;
         private string akh, aki, akj, currentCellValue, dbName;
         private string[] akq;
         private bool[] arrColumnState;
@@ -60,7 +60,6 @@ namespace XMLConverter
         private OleDbConnection akr, aks, ADOAccess, ADODataBase, dbConnection;
 
         // The same state under the names the other copy of the code uses.
-        private bool isSplitting { get => ake; set => ake = value; }
         private bool isLoading { get => _isLoading; set => _isLoading = value; }
         private string[] selectedColumns { get => akq; set => akq = value; }
         private ImagingVariables imagingVars { get => _imagingVariables; set => _imagingVariables = value; }

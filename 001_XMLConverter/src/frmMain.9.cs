@@ -12,14 +12,14 @@ namespace XMLConverter
 		// Methods
 		private void spltrCenter_MouseDown(object sender, MouseEventArgs e)
 		{
-			this.ake = true;
+			this.isSplitting = true;
 			this.lblStatus.Text = string.Empty;
 			this.StatusStrip1.Refresh();
 		}
 
 		private void spltrCenter_MouseMove(object sender, MouseEventArgs e)
 		{
-			if (this.ake)
+			if (this.isSplitting)
 			{
 				// e.X is relative to the splitter, so adding it to Left moves the splitter's left
 				// edge to the cursor. This only happens between MouseDown and MouseUp.
@@ -32,7 +32,7 @@ namespace XMLConverter
 
 		private void spltrCenter_MouseUp(object sender, MouseEventArgs e)
 		{
-			this.ake = false;
+			this.isSplitting = false;
 			// Keep the splitter at least 20 px inside both form edges. With Width 800, a drop at
 			// Left 790 becomes 780, and a drop at 5 becomes 20.
 			if ((this.spltrCenter.Left + 20) > this.Width)

@@ -65,15 +65,6 @@ namespace XMLConverter
         private ImagingVariables imagingVars { get => _imagingVariables; set => _imagingVariables = value; }
         private ImagingVariables ImageResources => _imagingVariables;
         private DBTreeView XMLTrVw => XMLVw.XMLTrVw;
-        // LoadSettings stores the saved layout where FrmMain_Load reads it.
-        private int savedHeight { set => aju = value; }
-        private int savedWidth { set => ajv = value; }
-        private int savedLeftPanelHeight { set => ajw = value; }
-        private int savedLeftPanelWidth { set => ajx = value; }
-        private int savedRightPanelWidth { set => ajy = value; }
-        private int savedWindowState { set => aka = value; }
-        private int savedTop { set => akb = value; }
-        private int savedLeft { set => akc = value; }
 
         // Calls under other names, joined to the bodies.
         private void frmMain_Load(object sender, EventArgs e)

@@ -10,14 +10,14 @@ namespace XMLConverter
 	public partial class frmMain : Form
 	{		
 		internal virtual XPButton btnSourceTarget {get;set;}
-		private int aju;
-		private int ajv;
-		private int ajw;
-		private int ajx;
-		private int ajy;
-		private int aka;
-		private int akb;
-		private int akc;
+		private int savedHeight;
+		private int savedWidth;
+		private int savedLeftPanelHeight;
+		private int savedLeftPanelWidth;
+		private int savedRightPanelWidth;
+		private int savedWindowState;
+		private int savedTop;
+		private int savedLeft;
 		
 		private void FrmMain_Load(object sender, EventArgs e)
 		{
@@ -84,12 +84,11 @@ namespace XMLConverter
 			}
 			
 			// set sizes
-			Height = aju;
-			// Window and panel sizes come from aju, ajv, ajw, ajx and ajy.
-			Width = ajv;
-			pnlLeft.Height = ajw;
-			pnlLeft.Width = ajx;
-			pnlRight.Width = ajy;
+			Height = savedHeight;
+			Width = savedWidth;
+			pnlLeft.Height = savedLeftPanelHeight;
+			pnlLeft.Width = savedLeftPanelWidth;
+			pnlRight.Width = savedRightPanelWidth;
 			// finally show welcome
 			if (GlobModl.ShowWelcome) {
 				// ShowDialog blocks Load until the welcome dialog closes, and Dispose then frees
@@ -103,11 +102,11 @@ namespace XMLConverter
 			if (GlobModl.bClose) {
 				Close();
 			}
-			// aka is cast directly to FormWindowState, so it must hold 0 (Normal), 1 (Minimized)
-			// or 2 (Maximized).
-			WindowState = (FormWindowState)aka;
-			Top = akb;
-			Left = akc;
+			// savedWindowState is cast directly to FormWindowState, so it must hold 0 (Normal),
+			// 1 (Minimized) or 2 (Maximized).
+			WindowState = (FormWindowState)savedWindowState;
+			Top = savedTop;
+			Left = savedLeft;
 			btnSourceTarget.Visible = false;
 		}
 	}

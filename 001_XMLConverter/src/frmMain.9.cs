@@ -52,9 +52,9 @@ namespace XMLConverter
 			this.pnlRight.Left = this.pnlLeft.Width + 3;
 			this.lblTarget.Left = this.pnlRight.Left;
 			// Record the form width and panel widths as they stand after this drag.
-			this.ajv = this.Width;
-			this.ajx = this.pnlLeft.Width;
-			this.ajy = this.pnlRight.Width;
+			this.savedWidth = this.Width;
+			this.savedLeftPanelWidth = this.pnlLeft.Width;
+			this.savedRightPanelWidth = this.pnlRight.Width;
 			this.btnLeft.Left = this.spltrCenter.Left - 15;
 			// Place btnRght 15 px inside the client width left after subtracting the border and
 			// frame sizes on both sides.

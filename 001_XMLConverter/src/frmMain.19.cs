@@ -53,7 +53,7 @@ namespace XMLConverter
         private int selectedRow, lastColumnIndex, currentRow, currentColumn, editedRow, akw, akz, ᠲᙆ, editState, headerHeight, splitStart, objectCount, SheetsInWBk;
         private bool isSplitting, akk, akl, akm, isTableEmpty, isBusy, isModified;
         private string akh, aki, akj, currentCellValue, dbName;
-        private string[] akq;
+        private string[] selectedTables;
         private bool[] arrColumnState;
         private DataSet dsSource, scriptData;
         // dbConnection serves the tree's catalog queries; akr stays open for a table's edits.
@@ -61,7 +61,6 @@ namespace XMLConverter
 
         // The same state under the names the other copy of the code uses.
         private bool isLoading { get => _isLoading; set => _isLoading = value; }
-        private string[] selectedColumns { get => akq; set => akq = value; }
         private ImagingVariables imagingVars { get => _imagingVariables; set => _imagingVariables = value; }
         private ImagingVariables ImageResources => _imagingVariables;
         private DBTreeView XMLTrVw => XMLVw.XMLTrVw;

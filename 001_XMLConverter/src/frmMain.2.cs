@@ -34,7 +34,7 @@ namespace XMLConverter
             mnutvwData = new ContextMenuStrip();
             scriptData = new DataSet();
             // One slot to start with, and that slot stays null until something writes to it.
-            selectedColumns = new string[1];
+            selectedTables = new string[1];
             currentColumn = 0;
             menuColumn = new ContextMenuStrip();
             XMLVw = new XMLView(true);

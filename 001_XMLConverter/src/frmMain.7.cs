@@ -282,8 +282,8 @@ namespace XMLConverter
         }
 
         /// <summary>
-        /// Fills akq with the names of checked nodes and returns their count. Slots past the count
-        /// stay null.
+        /// Fills selectedTables with the names of checked nodes and returns their count. Slots past the
+        /// count stay null.
         /// </summary>
         private int CollectCheckedTables()
         {
@@ -291,8 +291,8 @@ namespace XMLConverter
             IEnumerator enumerator2 = null;
             IEnumerator enumerator3 = null;
             int num2 = 0;
-            // akq has akf + 1 slots, so more checked nodes than that would throw.
-            this.akq = new string[(this.akf + 1)];
+            // selectedTables has akf + 1 slots, so more checked nodes than that would throw.
+            this.selectedTables = new string[(this.akf + 1)];
             if (GlobModl.fType < 5)
             {
                 try
@@ -305,7 +305,7 @@ namespace XMLConverter
                         // collected.
                         if ((current.Index > 0) && current.Checked)
                         {
-                            this.akq[num2] = current.Text;
+                            this.selectedTables[num2] = current.Text;
                             num2++;
                         }
                     }
@@ -338,7 +338,7 @@ namespace XMLConverter
                                 TreeNode node = (TreeNode) enumerator3.Current;
                                 if (node.Checked)
                                 {
-                                    this.akq[num2] = node.Text;
+                                    this.selectedTables[num2] = node.Text;
                                     num2++;
                                 }
                             }

@@ -161,8 +161,8 @@ namespace XMLConverter
             return Strings.Replace(Strings.Replace(tableName, "$", "", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary), "'", "", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary);
         }
 
-        /// <summary>The first num tables CollectCheckedTables put in akq; one the grid has not loaded is read by
-        /// FillTable, as a click on it would.</summary>
+        /// <summary>The first num tables CollectCheckedTables put in selectedTables; one the grid has not loaded
+        /// is read by FillTable, as a click on it would.</summary>
         private DataTable[] CheckedTables(int num)
         {
             DataSet shown = this.dsSource;
@@ -170,7 +170,7 @@ namespace XMLConverter
             var tables = new List<DataTable>();
             try
             {
-                foreach (string n in this.akq.Take(num))
+                foreach (string n in this.selectedTables.Take(num))
                 {
                     GlobModl.tableName = n;
                     if (shown == null || !shown.Tables.Contains(n)) this.FillTable();
@@ -331,8 +331,8 @@ namespace XMLConverter
             return sb.ToString();
         }
 
-        // The count of tables CollectCheckedTables sizes akq by: the file's tables (Load_Data) or the
-        // database's tables and views (OpenDatabase).
+        // The count of tables CollectCheckedTables sizes selectedTables by: the file's tables (Load_Data) or
+        // the database's tables and views (OpenDatabase).
         private int akf => GlobModl.fType < 5 ? this.intSheets : this.objectCount;
 
         private int amd(string level)

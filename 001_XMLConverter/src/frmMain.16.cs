@@ -102,7 +102,7 @@ namespace XMLConverter {
                         {
                             if (Strings.InStr(d, "SourceTableName", CompareMethod.Binary) > 0)
                             {
-                                S = Strings.Replace(XmlConvert.DecodeName(aki), "&", "And", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary);
+                                S = Strings.Replace(XmlConvert.DecodeName(sourceTableName), "&", "And", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary);
                             }
                             else if (Strings.InStr(d, "SourceTableNumber", CompareMethod.Binary) > 0)
                             {
@@ -115,7 +115,7 @@ namespace XMLConverter {
                         {
                             if (Strings.InStr(d, "SourceTableName", CompareMethod.Binary) > 0)
                             {
-                                S = Strings.Replace(XmlConvert.DecodeName(aki), "&", "And", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary);
+                                S = Strings.Replace(XmlConvert.DecodeName(sourceTableName), "&", "And", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary);
                             }
                             else if (Strings.InStr(d, "SourceRecordNumber", CompareMethod.Binary) > 0)
                             {
@@ -128,7 +128,7 @@ namespace XMLConverter {
                         {
                             if (Strings.InStr(d, "SourceColName", CompareMethod.Binary) > 0)
                             {
-                                S = Strings.Replace(XmlConvert.DecodeName(akj), "&", "And", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary);
+                                S = Strings.Replace(XmlConvert.DecodeName(sourceColName), "&", "And", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary);
                             }
                             else if (Strings.InStr(d, "SourceColNumber", CompareMethod.Binary) > 0)
                             {
@@ -227,7 +227,7 @@ namespace XMLConverter {
                             // intact.
                             if (Strings.InStr(p, "SourceTableName", CompareMethod.Binary) > 0)
                             {
-                                p = Strings.Mid(p, 1, Strings.InStr(p, "|", CompareMethod.Binary) - 1) + XmlConvert.EncodeName(Strings.Replace(XmlConvert.DecodeName(aki), "&", "And", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary));
+                                p = Strings.Mid(p, 1, Strings.InStr(p, "|", CompareMethod.Binary) - 1) + XmlConvert.EncodeName(Strings.Replace(XmlConvert.DecodeName(sourceTableName), "&", "And", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary));
                             }
                             else if (Strings.InStr(p, "SourceTableNumber", CompareMethod.Binary) > 0)
                             {
@@ -241,7 +241,7 @@ namespace XMLConverter {
                         {
                             if (Strings.InStr(p, "SourceTableName", CompareMethod.Binary) > 0)
                             {
-                                p = Strings.Mid(p, 1, Strings.InStr(p, "|", CompareMethod.Binary) - 1) + XmlConvert.EncodeName(Strings.Replace(XmlConvert.DecodeName(aki), "&", "And", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary));
+                                p = Strings.Mid(p, 1, Strings.InStr(p, "|", CompareMethod.Binary) - 1) + XmlConvert.EncodeName(Strings.Replace(XmlConvert.DecodeName(sourceTableName), "&", "And", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary));
                             }
                             else if (Strings.InStr(p, "SourceRecordNumber", CompareMethod.Binary) > 0)
                             {
@@ -254,7 +254,7 @@ namespace XMLConverter {
                         {
                             if (Strings.InStr(p, "SourceColName", CompareMethod.Binary) > 0)
                             {
-                                p = Strings.Mid(p, 1, Strings.InStr(p, "|", CompareMethod.Binary) - 1) + XmlConvert.EncodeName(Strings.Replace(XmlConvert.DecodeName(akj), "&", "And", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary));
+                                p = Strings.Mid(p, 1, Strings.InStr(p, "|", CompareMethod.Binary) - 1) + XmlConvert.EncodeName(Strings.Replace(XmlConvert.DecodeName(sourceColName), "&", "And", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary));
                             }
                             else if (Strings.InStr(p, "SourceColNumber", CompareMethod.Binary) > 0)
                             {

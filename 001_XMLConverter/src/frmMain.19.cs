@@ -49,10 +49,10 @@ namespace XMLConverter
         internal PrintDialog PrintDialog1;
         internal PageSetupDialog PageSetupDialog1;
 
-        // State. akg is the source file or database name, akh the output extension.
+        // State. akg is the source file or database name, targetExt the output extension.
         private int selectedRow, lastColumnIndex, currentRow, currentColumn, editedRow, akw, akz, ᠲᙆ, editState, headerHeight, splitStart, objectCount, SheetsInWBk;
         private bool isSplitting, akk, akl, akm, isTableEmpty, isBusy, isModified;
-        private string akh, aki, akj, currentCellValue, dbName;
+        private string targetExt, sourceTableName, sourceColName, currentCellValue, dbName;
         private string[] selectedTables;
         private bool[] arrColumnState;
         private DataSet dsSource, scriptData;

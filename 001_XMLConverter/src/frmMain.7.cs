@@ -43,11 +43,11 @@ namespace XMLConverter
                 {
                     try
                     {
-                        if (this.akh != null)
+                        if (this.targetExt != null)
                         {
                             // TempDir is concatenated directly, so it must end with a path
                             // separator.
-                            string path = GlobModl.TempDir + "Temp." + this.akh;
+                            string path = GlobModl.TempDir + "Temp." + this.targetExt;
                             // The preview is written only when Temp.<extension> already exists.
                             // Otherwise nothing opens and no message is shown.
                             if (File.Exists(path))
@@ -60,7 +60,7 @@ namespace XMLConverter
                     catch (Exception exception1)
                     {
                         ProjectData.SetProjectError(exception1);
-                        MessageBox.Show(exception1.Message + ("\nCannot show " + Strings.UCase(this.akh) + " file by using your browser"), ᙵ.vo);
+                        MessageBox.Show(exception1.Message + ("\nCannot show " + Strings.UCase(this.targetExt) + " file by using your browser"), ᙵ.vo);
                         ProjectData.ClearProjectError();
                     }
                 }
@@ -73,17 +73,17 @@ namespace XMLConverter
             // "a_b.xml". The preview and table-name checks below are skipped in this case.
             if (GlobModl.fType == 8)
             {
-                this.akh = "xml";
-                this.dlgSave.FileName = Strings.Replace(this.akg, ".", "_", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary) + "." + this.akh;
+                this.targetExt = "xml";
+                this.dlgSave.FileName = Strings.Replace(this.akg, ".", "_", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary) + "." + this.targetExt;
             }
             else
             {
                 // Other types need a visible preview, a table name and an extension before saving.
-                if (!this.XMLVw.Visible || (GlobModl.tableName == null) || (this.akh == null))
+                if (!this.XMLVw.Visible || (GlobModl.tableName == null) || (this.targetExt == null))
                 {
                     return;
                 }
-                this.dlgSave.FileName = GlobModl.tableName + "." + this.akh;
+                this.dlgSave.FileName = GlobModl.tableName + "." + this.targetExt;
             }
             // An expired trial gets the registration dialog instead of the save dialog.
             if (GlobModl.bConsoleAppExprd)
@@ -104,20 +104,19 @@ namespace XMLConverter
                     this.lblStatus.Text = "Save target file by dialog";
                     this.StatusStrip1.Refresh();
                     this.dlgSave.Title = "Save Data Target";
-                    string akh = this.akh;
                     // An extension other than these three keeps whatever filter the dialog already
                     // had.
-                    if (Operators.CompareString(akh, "dtd", false) == 0)
+                    if (Operators.CompareString(this.targetExt, "dtd", false) == 0)
                     {
-                        this.dlgSave.Filter = "Document type definition(*.dtd)|*." + this.akh;
+                        this.dlgSave.Filter = "Document type definition(*.dtd)|*." + this.targetExt;
                     }
-                    else if (Operators.CompareString(akh, "xsd", false) == 0)
+                    else if (Operators.CompareString(this.targetExt, "xsd", false) == 0)
                     {
-                        this.dlgSave.Filter = "XML Schema Definition(*.xsd)|*." + this.akh;
+                        this.dlgSave.Filter = "XML Schema Definition(*.xsd)|*." + this.targetExt;
                     }
-                    else if (Operators.CompareString(akh, "xml", false) == 0)
+                    else if (Operators.CompareString(this.targetExt, "xml", false) == 0)
                     {
-                        this.dlgSave.Filter = "XML Documets(*.xml)|*." + this.akh;
+                        this.dlgSave.Filter = "XML Documets(*.xml)|*." + this.targetExt;
                     }
                     this.dlgSave.ShowDialog();
                 }
@@ -150,13 +149,13 @@ namespace XMLConverter
         }
 
         /// <summary>
-        /// akh must be set before generating, because the save and browser paths use it as the file
-        /// extension.
+        /// targetExt must be set before generating, because the save and browser paths use it as the
+        /// file extension.
         /// </summary>
         private void CreateDtdItem_Click(object sender, EventArgs e)
         {
-            this.akh = "dtd";
-            this.alt();
+            this.targetExt = "dtd";
+            this.CreateDtd();
             if (this.akz == 2)
             {
                 this.btnSourceTarget.PerformClick();
@@ -165,7 +164,7 @@ namespace XMLConverter
 
         private void CreateXsdItem_Click(object sender, EventArgs e)
         {
-            this.akh = "xsd";
+            this.targetExt = "xsd";
             this.CreateXsdSchema();
             if (this.akz == 2)
             {
@@ -175,8 +174,8 @@ namespace XMLConverter
 
         private void CreateXmlItem_Click(object sender, EventArgs e)
         {
-            this.akh = "xml";
-            this.alv();
+            this.targetExt = "xml";
+            this.CreateXml();
             if (this.akz == 2)
             {
                 this.btnSourceTarget.PerformClick();
@@ -207,7 +206,7 @@ namespace XMLConverter
                 bool flag3 = false;
                 // The start level comes from the first row. An empty rows collection throws here,
                 // and the catch below turns that into true.
-                int num = amd(Conversions.ToString(rows[0]["Lvl"]));
+                int num = LevelOf(Conversions.ToString(rows[0]["Lvl"]));
                 int num2 = num;
                 // Tag names are built by stripping $ and ', replacing & with " AND ", # with "No"
                 // and @ with " at ", then XML-encoding. For example, "R&D #1" becomes
@@ -220,7 +219,7 @@ namespace XMLConverter
                     while (enumerator.MoveNext())
                     {
                         DataRow current = (DataRow) enumerator.Current;
-                        int num3 = amd(Conversions.ToString(current["Lvl"]));
+                        int num3 = LevelOf(Conversions.ToString(current["Lvl"]));
                         // Form.Tag is an object and holds the current row's tag name, so the
                         // comparisons below go through the object operators.
                         this.Tag = (Operators.CompareString(current["SubTagName"].ToString(), string.Empty, false) == 0) ? ("SubTag" + Conversions.ToString((int)num3)) : XmlConvert.EncodeName(Strings.Replace(Strings.Replace(Strings.Replace(Strings.Replace(Strings.Replace(current["SubTagName"].ToString(), "$", "", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary), "'", "", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary), "&", " AND ", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary), "#", "No", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary), "@", " at ", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary));
@@ -291,8 +290,9 @@ namespace XMLConverter
             IEnumerator enumerator2 = null;
             IEnumerator enumerator3 = null;
             int num2 = 0;
-            // selectedTables has akf + 1 slots, so more checked nodes than that would throw.
-            this.selectedTables = new string[(this.akf + 1)];
+            // selectedTables has sourceTableCount + 1 slots, so more checked nodes than that would
+            // throw.
+            this.selectedTables = new string[(this.sourceTableCount + 1)];
             if (GlobModl.fType < 5)
             {
                 try

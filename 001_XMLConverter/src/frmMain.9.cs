@@ -72,8 +72,8 @@ namespace XMLConverter
 
 		private void mnuDtd_Click(object sender, EventArgs e)
 		{
-			this.akh = "dtd";
-			this.alu("");
+			this.targetExt = "dtd";
+			this.CreateDtdFor("");
 			if (this.akz == 2)
 			{
 				this.btnSourceTarget.PerformClick();

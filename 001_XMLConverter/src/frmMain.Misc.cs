@@ -16,7 +16,7 @@ namespace XMLConverter
         {
             try
             {
-                if (GlobModl.fType == 8) alv();
+                if (GlobModl.fType == 8) CreateXml();
                 XMLVw.Save(dlgSave.FileName);
             }
             catch (Exception ex)

@@ -54,7 +54,7 @@ namespace XMLConverter
             GlobModl.tag1Field = p[6]; GlobModl.tag2Field = p[7]; GlobModl.tag3Field = p[8]; GlobModl.tag4Field = p[9]; GlobModl.tagEndField = end(p[6], p[7]);
         }
 
-        private void alv()
+        private void CreateXml()
         {
             try
             {
@@ -85,14 +85,14 @@ namespace XMLConverter
             }
         }
 
-        private void alt()
+        private void CreateDtd()
         {
-            this.alu("");
+            this.CreateDtdFor("");
         }
 
         /// <summary>The DTD of the XML that Create XML makes with the same tags and mapping method; tableName ""
         /// means the open table, or the checked ones in multi-table mode.</summary>
-        private void alu(string tableName)
+        private void CreateDtdFor(string tableName)
         {
             try
             {
@@ -217,7 +217,7 @@ namespace XMLConverter
             for (int i = 0; i < tables.Length; i++)
             {
                 DataTable src = tables[i];
-                this.aki = XmlTableName(src.TableName);
+                this.sourceTableName = XmlTableName(src.TableName);
                 var ds = new DataSet();
                 DataTable t = src.Clone();
                 ds.Tables.Add(t);
@@ -250,7 +250,7 @@ namespace XMLConverter
                 DataTable scenario = GlobModl.Scenario && GlobModl.MappMeth == 1 && writMeth != 3 ? ScenarioRows(src) : null;
                 string rows = scenario != null ? this.ScenarioRecords(t, scenario) : writMeth == 3 ? NoDecl(sw.ToString()) + "\n" : this.RenameRows(sw.ToString(), src);
                 // As in the console, the encoded table name becomes the one without $ and ' wherever it occurs.
-                sb.Append(Strings.Replace(rows, XmlConvert.EncodeName(src.TableName), XmlConvert.EncodeName(Conversions.ToString(this.aki))));
+                sb.Append(Strings.Replace(rows, XmlConvert.EncodeName(src.TableName), XmlConvert.EncodeName(Conversions.ToString(this.sourceTableName))));
                 if (writMeth == 5) sb.Append("</dataset>\n");
                 sb.Append("</" + this.BuildEndTag(2, i + 1) + ">\n");
             }
@@ -261,7 +261,7 @@ namespace XMLConverter
             // A date whose time part is midnight is cut down to the date.
             body = Strings.Replace(Strings.Replace(body, " 12:00:00 AM<", "<"), " 12:00:00 AM\"", "\"");
             string decl = "<?xml version=\"1.0\" encoding=\"UTF-8\" ?>\n";
-            if (GlobModl.allowXSL && writMeth <= 2 && GlobModl.MappMeth <= 2 && Conversions.ToString(this.akh) == "xml")
+            if (GlobModl.allowXSL && writMeth <= 2 && GlobModl.MappMeth <= 2 && Conversions.ToString(this.targetExt) == "xml")
             {
                 // The stylesheet goes to TempDir (removed at exit) and is referenced by its file name from the
                 // XML, which the view keeps beside it (TempDir + "Temp.xml").
@@ -333,9 +333,9 @@ namespace XMLConverter
 
         // The count of tables CollectCheckedTables sizes selectedTables by: the file's tables (Load_Data) or
         // the database's tables and views (OpenDatabase).
-        private int akf => GlobModl.fType < 5 ? this.intSheets : this.objectCount;
+        private int sourceTableCount => GlobModl.fType < 5 ? this.intSheets : this.objectCount;
 
-        private int amd(string level)
+        private int LevelOf(string level)
         {
             return Math.Max(1, (int)Conversion.Val(level));
         }
@@ -398,7 +398,7 @@ namespace XMLConverter
                 foreach (DataRow s in scenario.Rows)
                 {
                     col++;
-                    int lvl = amd(s["Lvl"].ToString());
+                    int lvl = LevelOf(s["Lvl"].ToString());
                     string sub = s["SubTagName"].ToString() == "" ? "SubTag" + lvl : enc(s["SubTagName"].ToString());
                     string rows = Conversions.ToBoolean(s["RowFlag"]) ? enc(Strings.Replace(s["RowsTagName"].ToString(), " ", "_")) : "";
                     while (open.Count + 1 > lvl || (lvl > 1 && open.Count + 1 == lvl && open[open.Count - 1].Item1 != sub)) close();
@@ -411,7 +411,7 @@ namespace XMLConverter
                         open.Add(Tuple.Create(name, open.Count + 2 == lvl ? rows : "", written));
                     }
                     if ((open.Count > 0 && !open[open.Count - 1].Item3) || !t.Columns.Contains(s["ColumnName"].ToString())) continue;
-                    this.akj = s["TagName"].ToString();
+                    this.sourceColName = s["TagName"].ToString();
                     string v = Convert.ToString(r[s["ColumnName"].ToString()]);
                     string tag = this.BuildStartTag(4, col, s["ColDataType"].ToString());
                     sb.Append(new string(' ', open.Count * 2 + 4) + "<" + tag + (v == "" ? " />\n" : ">" + Esc(s["Prefix"] + v + s["Suffix"], false) + "</" + this.BuildEndTag(4, col) + ">\n"));
@@ -422,10 +422,10 @@ namespace XMLConverter
             return sb.ToString();
         }
 
-        /// <summary>The source column a written name stands for; akj is set for the tag builders.</summary>
+        /// <summary>The source column a written name stands for; sourceColName is set for the tag builders.</summary>
         private DataColumn FieldOf(DataTable src, string writtenName)
         {
-            this.akj = XmlConvert.DecodeName(writtenName);
+            this.sourceColName = XmlConvert.DecodeName(writtenName);
             return src.Columns[XmlConvert.DecodeName(writtenName)];
         }
 
@@ -552,7 +552,7 @@ namespace XMLConverter
             sb.Append("<table  bgcolor=\"" + GlobModl.BgClr + "\" border=\"" + GlobModl.BorderW + "\" bordercolor=\"" + GlobModl.BorderClr + "\" bordercolorlight=\"" + GlobModl.BorderClrLgt + "\" bordercolordark=\"" + GlobModl.BorderClrDrk + "\" cellpadding=\"" + GlobModl.CellP + "\" cellspacing=\"" + GlobModl.CellS + "\">\n");
             for (int n = 0; n < tables.Length; n++)
             {
-                this.aki = XmlTableName(tables[n].TableName);
+                this.sourceTableName = XmlTableName(tables[n].TableName);
                 sb.Append("<xsl:for-each select=\"" + (writMeth == 2 ? "/NewDataSet" : "") + (root ? "/" + this.BuildEndTag(1) : "") + "/" + this.BuildEndTag(2, n + 1) + "/" + this.BuildEndTag(3) + "\">\n\t<tr>\n\t<xsl:variable name=\"RowPos\" select=\"position() mod 2\"/>\n\t<xsl:choose>\n\t\t<xsl:when test=\"position() = 1\">\n\t<tr>\n");
                 var shown = tables[n].Columns.Cast<DataColumn>().Where(c => c.ColumnMapping != MappingType.Hidden).ToList();
                 foreach (DataColumn c in shown)

@@ -56,7 +56,7 @@ public partial class DesktopToolsTests
         RunProgram(main =>
         {
             GlobModl.tableName = "t";
-            typeof(frmMain).GetField("akh", Any).SetValue(main, "xml");
+            typeof(frmMain).GetField("targetExt", Any).SetValue(main, "xml");
             ((XMLView)Get(main, "XMLVw")).PopulateTabs("<t/>", 1, "xml");
             GlobModl.bConsoleAppExprd = true;
             main.tlBtnSave.PerformClick();

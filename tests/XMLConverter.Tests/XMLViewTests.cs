@@ -205,7 +205,7 @@ public class XMLViewTests : IDisposable
             m.Show();
             XMLView v = (XMLView)typeof(frmMain).GetProperty("XMLVw", BF).GetValue(m);
             v.PopulateTabs(Doc, 1, "xml");
-            typeof(frmMain).GetField("akh", BF).SetValue(m, "xml");
+            typeof(frmMain).GetField("targetExt", BF).SetValue(m, "xml");
             GlobModl.tableName = "t";
             GlobModl.bConsoleAppExprd = false;
             m.ToolStripMenuItem8.PerformClick();

@@ -70,7 +70,7 @@ namespace XMLConverter
         [MethodImpl(MethodImplOptions.NoInlining)]
         public bool Doc2Mdb()
         {
-            string TabName = this.akg;
+            string TabName = this.strFname;
             long pos = Strings.InStrRev(TabName, ".", -1, CompareMethod.Binary);
             if (pos > 0L)
                 TabName = Strings.Left(TabName, checked((int)(pos - 1L)));
@@ -371,7 +371,7 @@ namespace XMLConverter
                     FileSystem.FileClose(numArray);
                 }
                 this.Refresh();
-                XmlNode xmlNode = Newtonsoft.Json.JsonConvert.DeserializeXmlNode(buffer, this.akg);
+                XmlNode xmlNode = Newtonsoft.Json.JsonConvert.DeserializeXmlNode(buffer, this.strFname);
                 XmlTextReader xmlReader = new XmlTextReader(xmlNode.OuterXml, XmlNodeType.Element, null);
                 xmlReader.XmlResolver = null;
                 this.dsSource = new DataSet();

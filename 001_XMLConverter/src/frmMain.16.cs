@@ -84,7 +84,7 @@ namespace XMLConverter {
             }
 
             // The second part only picks which value is inserted, by the keyword it contains; it
-            // is not copied into the tag. Level 1 always uses akg. With no keyword S stays null,
+            // is not copied into the tag. Level 1 always uses strFname. With no keyword S stays null,
             // so nothing is appended, or "" after "=".
             if (Operators.CompareString(d, "", false) != 0)
             {
@@ -94,7 +94,7 @@ namespace XMLConverter {
                         {
                             // Names are decoded from their XML-encoded form, and "&" becomes
                             // "And".
-                            S = Strings.Replace(XmlConvert.DecodeName(akg), "&", "And", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary);
+                            S = Strings.Replace(XmlConvert.DecodeName(strFname), "&", "And", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary);
                             break;
                         }
 
@@ -209,14 +209,14 @@ namespace XMLConverter {
 
             // A "|" marks where the name goes. Text before the first "|" is kept, everything from
             // it on is dropped, and the encoded name or number is appended. Level 1 always appends
-            // akg.
+            // strFname.
             if (Strings.InStr(p, "|", CompareMethod.Binary) > 0)
             {
                 switch (level)
                 {
                     case 1:
                         {
-                            p = Strings.Mid(p, 1, Strings.InStr(p, "|", CompareMethod.Binary) - 1) + XmlConvert.EncodeName(Strings.Replace(XmlConvert.DecodeName(akg), "&", "And", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary));
+                            p = Strings.Mid(p, 1, Strings.InStr(p, "|", CompareMethod.Binary) - 1) + XmlConvert.EncodeName(Strings.Replace(XmlConvert.DecodeName(strFname), "&", "And", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary));
                             break;
                         }
 

@@ -49,7 +49,7 @@ namespace XMLConverter
         internal PrintDialog PrintDialog1;
         internal PageSetupDialog PageSetupDialog1;
 
-        // State. akg is the source file or database name, targetExt the output extension.
+        // State. strFname is the source file or database name, targetExt the output extension.
         private int selectedRow, lastColumnIndex, currentRow, currentColumn, editedRow, akw, akz, ᠲᙆ, editState, headerHeight, splitStart, objectCount, SheetsInWBk;
         private bool isSplitting, akk, akl, akm, isTableEmpty, isBusy, isModified;
         private string targetExt, sourceTableName, sourceColName, currentCellValue, dbName;

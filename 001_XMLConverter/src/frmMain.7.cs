@@ -69,12 +69,12 @@ namespace XMLConverter
 
         private void SaveTarget()
         {
-            // For fType 8 the target is always XML. Dots in akg become underscores, so "a.b" gives
+            // For fType 8 the target is always XML. Dots in strFname become underscores, so "a.b" gives
             // "a_b.xml". The preview and table-name checks below are skipped in this case.
             if (GlobModl.fType == 8)
             {
                 this.targetExt = "xml";
-                this.dlgSave.FileName = Strings.Replace(this.akg, ".", "_", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary) + "." + this.targetExt;
+                this.dlgSave.FileName = Strings.Replace(this.strFname, ".", "_", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary) + "." + this.targetExt;
             }
             else
             {

@@ -15,11 +15,6 @@ namespace XMLConverter
 	// Txt2Mdb and tvwData_AfterSelect call.
 	public partial class frmMain
 	{
-		// The file name picked in Load_Data names the Word/text table and the JSON root.
-		private string akg { get => strFname; set => strFname = value; }
-
-		private string DB_FileName { get => strFname; set => strFname = value; }
-
 		// Loads the table being added to the tree, so Load_Data can count its columns and rows.
 		// Every row is read, not only counted: a value that cannot be read (text in a Date column)
 		// fails the load here, before the table's properties are listed.
@@ -123,7 +118,7 @@ namespace XMLConverter
 		// does for a .doc: lines longer than WordWdth are cut into rows of WordWdth characters.
 		public bool DocX2XML()
 		{
-			string TabName = akg;
+			string TabName = strFname;
 			int pos = Strings.InStrRev(TabName, ".");
 			if (pos > 0)
 			{

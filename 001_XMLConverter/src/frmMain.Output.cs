@@ -197,7 +197,7 @@ namespace XMLConverter
         {
             this.XMLVw.rchTextBox.Font = new Font(GlobModl.EditFont, (float) Conversions.ToInteger(GlobModl.EditSize), this.XMLVw.XMLTrVw.FontValue(GlobModl.EditStyle));
             this.XMLVw.Visible = true;
-            this.XMLVw.XMLfileName = this.akg;
+            this.XMLVw.XMLfileName = this.strFname;
             this.XMLVw.PopulateTabs(text, 0, ext);
         }
 
@@ -589,7 +589,7 @@ namespace XMLConverter
         /// column of its name, else the mapping's value. Null when the dialog is cancelled.</summary>
         private string XsdMappedXml(DataTable src)
         {
-            var frm = new frmXSD { DatabaseXMLName = Conversions.ToString(this.akg) };
+            var frm = new frmXSD { DatabaseXMLName = Conversions.ToString(this.strFname) };
             frm.ShowDialog();
             DataSet map = frm.XMLTrVw.DataSet;
             frm.Dispose();

@@ -59,7 +59,7 @@ public class OutputTests : IDisposable
     // first one in the grid; the grid sits on a shown form so that it counts as visible.
     void Open(params DataTable[] tables)
     {
-        Set(f, "akg", "book.xlsx");
+        Set(f, "strFname", "book.xlsx");
         var ds = new DataSet();
         foreach (var t in tables) ds.Tables.Add(t);
         Set(f, "dsSource", ds);
@@ -104,7 +104,7 @@ public class OutputTests : IDisposable
         var t = Sheet("Sheet1$");
         if (mapp == 3) t.Columns.Remove("Qty");
         GlobModl.MappMeth = mapp;
-        Set(f, "akg", "book.xlsx");
+        Set(f, "strFname", "book.xlsx");
         Assert.Contains(expected, (string)Call(f, "BuildXml", new[] { t }, 1));
     }
 
@@ -116,7 +116,7 @@ public class OutputTests : IDisposable
     [InlineData(5, "<dataset>\n  <Sheet1>")]
     public void WritingMethods(int writ, string expected)
     {
-        Set(f, "akg", "book.xlsx");
+        Set(f, "strFname", "book.xlsx");
         string xml = (string)Call(f, "BuildXml", new[] { Sheet("Sheet1$") }, writ);
         Assert.Contains(expected, xml);
         if (writ == 4) Validate(xml);
@@ -180,7 +180,7 @@ public class OutputTests : IDisposable
         var t = new DataTable("Sheet1$");
         foreach (var type in new[] { typeof(uint), typeof(sbyte), typeof(byte), typeof(DateTime), typeof(bool), typeof(Guid), typeof(TimeSpan), typeof(decimal), typeof(char) })
             t.Columns.Add(type.Name, type);
-        Set(f, "akg", "book.xlsx");
+        Set(f, "strFname", "book.xlsx");
         string xml = (string)Call(f, "BuildXml", new[] { t }, 5);
         Assert.Contains("<columns>\n" + string.Concat(new[] { "UInt32 number", "SByte number", "Byte byte", "DateTime date", "Boolean logical", "Guid guid", "TimeSpan time", "Decimal decimal", "Char string" }
             .Select(c => "    <column name=\"" + c.Split(' ')[0] + "\" type=\"" + c.Split(' ')[1] + "\" />\n")) + "</columns>", xml);
@@ -192,7 +192,7 @@ public class OutputTests : IDisposable
         frmMain.ApplyTagsSchema("workbook name=\u0001SourceDBName\u0002worksheet name=\u0003SourceTableName\u0004\u0005SourceTableName\u0006\u0007SourceColName\u0008type=ColumnDataType\t\n");
         GlobModl.EmptyTags = GlobModl.EncodeLow = true;
         GlobModl.RidDBtags = false;
-        Set(f, "akg", "book.xlsx");
+        Set(f, "strFname", "book.xlsx");
         string xml = (string)Call(f, "BuildXml", new[] { Sheet("Sheet 1$") }, 1);
         Assert.Contains("<workbook name=\"book.xlsx\">\n<worksheet name=\"Sheet 1\">\n  <Sheet_1>\n    <Name type=\"String\">a &amp; b&#45;c</Name>", xml);
         Assert.Contains("<Name type=\"String\" />", xml);
@@ -277,7 +277,7 @@ public class OutputTests : IDisposable
             "insert into Sets values ('/data/book.xlsx', '\"Sheet1$\"', 'Name', 'string', '', '', '', 1, '')",
             "insert into Sets values ('/data/book.xlsx', '\"Sheet1$\"', 'Qty', 'number', '0', '', '', Null, '')");
         GlobModl.SetTransX = true;
-        Set(f, "akg", "book.xlsx");
+        Set(f, "strFname", "book.xlsx");
         string xml = (string)Call(f, "BuildXml", new[] { Sheet("Sheet1$") }, 5);
         Assert.Contains("<lookup-key>\n\t<column name=\"Name\" />\n</lookup-key>\n<columns>\n\t<column name=\"Name\" type=\"string\" />\n\t<column name=\"Qty\" type=\"number\" constant=\"0\" />\n</columns>\n<dataset>", xml);
     }

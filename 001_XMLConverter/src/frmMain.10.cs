@@ -153,22 +153,22 @@ namespace XMLConverter
                     "XMLConverter", "Options",
                     "WordWdth",
                     Conversions.ToString(GlobModl.WordWdth));
-                // The panel widths are recomputed from akw before they are saved. When akz is 1,
-                // akw is the left panel width. When akz is 2, it is the right one. In both cases
-                // the other panel gets the rest of the form width. Example: Width 1000 and akw 300
-                // with akz 1 give left 300 and right 700. Any other akz leaves both widths as they
-                // are.
-                if (akz == 1)
+                // The panel widths are recomputed from hiddenPaneWidth before they are saved. When
+                // hiddenPane is 1, hiddenPaneWidth is the left panel width. When hiddenPane is 2,
+                // it is the right one. In both cases the other panel gets the rest of the form
+                // width. Example: Width 1000 and hiddenPaneWidth 300 with hiddenPane 1 give left
+                // 300 and right 700. Any other hiddenPane leaves both widths as they are.
+                if (hiddenPane == 1)
                 {
-                    pnlLeft.Width = akw;
+                    pnlLeft.Width = hiddenPaneWidth;
                     // Checked arithmetic throws on overflow. The outer catch then ends the
                     // handler, and none of the later settings are written.
-                    pnlRight.Width = checked(this.Width - akw);
+                    pnlRight.Width = checked(this.Width - hiddenPaneWidth);
                 }
-                else if (akz == 2)
+                else if (hiddenPane == 2)
                 {
-                    pnlRight.Width = akw;
-                    pnlLeft.Width = checked(this.Width - akw);
+                    pnlRight.Width = hiddenPaneWidth;
+                    pnlLeft.Width = checked(this.Width - hiddenPaneWidth);
                 }
                 Interaction.SaveSetting(
                     "XMLConverter", "Positions",

@@ -156,7 +156,7 @@ namespace XMLConverter
         {
             this.targetExt = "dtd";
             this.CreateDtd();
-            if (this.akz == 2)
+            if (this.hiddenPane == 2)
             {
                 this.btnSourceTarget.PerformClick();
             }
@@ -166,7 +166,7 @@ namespace XMLConverter
         {
             this.targetExt = "xsd";
             this.CreateXsdSchema();
-            if (this.akz == 2)
+            if (this.hiddenPane == 2)
             {
                 this.btnSourceTarget.PerformClick();
             }
@@ -176,7 +176,7 @@ namespace XMLConverter
         {
             this.targetExt = "xml";
             this.CreateXml();
-            if (this.akz == 2)
+            if (this.hiddenPane == 2)
             {
                 this.btnSourceTarget.PerformClick();
             }

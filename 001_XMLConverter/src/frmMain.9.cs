@@ -74,7 +74,7 @@ namespace XMLConverter
 		{
 			this.targetExt = "dtd";
 			this.CreateDtdFor("");
-			if (this.akz == 2)
+			if (this.hiddenPane == 2)
 			{
 				this.btnSourceTarget.PerformClick();
 			}

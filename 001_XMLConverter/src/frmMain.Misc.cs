@@ -30,32 +30,32 @@ namespace XMLConverter
         // Toggle Source, Toggle Target, and the button that brings the hidden pane back.
         private void btnLeft_Click(object sender, EventArgs e) => TogglePane(1);
         private void btnRght_Click(object sender, EventArgs e) => TogglePane(2);
-        private void btnSourceTarget_Click(object sender, EventArgs e) => TogglePane(akz);
+        private void btnSourceTarget_Click(object sender, EventArgs e) => TogglePane(hiddenPane);
 
         /// <summary>
         /// Gives the other pane the whole width when no pane is hidden, and otherwise brings the
-        /// hidden one back. akz records which pane is hidden (1 source, 2 target) and akw its width,
-        /// as frmMain_Closing reads them; btnSourceTarget, named after the hidden pane, shows meanwhile
-        /// at the right end of the labels' row.
+        /// hidden one back. hiddenPane records which pane is hidden (1 source, 2 target) and
+        /// hiddenPaneWidth its width, as frmMain_Closing reads them; btnSourceTarget, named after
+        /// the hidden pane, shows meanwhile at the right end of the labels' row.
         /// </summary>
         private void TogglePane(int pane)
         {
-            if (akz == 0)
+            if (hiddenPane == 0)
             {
-                akz = pane;
-                akw = pane == 1 ? pnlLeft.Width : pnlRight.Width;
+                hiddenPane = pane;
+                hiddenPaneWidth = pane == 1 ? pnlLeft.Width : pnlRight.Width;
                 pnlLeft.Width = pane == 1 ? 0 : checked(Width - 14);
                 btnSourceTarget.Text = pane == 1 ? "Source" : "Target";
             }
             else
             {
-                pnlLeft.Width = akz == 1 ? akw : checked(Width - akw - 11);
-                akz = 0;
+                pnlLeft.Width = hiddenPane == 1 ? hiddenPaneWidth : checked(Width - hiddenPaneWidth - 11);
+                hiddenPane = 0;
             }
             frmMain_Resize(this, EventArgs.Empty);
             btnSourceTarget.Anchor = AnchorStyles.Top | AnchorStyles.Right;
             btnSourceTarget.Location = new System.Drawing.Point(checked(btnRght.Left - btnSourceTarget.Width - 4), checked(lblTarget.Top - 3));
-            btnSourceTarget.Visible = akz != 0;
+            btnSourceTarget.Visible = hiddenPane != 0;
         }
     }
 }

@@ -22,41 +22,41 @@ namespace XMLConverter
             {
                 if (!GlobModl.MultipleTables)
                     return;
-                if (GlobModl.fType < 5 & (this.tvwData.Nodes[0].Checked && !this.akk || !this.tvwData.Nodes[0].Checked && this.akk))
+                if (GlobModl.fType < 5 & (this.tvwData.Nodes[0].Checked && !this.allTablesChecked || !this.tvwData.Nodes[0].Checked && this.allTablesChecked))
                 {
-                    this.akk = this.tvwData.Nodes[0].Checked;
+                    this.allTablesChecked = this.tvwData.Nodes[0].Checked;
                     foreach (TreeNode index in this.tvwData.Nodes[0].Nodes)
                     {
-                        index.Checked = this.akk;
+                        index.Checked = this.allTablesChecked;
                         if (index.Index == 0)
                             index.Checked = false;
                     }
                 }
                 else
                 {
-                    if (Operators.CompareString(e.Node.Text, "Tables", false) == 0 && (e.Node.Checked && !this.akk || !e.Node.Checked && this.akk))
+                    if (Operators.CompareString(e.Node.Text, "Tables", false) == 0 && (e.Node.Checked && !this.allTablesChecked || !e.Node.Checked && this.allTablesChecked))
                     {
-                        this.akk = e.Node.Checked;
+                        this.allTablesChecked = e.Node.Checked;
                         foreach (TreeNode index1 in e.Node.Nodes)
-                            index1.Checked = this.akk;
+                            index1.Checked = this.allTablesChecked;
                     }
-                    if (Operators.CompareString(e.Node.Text, "Views", false) == 0 && (e.Node.Checked && !this.akl || !e.Node.Checked && this.akl))
+                    if (Operators.CompareString(e.Node.Text, "Views", false) == 0 && (e.Node.Checked && !this.allViewsChecked || !e.Node.Checked && this.allViewsChecked))
                     {
-                        this.akl = e.Node.Checked;
+                        this.allViewsChecked = e.Node.Checked;
                         foreach (TreeNode index in e.Node.Nodes)
-                            index.Checked = this.akl;
+                            index.Checked = this.allViewsChecked;
                     }
-                    if (Operators.CompareString(e.Node.Text, "Synonyms", false) == 0 && (e.Node.Checked && !this.akm || !e.Node.Checked && this.akm))
+                    if (Operators.CompareString(e.Node.Text, "Synonyms", false) == 0 && (e.Node.Checked && !this.allSynonymsChecked || !e.Node.Checked && this.allSynonymsChecked))
                     {
-                        this.akm = e.Node.Checked;
+                        this.allSynonymsChecked = e.Node.Checked;
                         foreach (TreeNode index in e.Node.Nodes)
-                            index.Checked = this.akm;
+                            index.Checked = this.allSynonymsChecked;
                     }
-                    if (Operators.CompareString(e.Node.Text, "SQLViews", false) == 0 && (e.Node.Checked && !this.akl || !e.Node.Checked && this.akl))
+                    if (Operators.CompareString(e.Node.Text, "SQLViews", false) == 0 && (e.Node.Checked && !this.allViewsChecked || !e.Node.Checked && this.allViewsChecked))
                     {
-                        this.akl = e.Node.Checked;
+                        this.allViewsChecked = e.Node.Checked;
                         foreach (TreeNode index in e.Node.Nodes)
-                            index.Checked = this.akl;
+                            index.Checked = this.allViewsChecked;
                     }
                 }
             }

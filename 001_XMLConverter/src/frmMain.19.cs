@@ -51,7 +51,7 @@ namespace XMLConverter
 
         // State. strFname is the source file or database name, targetExt the output extension.
         private int selectedRow, lastColumnIndex, currentRow, currentColumn, editedRow, hiddenPaneWidth, hiddenPane, ᠲᙆ, editState, headerHeight, splitStart, objectCount, SheetsInWBk;
-        private bool isSplitting, akk, akl, akm, isTableEmpty, isBusy, isModified;
+        private bool isSplitting, allTablesChecked, allViewsChecked, allSynonymsChecked, isTableEmpty, isBusy, isModified;
         private string targetExt, sourceTableName, sourceColName, currentCellValue, dbName;
         private string[] selectedTables;
         private bool[] arrColumnState;

@@ -298,7 +298,7 @@ namespace XMLConverter
 						trv.ImageList = null;
 						trv.BeginUpdate();
 						trv.Nodes.Clear();
-						akk = false;
+						allTablesChecked = false;
 						if (strFName != "")
 						{
 							strFname = GlobModl.ODBCDSName;

@@ -194,10 +194,10 @@ namespace XMLConverter
                 {
                     try
                     {
-                        this.aks.Close();
-                        this.aks.Dispose();
-                        this.akr.Close();
-                        this.akr.Dispose();
+                        this.ADOAccess.Close();
+                        this.ADOAccess.Dispose();
+                        this.ADODataBase.Close();
+                        this.ADODataBase.Dispose();
                     }
                     catch (Exception ex)
                     {

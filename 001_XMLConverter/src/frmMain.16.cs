@@ -525,7 +525,7 @@ namespace XMLConverter {
                 // The table is read again only for its current row count and column types. The
                 // mapping above names the result RCnt.
                 string newSql = "select * from " + GlobModl.tableName;
-                System.Data.OleDb.OleDbCommand updtCmd = new System.Data.OleDb.OleDbCommand(newSql, akr);
+                System.Data.OleDb.OleDbCommand updtCmd = new System.Data.OleDb.OleDbCommand(newSql, ADODataBase);
                 updtCmd.CommandType = CommandType.Text;
                 tempAdapt.SelectCommand = updtCmd;
                 tempAdapt.Fill(tempSet);
@@ -629,7 +629,7 @@ namespace XMLConverter {
                     // Drops the trailing ", ". With three columns the text ends "values(?, Null,
                     // ?)".
                     newSql = Strings.Mid(newSql, 1, Strings.Len(newSql) - 2) + ")";
-                    updtCmd = new System.Data.OleDb.OleDbCommand(newSql, this.akr);
+                    updtCmd = new System.Data.OleDb.OleDbCommand(newSql, this.ADODataBase);
                     for (i = 0; i <= tempTbl.Columns.Count - 1; i++)
                     {
                         if (svValue[i] != null)
@@ -660,7 +660,7 @@ namespace XMLConverter {
                     // column. Only column currentColumn changes.
                     newSql = "UPDATE " + GlobModl.tableName + " SET " + dTbl.Columns[currentColumn].ColumnName + "=" + svString[currentColumn] + " where ROWID=?";
                     string rowId = Conversions.ToString(cRow["ROWID"]);
-                    updtCmd = new System.Data.OleDb.OleDbCommand(newSql, this.akr);
+                    updtCmd = new System.Data.OleDb.OleDbCommand(newSql, this.ADODataBase);
                     if (svValue[currentColumn] != null)
                     {
                         updtCmd.Parameters.AddWithValue("?", svValue[currentColumn]);
@@ -670,9 +670,9 @@ namespace XMLConverter {
 
                     updtCmd.Cancel();
                 }
-                // COMMIT is sent as its own statement on akr after either the INSERT or the
+                // COMMIT is sent as its own statement on ADODataBase after either the INSERT or the
                 // UPDATE.
-                updtCmd = new System.Data.OleDb.OleDbCommand("COMMIT", akr);
+                updtCmd = new System.Data.OleDb.OleDbCommand("COMMIT", ADODataBase);
                 updtCmd.ExecuteNonQuery();
                 updtCmd.Cancel();
 

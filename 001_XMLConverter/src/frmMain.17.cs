@@ -65,22 +65,22 @@ namespace XMLConverter
                         {
                             try
                             {
-                                this.akr.Close();
-                                this.akr.Dispose();
+                                this.ADODataBase.Close();
+                                this.ADODataBase.Dispose();
                             }
                             catch (Exception ex)
                             {
                                 ProjectData.SetProjectError(ex);
                                 ProjectData.ClearProjectError();
                             }
-                            this.akr = new OleDbConnection(GlobModl.strConn);
+                            this.ADODataBase = new OleDbConnection(GlobModl.strConn);
                             OleDbDataAdapter oleDbDataAdapter = new OleDbDataAdapter();
                             // Fill names its first result table "Table" by default. The mapping
                             // renames it to GlobModl.tableName, so the lookups by that name below
                             // find it.
                             oleDbDataAdapter.TableMappings.Add("Table", GlobModl.tableName);
-                            this.akr.Open();
-                            OleDbCommand oleDbCommand = new OleDbCommand(this.rchScript.Text, this.akr);
+                            this.ADODataBase.Open();
+                            OleDbCommand oleDbCommand = new OleDbCommand(this.rchScript.Text, this.ADODataBase);
                             oleDbCommand.CommandType = CommandType.Text;
                             oleDbDataAdapter.SelectCommand = oleDbCommand;
                             this.dsSource = new DataSet(GlobModl.tableName);
@@ -324,8 +324,8 @@ namespace XMLConverter
                                 // statement runs on a new connection built from GlobModl.strConn.
                                 try
                                 {
-                                    this.akr.Close();
-                                    this.akr.Dispose();
+                                    this.ADODataBase.Close();
+                                    this.ADODataBase.Dispose();
                                 }
                                 catch (Exception ex)
                                 {
@@ -334,8 +334,8 @@ namespace XMLConverter
                                 }
                                 try
                                 {
-                                    this.akr = new OleDbConnection(GlobModl.strConn);
-                                    this.akr.Open();
+                                    this.ADODataBase = new OleDbConnection(GlobModl.strConn);
+                                    this.ADODataBase.Open();
                                 }
                                 catch (Exception ex)
                                 {
@@ -345,7 +345,7 @@ namespace XMLConverter
                                 // If the reopen above failed, this execute throws, and the outer
                                 // catch reports it. Open errors are not lost even though they are
                                 // swallowed there.
-                                OleDbCommand oleDbCommand2 = new OleDbCommand(text2, this.akr);
+                                OleDbCommand oleDbCommand2 = new OleDbCommand(text2, this.ADODataBase);
                                 oleDbCommand2.ExecuteNonQuery();
                                 try
                                 {
@@ -362,7 +362,7 @@ namespace XMLConverter
                                 // the same connection.
                                 if (flag)
                                 {
-                                    oleDbCommand2 = new OleDbCommand("COMMIT", this.akr);
+                                    oleDbCommand2 = new OleDbCommand("COMMIT", this.ADODataBase);
                                     oleDbCommand2.ExecuteNonQuery();
                                     oleDbCommand2.Cancel();
                                 }
@@ -509,8 +509,8 @@ namespace XMLConverter
                                 string text2 = "Drop " + tableName + " " + text;
                                 try
                                 {
-                                    this.akr.Close();
-                                    this.akr.Dispose();
+                                    this.ADODataBase.Close();
+                                    this.ADODataBase.Dispose();
                                 }
                                 catch (Exception ex)
                                 {
@@ -519,15 +519,15 @@ namespace XMLConverter
                                 }
                                 try
                                 {
-                                    this.akr = new OleDbConnection(GlobModl.strConn);
-                                    this.akr.Open();
+                                    this.ADODataBase = new OleDbConnection(GlobModl.strConn);
+                                    this.ADODataBase.Open();
                                 }
                                 catch (Exception ex)
                                 {
                                     ProjectData.SetProjectError(ex);
                                     ProjectData.ClearProjectError();
                                 }
-                                OleDbCommand oleDbCommand = new OleDbCommand(text2, this.akr);
+                                OleDbCommand oleDbCommand = new OleDbCommand(text2, this.ADODataBase);
                                 oleDbCommand.ExecuteNonQuery();
                                 try
                                 {

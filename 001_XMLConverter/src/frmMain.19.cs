@@ -56,8 +56,8 @@ namespace XMLConverter
         private string[] selectedTables;
         private bool[] arrColumnState;
         private DataSet dsSource, scriptData;
-        // dbConnection serves the tree's catalog queries; akr stays open for a table's edits.
-        private OleDbConnection akr, aks, ADOAccess, ADODataBase, dbConnection;
+        // dbConnection serves the tree's catalog queries; ADODataBase stays open for a table's edits.
+        private OleDbConnection ADOAccess, ADODataBase, dbConnection;
 
         // The same state under the names the other copy of the code uses.
         private bool isLoading { get => _isLoading; set => _isLoading = value; }

@@ -167,11 +167,11 @@ namespace XMLConverter
 				try
 				{
 					string sQLstatement_ = string.Concat("DELETE from " + GlobModl.tableName, " where ROWID=?");
-					OleDbCommand oleDbCommand = new OleDbCommand(sQLstatement_, akr);
+					OleDbCommand oleDbCommand = new OleDbCommand(sQLstatement_, ADODataBase);
 					oleDbCommand.Parameters.AddWithValue("ROWID", dataRow["ROWID"]);
 					oleDbCommand.ExecuteNonQuery();
 					oleDbCommand.Cancel();
-					oleDbCommand = new OleDbCommand("COMMIT", akr);
+					oleDbCommand = new OleDbCommand("COMMIT", ADODataBase);
 					oleDbCommand.ExecuteNonQuery();
 					oleDbCommand.Cancel();
 				}

@@ -29,22 +29,22 @@ namespace XMLConverter
 			dsSource = ReadTable(SelectAll(), new OleDbConnection(GlobModl.strConn));
 		}
 
-		// An Oracle table opened for editing: ROWID comes last, akr stays open for the writes and
-		// the table's Prefix "Table" lets SaveCellToDatabase save its cells.
+		// An Oracle table opened for editing: ROWID comes last, ADODataBase stays open for the writes
+		// and the table's Prefix "Table" lets SaveCellToDatabase save its cells.
 		private void FillTableForEdit()
 		{
 			try
 			{
-				akr.Close();
+				ADODataBase.Close();
 			}
 			catch (Exception ex)
 			{
 				ProjectData.SetProjectError(ex);
 				ProjectData.ClearProjectError();
 			}
-			akr = new OleDbConnection(GlobModl.strConn);
-			akr.Open();
-			dsSource = ReadTable("SELECT " + GlobModl.tableName + ".*, ROWID FROM " + GlobModl.tableName, akr);
+			ADODataBase = new OleDbConnection(GlobModl.strConn);
+			ADODataBase.Open();
+			dsSource = ReadTable("SELECT " + GlobModl.tableName + ".*, ROWID FROM " + GlobModl.tableName, ADODataBase);
 			dsSource.Tables[GlobModl.tableName].Prefix = "Table";
 		}
 

@@ -376,10 +376,10 @@ namespace XMLConverter
             {
                 try
                 {
-                    // ᠲᙆ holds the column index of the last clicked cell. The hidden column is
-                    // also moved to the first display position.
-                    DataGridView1.Columns[ᠲᙆ].Visible = false;
-                    DataGridView1.Columns[ᠲᙆ].DisplayIndex = 0;
+                    // clickedColumn holds the column index of the last clicked cell. The hidden column
+                    // is also moved to the first display position.
+                    DataGridView1.Columns[clickedColumn].Visible = false;
+                    DataGridView1.Columns[clickedColumn].DisplayIndex = 0;
                 }
                 catch (Exception ex)
                 {
@@ -399,8 +399,8 @@ namespace XMLConverter
             {
                 // DisplayIndex must stay between 0 and the column count minus 1. Moving past
                 // either edge throws and is swallowed, so the column stays put.
-                SetDisplayIndex(DataGridView1.Columns[ᠲᙆ],
-                    checked(DataGridView1.Columns[ᠲᙆ].DisplayIndex + 1));
+                SetDisplayIndex(DataGridView1.Columns[clickedColumn],
+                    checked(DataGridView1.Columns[clickedColumn].DisplayIndex + 1));
             }
             catch (Exception ex)
             {
@@ -417,8 +417,8 @@ namespace XMLConverter
         {
             try
             {
-                SetDisplayIndex(DataGridView1.Columns[ᠲᙆ],
-                    checked(DataGridView1.Columns[ᠲᙆ].DisplayIndex - 1));
+                SetDisplayIndex(DataGridView1.Columns[clickedColumn],
+                    checked(DataGridView1.Columns[clickedColumn].DisplayIndex - 1));
             }
             catch (Exception ex)
             {
@@ -451,20 +451,20 @@ namespace XMLConverter
                     // Freezing a DataGridView column also freezes the columns displayed to its
                     // left, and unfreezing releases those to its right. The headers of the
                     // affected range are set to italic or regular to match.
-                    if (DataGridView1.Columns[ᠲᙆ].Frozen)
+                    if (DataGridView1.Columns[clickedColumn].Frozen)
                     {
                         int i;
                         int UB;
-                        DataGridView1.Columns[ᠲᙆ].Frozen = false;
+                        DataGridView1.Columns[clickedColumn].Frozen = false;
                         // The font size is rounded to a whole number before use.
                         var selFont =
                             new Font(GlobModl.GridFont, (float)Conversions.ToInteger(GlobModl.GridFontSize),
                                 XMLTrVw.FontValue("Regular"));
-                        DataGridView1.Columns[ᠲᙆ].HeaderCell.Style.Font = selFont;
-                        if (ᠲᙆ < checked(DataGridView1.Columns.Count - 1))
+                        DataGridView1.Columns[clickedColumn].HeaderCell.Style.Font = selFont;
+                        if (clickedColumn < checked(DataGridView1.Columns.Count - 1))
                         {
                             UB = checked(DataGridView1.Columns.Count - 1);
-                            int key4 = checked(ᠲᙆ + 1);
+                            int key4 = checked(clickedColumn + 1);
                             for (i = key4; i <= UB; i++)
                                 DataGridView1.Columns[i].HeaderCell.Style.Font = selFont;
                         }
@@ -473,15 +473,15 @@ namespace XMLConverter
                     {
                         int i;
                         int UB;
-                        DataGridView1.Columns[ᠲᙆ].Frozen = true;
+                        DataGridView1.Columns[clickedColumn].Frozen = true;
                         var selFont =
                             new Font(GlobModl.GridFont, (float)Conversions.ToInteger(GlobModl.GridFontSize),
                                 XMLTrVw.FontValue("Italic"));
-                        DataGridView1.Columns[ᠲᙆ].HeaderCell.Style.Font = selFont;
-                        if (ᠲᙆ > 0)
+                        DataGridView1.Columns[clickedColumn].HeaderCell.Style.Font = selFont;
+                        if (clickedColumn > 0)
                         {
                             int key2 = 0;
-                            UB = checked(ᠲᙆ - 1);
+                            UB = checked(clickedColumn - 1);
                             for (i = key2; i <= UB; i++)
                                 DataGridView1.Columns[i].HeaderCell.Style.Font = selFont;
                         }
@@ -520,11 +520,11 @@ namespace XMLConverter
                     // The "\n[Unique]" marker in the header tells whether the grid is showing
                     // distinct values. The action toggles between the distinct view and the full
                     // table.
-                    if (Strings.InStr(DataGridView1.Columns[ᠲᙆ].HeaderText, "\n[Unique]",
+                    if (Strings.InStr(DataGridView1.Columns[clickedColumn].HeaderText, "\n[Unique]",
                             CompareMethod.Binary) > 0)
                     {
-                        DataGridView1.Columns[ᠲᙆ].HeaderText = Strings.Replace(
-                            DataGridView1.Columns[ᠲᙆ].HeaderText, "\n[Unique]", "", 1, -1,
+                        DataGridView1.Columns[clickedColumn].HeaderText = Strings.Replace(
+                            DataGridView1.Columns[clickedColumn].HeaderText, "\n[Unique]", "", 1, -1,
                             CompareMethod.Binary);
                         DataGridView1.DataSource = BindingSource1; // the full table, as picking it in the tree binds it
                     }
@@ -533,13 +533,13 @@ namespace XMLConverter
                         // The name is kept because setting DataSource rebuilds the grid's
                         // columns (without the hidden ones). The marker goes on the column of
                         // that name after rebinding.
-                        string gridCurrentIndex = DataGridView1.Columns[ᠲᙆ].Name;
+                        string gridCurrentIndex = DataGridView1.Columns[clickedColumn].Name;
                         var distFilter = new DataTableDistinct();
                         var distTable = new DataTable();
                         // The header text is passed before the marker is added, so it is the plain
                         // column name.
                         distTable = distFilter.SelectDistinct(this.DataGridView1_DataTable(),
-                            DataGridView1.Columns[ᠲᙆ].HeaderText, true, "");
+                            DataGridView1.Columns[clickedColumn].HeaderText, true, "");
                         distTable.TableName = GlobModl.tableName;
                         DataGridView1.DataSource = distTable;
                         {
@@ -579,7 +579,7 @@ namespace XMLConverter
                 // Unlike btnFilter_Click, the dialog is told which column was clicked. The marker
                 // is stripped so the name matches the table column.
                 withEventsField_DataGrid1.ColumnName =
-                    Strings.Replace(DataGridView1.Columns[ᠲᙆ].HeaderText,
+                    Strings.Replace(DataGridView1.Columns[clickedColumn].HeaderText,
                         "\n[Unique]", "",
                         1, -1, CompareMethod.Binary);
                 withEventsField_DataGrid1.ShowDialog();
@@ -728,7 +728,7 @@ namespace XMLConverter
             {
                 // ColumnIndex is -1 for a row header click. The column menus then fail on
                 // Columns[-1] inside their try and do nothing.
-                ᠲᙆ = e.ColumnIndex;
+                clickedColumn = e.ColumnIndex;
             }
             catch (Exception ex)
             {

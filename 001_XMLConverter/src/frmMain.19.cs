@@ -50,7 +50,7 @@ namespace XMLConverter
         internal PageSetupDialog PageSetupDialog1;
 
         // State. strFname is the source file or database name, targetExt the output extension.
-        private int selectedRow, lastColumnIndex, currentRow, currentColumn, editedRow, hiddenPaneWidth, hiddenPane, ᠲᙆ, editState, headerHeight, splitStart, objectCount, SheetsInWBk;
+        private int selectedRow, lastColumnIndex, currentRow, currentColumn, editedRow, hiddenPaneWidth, hiddenPane, clickedColumn, editState, headerHeight, splitStart, objectCount, SheetsInWBk;
         private bool isSplitting, allTablesChecked, allViewsChecked, allSynonymsChecked, isTableEmpty, isBusy, isModified;
         private string targetExt, sourceTableName, sourceColName, currentCellValue, dbName;
         private string[] selectedTables;

@@ -17,7 +17,7 @@ namespace XMLConverter
 				checked
 				{
 					DataGridView dataGridView = this.DataGridView1;
-					if (dataGridView.Columns[this.ᠲᙆ].Frozen)
+					if (dataGridView.Columns[this.clickedColumn].Frozen)
 					{
 						this.menuColumn4.Text = "Defreeze Column";
 					}

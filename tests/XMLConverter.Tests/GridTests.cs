@@ -83,7 +83,7 @@ public class GridTests : IDisposable
     {
         // Demo: the registration dialog instead of the action.
         GlobModl.bConsoleAppExprd = true;
-        Set(f, "ᠲᙆ", 2);
+        Set(f, "clickedColumn", 2);
         WithDialog<frmRegister>(() => Click("menuColumn1_Click"), d => d.Close());
         Assert.True(grid.Columns[2].Visible);
 
@@ -96,18 +96,18 @@ public class GridTests : IDisposable
         Assert.Contains("element name=\"City\"", xsd);
         Assert.DoesNotContain("element name=\"Price\"", xsd);
 
-        Set(f, "ᠲᙆ", 1);
+        Set(f, "clickedColumn", 1);
         Click("menuColumn_Opened");
         Assert.Equal("Freeze Column", f.menuColumn4.Text);
         Click("menuColumn4_Click");
         Assert.True(grid.Columns[1].Frozen);
         Assert.True(grid.Columns[1].HeaderCell.Style.Font.Italic);
 
-        Set(f, "ᠲᙆ", 3);
+        Set(f, "clickedColumn", 3);
         Click("menuColumn5_Click");
         Assert.Equal(new[] { "Dan", "Anna", "Bob" }, Names());
         Assert.Contains("[Unique]", grid.Columns["City"].HeaderText);
-        Set(f, "ᠲᙆ", grid.Columns["City"].Index);
+        Set(f, "clickedColumn", grid.Columns["City"].Index);
         Click("menuColumn5_Click");
         Assert.Equal(4, Names().Length);
     }
@@ -116,15 +116,15 @@ public class GridTests : IDisposable
     [Fact]
     public void MoveRightAndLeftReorderTheColumnsAndTheXsdFollows()
     {
-        Set(f, "ᠲᙆ", 0);
+        Set(f, "clickedColumn", 0);
         Click("menuColumn2_Click");
         Click("menuColumn2_Click");
         Click("ToolStripMenuItem10_Click");
         string xsd = ((XMLView)Get(f, "XMLVw")).rchTextBox.Text;
         Assert.True(xsd.IndexOf("element name=\"Price\"") < xsd.IndexOf("element name=\"Name\""));
-        Set(f, "ᠲᙆ", 3);
+        Set(f, "clickedColumn", 3);
         Click("menuColumn3_Click");
-        Set(f, "ᠲᙆ", 0);
+        Set(f, "clickedColumn", 0);
         Click("menuColumn2_Click");
         Assert.Equal(new[] { "Born", "Price", "City", "Name" }, grid.Columns.Cast<DataGridViewColumn>().OrderBy(c => c.DisplayIndex).Select(c => c.Name));
     }
@@ -149,7 +149,7 @@ public class GridTests : IDisposable
     [Fact]
     public void FilterColumnBuildsNumberRangeAndTextOperatorExpressions()
     {
-        Set(f, "ᠲᙆ", 2);
+        Set(f, "clickedColumn", 2);
         WithDialog<frmFilter>(() => Click("menuColumn6_Click"), d =>
         {
             WithDialog<frmFilterNumeric>(() => d.Controls.OfType<Panel>().SelectMany(p => p.Controls.OfType<Button>()).First(b => b.Text == "Condition...").PerformClick(), n =>

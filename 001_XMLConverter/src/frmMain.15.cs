@@ -188,7 +188,7 @@ namespace XMLConverter
             try
             {
                 this.Refresh();
-                ឨᙆ(20, ᙵ.agf);
+                ShowProgress(20, ᙵ.agf);
                 FileInfo tempFile = new FileInfo(GlobModl.TempDir + ᙵ.agh);
                 if (tempFile.Exists)
                 {
@@ -244,11 +244,11 @@ namespace XMLConverter
             try
             {
                 this.Refresh();
-                ឨᙆ(30, ᙵ.ahd);
+                ShowProgress(30, ᙵ.ahd);
                 OleDbConnection connection = new OleDbConnection(ᙵ.ahf + GlobModl.TempDir + ᙵ.ᠠᙅ);
                 connection.Open();
                 this.Refresh();
-                ឨᙆ(50, ᙵ.ᠢᙅ);
+                ShowProgress(50, ᙵ.ᠢᙅ);
 
                 string sql = "Create table " + TabName + ᙵ.ᠤᙅ + TabName + ᙵ.ᠦᙅ;
                 try

@@ -680,7 +680,7 @@ namespace XMLConverter {
                 // the cursor returns to row currentRow.
                 if (success)
                 {
-                    ធᙆ();
+                    FillTableForEdit();
                     DataGrid1.SetDataBinding(dsSource, GlobModl.tableName);
                     DataGrid1.Refresh();
                     DataGrid1.CurrentRowIndex = currentRow;

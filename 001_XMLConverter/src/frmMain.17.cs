@@ -88,7 +88,7 @@ namespace XMLConverter
                             DataGrid dataGrid = this.DataGrid1;
                             this.prgrBar.Visible = true;
                             this.lblPrg.Visible = true;
-                            this.ឨᙆ(10, "Run SQL script");
+                            this.ShowProgress(10, "Run SQL script");
                             // MultipleTables picks the older DataGrid, with custom styles.
                             // Otherwise the DataGridView is used with the binding navigator. The
                             // unused control is undocked.
@@ -108,7 +108,7 @@ namespace XMLConverter
                                 dataGrid.ParentRowsForeColor = Color.SlateBlue;
                                 // With fType 4 or less the grid is read-only.
                                 dataGrid.ReadOnly = (GlobModl.fType <= 4);
-                                this.ឨᙆ(90, "Run SQL script");
+                                this.ShowProgress(90, "Run SQL script");
                                 dataGrid.Name = "DataGrid1";
                                 dataGrid.CaptionText = GlobModl.tableName;
                                 // This clears the first 256 entries. The array must be at least
@@ -228,7 +228,7 @@ namespace XMLConverter
                                 }
                             }
                             dataGrid = null;
-                            this.ឨᙆ(100, "Done");
+                            this.ShowProgress(100, "Done");
                             this.prgrBar.Visible = false;
                             this.lblPrg.Visible = false;
                             this.TabControl1.SelectedTab = this.TabPage1;

@@ -72,11 +72,6 @@ namespace XMLConverter
             FrmMain_Load(sender, e);
             frmMain_Resize(sender, e); // the panes at the sizes Load restored
         }
-        private void Bgp() => LoadSettings();
-        private void ᝫᙆ(string strFName) => Load_Data(strFName);
-        private void ᝬᙆ(bool reopen) => OpenDatabase(reopen);
-        private bool ឭᙆ() => SaveCellToDatabase();
-        private void ឨᙆ(int percent, string status) => ShowProgress(percent, status);
         private void InfoBar(int percent, string status) => ShowProgress(percent, status);
         private void ProgressBar(int percent, string status) => ShowProgress(percent, status);
         private void ProgressBarPositionSaved(int percent, string status) => ShowProgress(percent, status);
@@ -222,7 +217,6 @@ namespace XMLConverter
         private void amb(int mode) => throw new NotImplementedException();
         private void amc() => throw new NotImplementedException();
         private void ឲᙆ() => throw new NotImplementedException();
-        private void ធᙆ() => FillTableForEdit();
         private string CellColName(int column) => throw new NotImplementedException();
     }
 }

@@ -29,7 +29,7 @@ namespace XMLConverter
 					flag = true;
 					if (GlobModl.fType == 5)
 					{
-						flag = ឭᙆ();
+						flag = SaveCellToDatabase();
 					}
 					if (dsSource.Tables[0].Rows.Count > 0)
 					{

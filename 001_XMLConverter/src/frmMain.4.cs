@@ -66,7 +66,7 @@ namespace XMLConverter
 			prgrBar.Visible = false;
 			lblPrg.Visible = false;
 			
-			Bgp();
+			LoadSettings();
 			// In either console mode the Welcome menu item is locked on and ShowWelcome is forced
 			// true, so the welcome dialog below always opens there.
 			if (GlobModl.bConsoleApp | GlobModl.bConsoleAppExprd) {

@@ -135,12 +135,12 @@ namespace XMLConverter
 
         private void OpenItem_Click(object sender, EventArgs e)
         {
-            this.ᝫᙆ("");
+            this.Load_Data("");
         }
 
         private void ProcessItem_Click(object sender, EventArgs e)
         {
-            this.ᝬᙆ(false);
+            this.OpenDatabase(false);
         }
 
         private void SaveTargetItem_Click(object sender, EventArgs e)
@@ -375,7 +375,7 @@ namespace XMLConverter
                 this.prgrBar.Visible = true;
                 this.lblPrg.Visible = true;
                 this.Refresh();
-                this.ឨᙆ(10, "Create XSD schema");
+                this.ShowProgress(10, "Create XSD schema");
                 string xmlFileText = string.Empty;
                 if (GlobModl.MultipleTables)
                 {
@@ -410,7 +410,7 @@ namespace XMLConverter
                 // GetXmlSchema returns a string declared as utf-16. The declaration is stripped of
                 // its encoding so a saved file does not claim utf-16.
                 xmlFileText = Strings.Replace(xmlFileText, "<?xml version=\"1.0\" encoding=\"utf-16\"?>", "<?xml version=\"1.0\"?>", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary);
-                this.ឨᙆ(70, "Create XSD schema");
+                this.ShowProgress(70, "Create XSD schema");
                 if (GlobModl.fType == 2)
                 {
                     // For fType 2 the encoded table name is replaced by one without $ and '. For
@@ -419,9 +419,9 @@ namespace XMLConverter
                     xmlFileText = Strings.Replace(xmlFileText, XmlConvert.EncodeName(GlobModl.tableName), XmlConvert.EncodeName(XmlTableName(GlobModl.tableName)), 1, -1, Microsoft.VisualBasic.CompareMethod.Binary);
                 }
                 this.ShowInView(xmlFileText, "xsd");
-                this.ឨᙆ(90, "Create XSD schema");
+                this.ShowProgress(90, "Create XSD schema");
                 this.Refresh();
-                this.ឨᙆ(100, "Done");
+                this.ShowProgress(100, "Done");
                 this.prgrBar.Visible = false;
                 this.lblPrg.Visible = false;
             }

@@ -136,7 +136,7 @@ namespace XMLConverter
 				XmlNamespaceManager names = new XmlNamespaceManager(document.NameTable);
 				names.AddNamespace("w", "http://schemas.openxmlformats.org/wordprocessingml/2006/main");
 
-				ឨᙆ(20, GlobModl.strGLOBAL_DELETE_EXISTING_FILES);
+				ShowProgress(20, GlobModl.strGLOBAL_DELETE_EXISTING_FILES);
 				try
 				{
 					FileSystem.Kill(GlobModl.TempDir + GlobModl.JRO_MDB_NAME);
@@ -148,7 +148,7 @@ namespace XMLConverter
 				}
 				WriteTempMdb();
 
-				ឨᙆ(50, GlobModl.strGLOBAL_CREATE_TABLE);
+				ShowProgress(50, GlobModl.strGLOBAL_CREATE_TABLE);
 				OleDbConnection connection = new OleDbConnection(GlobModl.ACCESS_OPENSTR + GlobModl.TempDir + GlobModl.JRO_MDB_NAME);
 				connection.Open();
 				new OleDbCommand(GlobModl.strCRT_TBL + TabName + GlobModl.strGLOBAL_OPEN_PAREN + TabName + GlobModl.strGLOBAL_2ND_SQTBL + ")", connection).ExecuteNonQuery();

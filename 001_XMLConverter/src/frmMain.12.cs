@@ -87,7 +87,7 @@ namespace XMLConverter
                         FileSystem.FileClose(fileNumber);
                     }
 
-                    ProgressBar(10, "Stripping invalid characters");
+                    ShowProgress(10, "Stripping invalid characters");
                     sheetCount = SheetsInWBk;
                     sheetInfo = new string[sheetCount + 1, 5];
                     columnTypes = new string[sheetCount + 1, 255];
@@ -119,7 +119,7 @@ namespace XMLConverter
 
                 try
                 {
-                    ProgressBar(15, "Copying Workbook");
+                    ShowProgress(15, "Copying Workbook");
                     var tempWorkbook = new FileInfo(GlobModl.TempDir + "workbook.xls");
                     if (tempWorkbook.Exists)
                     {
@@ -154,7 +154,7 @@ namespace XMLConverter
                     return Xls2Mdb;
                 }
 
-                ProgressBar(20, "Creating Structures");
+                ShowProgress(20, "Creating Structures");
                 string connString;
                 if (Operators.CompareString(Strings.UCase(Strings.Mid(sourcePath, Strings.Len(sourcePath) - 3)), ".XLS", false) == 0)
                     connString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + sourcePath +
@@ -170,7 +170,7 @@ namespace XMLConverter
                                              new object[] { null, null, null, "TABLE" });
                 try
                 {
-                    ProgressBar(25, "Defining Data Types");
+                    ShowProgress(25, "Defining Data Types");
                     int lastSheet = sheetCount - 1;
                     sheet = 0;
                     while (sheet <= lastSheet)
@@ -232,7 +232,7 @@ namespace XMLConverter
                     return Xls2Mdb;
                 }
 
-                ProgressBar(30, "Creating Database Schema");
+                ShowProgress(30, "Creating Database Schema");
                 string tereo = "workbook" + ".mdb";
 
                 string target = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + GlobModl.TempDir + tereo;
@@ -279,7 +279,7 @@ namespace XMLConverter
                                 recordCount = recordCount + 1;
 
                                 if ((double)recordCount / (double)recordTotal < 60.0d)
-                                    ProgressBar((int)Math.Round(30d + (double)recordCount / (double)recordTotal),
+                                    ShowProgress((int)Math.Round(30d + (double)recordCount / (double)recordTotal),
                                         "Writing Records");
 
                                 var tableName = sheetInfo[sheet, 4];

@@ -269,7 +269,7 @@ namespace XMLConverter
 			try
 			{
 				Refresh();
-				ProgressBarPositionSaved(20, GlobModl.strGLOBAL_DELETE_EXISTING_FILES);
+				ShowProgress(20, GlobModl.strGLOBAL_DELETE_EXISTING_FILES);
 				FileInfo fi = new FileInfo(GlobModl.TempDir + GlobModl.JRO_MDB_NAME);
 				if (fi.Exists)
 				{
@@ -319,12 +319,12 @@ namespace XMLConverter
 			try
 			{
 				Refresh();
-				ProgressBarPositionSaved(30, GlobModl.strGLOBAL_ADO_REFERENCE);
+				ShowProgress(30, GlobModl.strGLOBAL_ADO_REFERENCE);
 				string strCon = GlobModl.ACCESS_OPENSTR + GlobModl.TempDir + GlobModl.JRO_MDB_NAME;
 				OleDbConnection cn = new OleDbConnection(strCon);
 				cn.Open();
 				Refresh();
-				ProgressBarPositionSaved(50, GlobModl.strGLOBAL_CREATE_TABLE);
+				ShowProgress(50, GlobModl.strGLOBAL_CREATE_TABLE);
 				strSql = GlobModl.strCRT_TBL + tmpTbl + GlobModl.strGLOBAL_OPEN_PAREN;
 				if (!GlobModl.Delimited && !ODBC)
 				{

@@ -72,9 +72,6 @@ namespace XMLConverter
             FrmMain_Load(sender, e);
             frmMain_Resize(sender, e); // the panes at the sizes Load restored
         }
-        private void InfoBar(int percent, string status) => ShowProgress(percent, status);
-        private void ProgressBar(int percent, string status) => ShowProgress(percent, status);
-        private void ProgressBarPositionSaved(int percent, string status) => ShowProgress(percent, status);
 
         // Designer handler names, joined to the bodies of the same menu item or button.
         private void ToolStripMenuItem4_Click(object sender, EventArgs e) => mnuHelp_Click(sender, e);

@@ -85,7 +85,7 @@ namespace XMLConverter
 					lblSource.BackColor = SystemColors.ActiveCaption;
 					Refresh();
 
-					InfoBar(5, "Data Source file openning. Please wait...");
+					ShowProgress(5, "Data Source file openning. Please wait...");
 
 					string docType;
 					// This takes the text after the last dot, upper-cased, so "x.XlsX" becomes
@@ -108,13 +108,13 @@ namespace XMLConverter
 
 						if (GlobModl.XlsConvertMode)
 						{
-							InfoBar(0, "Open " + strFname);
+							ShowProgress(0, "Open " + strFname);
 							frmXlsConvertMode frm;
 							frm = new frmXlsConvertMode();
 							frm.ShowDialog();
 							frm.Dispose();
 							Refresh();
-							InfoBar(5, "Open " + strFname);
+							ShowProgress(5, "Open " + strFname);
 						}
 
 						GlobModl.FastXls = true;
@@ -127,13 +127,13 @@ namespace XMLConverter
 						GlobModl.fType = 2;
 						if (GlobModl.XlsConvertMode)
 						{
-							InfoBar(0, "Open " + strFname);
+							ShowProgress(0, "Open " + strFname);
 							frmXlsConvertMode frm;
 							frm = new frmXlsConvertMode();
 							frm.ShowDialog();
 							frm.Dispose();
 							Refresh();
-							InfoBar(5, "Open " + strFname);
+							ShowProgress(5, "Open " + strFname);
 						}
 
 						GlobModl.FastXls = true;
@@ -259,14 +259,14 @@ namespace XMLConverter
 
 					Refresh();
 
-					InfoBar(60, "Define names of Excel spreadsheets");
+					ShowProgress(60, "Define names of Excel spreadsheets");
 					if (GlobModl.fType == 2 & GlobModl.FastXls)
 					{
 						intSheets = SheetsList();
 					}
 					Refresh();
 
-					InfoBar(70, "Define names of Excel spreadsheets");
+					ShowProgress(70, "Define names of Excel spreadsheets");
 					string strDBName;
 
 					// objConn is null on the first load. The empty catch absorbs that as well as
@@ -310,7 +310,7 @@ namespace XMLConverter
 						trv.Nodes.Add(nodTrv);
 						Refresh();
 
-						InfoBar(80, "Add to Tree database properties");
+						ShowProgress(80, "Add to Tree database properties");
 						nodTrv = new TreeNode("DBProperties");
 						nodTrv.Tag = "DBProperties";
 						trv.Nodes[0].Nodes.Add(nodTrv);
@@ -326,7 +326,7 @@ namespace XMLConverter
 						j = 1;
 						Refresh();
 
-						InfoBar(90, "Parse table schema and add to Tree");
+						ShowProgress(90, "Parse table schema and add to Tree");
 						foreach (DataRow trow in schemaTable.Rows)
 						{
 							string strTpname;
@@ -472,7 +472,7 @@ namespace XMLConverter
 						lblSource.BackColor = SystemColors.Control;
 						Refresh();
 
-						InfoBar(100, "Done");
+						ShowProgress(100, "Done");
 						objConn.Close();
 						trv.EndUpdate();
 						trv.ContextMenuStrip = null;

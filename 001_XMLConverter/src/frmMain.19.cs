@@ -59,13 +59,9 @@ namespace XMLConverter
         // dbConnection serves the tree's catalog queries; ADODataBase stays open for a table's edits.
         private OleDbConnection ADOAccess, ADODataBase, dbConnection;
 
-        // The same state under the names the other copy of the code uses.
-        private bool isLoading { get => _isLoading; set => _isLoading = value; }
-        private ImagingVariables imagingVars { get => _imagingVariables; set => _imagingVariables = value; }
-        private ImagingVariables ImageResources => _imagingVariables;
         private DBTreeView XMLTrVw => XMLVw.XMLTrVw;
 
-        // Calls under other names, joined to the bodies.
+        // The Load handler the constructor subscribes; FrmMain_Load holds the body.
         private void frmMain_Load(object sender, EventArgs e)
         {
             StartPosition = FormStartPosition.Manual; // Mono centres a CenterScreen form after Load, over the saved position

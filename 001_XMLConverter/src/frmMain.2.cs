@@ -25,7 +25,7 @@ namespace XMLConverter
             // starting values.
             isSplitting = false;
             splitStart = 0;
-            isLoading = false;
+            _isLoading = false;
             isBusy = false;
             isModified = false;
             // 257 entries allow indices 0 through 256; an index outside that range throws
@@ -38,7 +38,7 @@ namespace XMLConverter
             currentColumn = 0;
             menuColumn = new ContextMenuStrip();
             XMLVw = new XMLView(true);
-            imagingVars = new ImagingVariables();
+            _imagingVariables = new ImagingVariables();
             // This must stay last. It assigns every control property below, and each property
             // setter that hooks events relies on the handlers it names.
             InitializeComponent();

@@ -119,13 +119,13 @@ namespace XMLConverter
             tvwData.CheckBoxes = GlobModl.MultipleTables;
             DataGridView1.Visible = !GlobModl.MultipleTables;
             BindingNavigator1.Visible = !GlobModl.MultipleTables;
-            btnOptions.Image = ImageResources.StringImage(ImageResources.gifPreferences);
+            btnOptions.Image = _imagingVariables.StringImage(_imagingVariables.gifPreferences);
             btnOptions.ImageScaling = ToolStripItemImageScaling.None;
             btnOptions.Enabled = false;
-            btnPrint.Image = ImageResources.StringImage(ImageResources.gifPrint);
+            btnPrint.Image = _imagingVariables.StringImage(_imagingVariables.gifPrint);
             btnPrint.ImageScaling = ToolStripItemImageScaling.None;
             btnPrint.Enabled = false;
-            btnFilter.Image = ImageResources.StringImage(ImageResources.gifFilter);
+            btnFilter.Image = _imagingVariables.StringImage(_imagingVariables.gifFilter);
             btnFilter.ImageScaling = ToolStripItemImageScaling.None;
             btnFilter.Enabled = false;
             if (GlobModl.MultipleTables)

@@ -10,22 +10,22 @@ namespace XMLConverter {
 
         private void RunButton_Click(object sender, System.EventArgs e)
         {
-            ឲᙆ();
+            Run();
         }
 
         private void ExportButton_Click(object sender, System.EventArgs e)
         {
-            amb(1);
+            Export(1);
         }
 
         private void ExecuteButton_Click(object sender, System.EventArgs e)
         {
-            amc();
+            Execute();
         }
 
         private void ExportDefaultButton_Click(object sender, System.EventArgs e)
         {
-            amb(0);
+            Export(0);
         }
 
         /// <summary>

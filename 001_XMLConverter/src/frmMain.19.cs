@@ -206,10 +206,11 @@ namespace XMLConverter
                 DataGridView1.AutoResizeColumns(mode);
         }
 
-        // Jobs of later issues: the generators, table loading and the readers of each source kind.
-        private void amb(int mode) => throw new NotImplementedException();
-        private void amc() => throw new NotImplementedException();
-        private void ឲᙆ() => throw new NotImplementedException();
+        // The actions of RunButton_Click, ExportButton_Click and ExecuteButton_Click, which no
+        // control raises, and the column letters of Xls2Mdb's row range have no body; each throws.
+        private void Export(int mode) => throw new NotImplementedException();
+        private void Execute() => throw new NotImplementedException();
+        private void Run() => throw new NotImplementedException();
         private string CellColName(int column) => throw new NotImplementedException();
     }
 }

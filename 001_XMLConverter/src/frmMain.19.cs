@@ -10,9 +10,9 @@ using Microsoft.VisualBasic.CompilerServices;
 namespace XMLConverter
 {
     /// <summary>
-    /// The declarations the other frmMain parts read but lost: backing fields of the control
-    /// properties, controls InitializeComponent creates, state fields, and the designer's handler
-    /// names joined to the bodies written under readable names.
+    /// Declarations the other frmMain parts use: backing fields of the control properties,
+    /// controls InitializeComponent creates, state fields, and the designer's handler names
+    /// joined to the bodies of the same menu items and buttons.
     /// </summary>
     public partial class frmMain : Form
     {
@@ -37,7 +37,7 @@ namespace XMLConverter
             _ToolStripMenuItem14, _ToolStripMenuItem15, _ToolStripMenuItem16, _ToolStripMenuItem18, _ToolStripMenuItem19, _ToolStripMenuItem30,
             _ToolStripMenuItem36, _ToolStripMenuItemOracleView;
 
-        // Controls created in InitializeComponent (frmMain.3.cs) that had no declaration.
+        // Controls InitializeComponent creates without a property.
         internal XPButton btnLeft, btnRght, tlBtnFileOpen, tlBtnDBOpen, tlBtnSave, tlBtnDTD, tlBtnXSD, tlBtnXML, tlBtnIE, tlBtnXML2;
         internal ToolStripMenuItem mnuCreateFunction, mnuCreatePackage, mnuCreateProc, mnuCreateTrigger, mnuDeleteFunction, mnuDeletePackage,
             mnuDeleteProc, mnuDeleteTable, mnuDeleteTrigger, mnuDeleteView, ToolStripMenuItem20, ToolStripMenuItem23, ToolStripMenuItem24,

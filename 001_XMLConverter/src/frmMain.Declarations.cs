@@ -193,7 +193,7 @@ namespace XMLConverter
             grid.DataBindingComplete += SizeGridColumns;
             grid.AllowUserToResizeColumns = GlobModl.DGVAllowUserToResizeColumns;
             grid.AlternatingRowsDefaultCellStyle.BackColor = GlobModl.AlternateColors ? Color.FromArgb(Conversions.ToInteger(GlobModl.DataGridAltBackColor)) : Color.Empty;
-            grid.DefaultCellStyle.Font = new Font(GlobModl.GridFont, (float)Conversions.ToInteger(GlobModl.GridFontSize), XMLTrVw.FontValue(GlobModl.GridFontStyle));
+            grid.DefaultCellStyle.Font = new Font(GlobModl.GridFont, Conversions.ToInteger(GlobModl.GridFontSize), XMLTrVw.FontValue(GlobModl.GridFontStyle));
             SizeGridColumns(grid, null);
         }
 

@@ -195,7 +195,7 @@ namespace XMLConverter
         /// <summary>Shows an output in the XML view: the editor font, the source's name and a tab of kind ext.</summary>
         private void ShowInView(string text, string ext)
         {
-            this.XMLVw.rchTextBox.Font = new Font(GlobModl.EditFont, (float) Conversions.ToInteger(GlobModl.EditSize), this.XMLVw.XMLTrVw.FontValue(GlobModl.EditStyle));
+            this.XMLVw.rchTextBox.Font = new Font(GlobModl.EditFont, Conversions.ToInteger(GlobModl.EditSize), this.XMLVw.XMLTrVw.FontValue(GlobModl.EditStyle));
             this.XMLVw.Visible = true;
             this.XMLVw.XMLfileName = this.strFname;
             this.XMLVw.PopulateTabs(text, 0, ext);
@@ -250,7 +250,7 @@ namespace XMLConverter
                 DataTable scenario = GlobModl.Scenario && GlobModl.MappMeth == 1 && writMeth != 3 ? ScenarioRows(src) : null;
                 string rows = scenario != null ? this.ScenarioRecords(t, scenario) : writMeth == 3 ? NoDecl(sw.ToString()) + "\n" : this.RenameRows(sw.ToString(), src);
                 // As in the console, the encoded table name becomes the one without $ and ' wherever it occurs.
-                sb.Append(Strings.Replace(rows, XmlConvert.EncodeName(src.TableName), XmlConvert.EncodeName(Conversions.ToString(this.sourceTableName))));
+                sb.Append(Strings.Replace(rows, XmlConvert.EncodeName(src.TableName), XmlConvert.EncodeName(this.sourceTableName)));
                 if (writMeth == 5) sb.Append("</dataset>\n");
                 sb.Append("</" + this.BuildEndTag(2, i + 1) + ">\n");
             }
@@ -261,7 +261,7 @@ namespace XMLConverter
             // A date whose time part is midnight is cut down to the date.
             body = Strings.Replace(Strings.Replace(body, " 12:00:00 AM<", "<"), " 12:00:00 AM\"", "\"");
             string decl = "<?xml version=\"1.0\" encoding=\"UTF-8\" ?>\n";
-            if (GlobModl.allowXSL && writMeth <= 2 && GlobModl.MappMeth <= 2 && Conversions.ToString(this.targetExt) == "xml")
+            if (GlobModl.allowXSL && writMeth <= 2 && GlobModl.MappMeth <= 2 && this.targetExt == "xml")
             {
                 // The stylesheet goes to TempDir (removed at exit) and is referenced by its file name from the
                 // XML, which the view keeps beside it (TempDir + "Temp.xml").
@@ -589,7 +589,7 @@ namespace XMLConverter
         /// column of its name, else the mapping's value. Null when the dialog is cancelled.</summary>
         private string XsdMappedXml(DataTable src)
         {
-            var frm = new frmXSD { DatabaseXMLName = Conversions.ToString(this.strFname) };
+            var frm = new frmXSD { DatabaseXMLName = this.strFname };
             frm.ShowDialog();
             DataSet map = frm.XMLTrVw.DataSet;
             frm.Dispose();

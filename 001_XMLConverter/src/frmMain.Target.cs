@@ -212,7 +212,7 @@ namespace XMLConverter
                 // and @ with " at ", then XML-encoding. For example, "R&D #1" becomes
                 // "R_x0020_AND_x0020_D_x0020_No1". A blank SubTagName gives "SubTag" plus the
                 // level, e.g. "SubTag2".
-                string str = Operators.CompareString(rows[0]["SubTagName"].ToString(), string.Empty, false) == 0 ? ("SubTag" + Conversions.ToString((int)num)) : XmlConvert.EncodeName(Strings.Replace(Strings.Replace(Strings.Replace(Strings.Replace(Strings.Replace(rows[0]["SubTagName"].ToString(), "$", "", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary), "'", "", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary), "&", " AND ", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary), "#", "No", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary), "@", " at ", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary));
+                string str = Operators.CompareString(rows[0]["SubTagName"].ToString(), string.Empty, false) == 0 ? ("SubTag" + Conversions.ToString(num)) : XmlConvert.EncodeName(Strings.Replace(Strings.Replace(Strings.Replace(Strings.Replace(Strings.Replace(rows[0]["SubTagName"].ToString(), "$", "", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary), "'", "", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary), "&", " AND ", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary), "#", "No", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary), "@", " at ", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary));
                 try
                 {
                     enumerator = rows.GetEnumerator();
@@ -222,7 +222,7 @@ namespace XMLConverter
                         int num3 = LevelOf(Conversions.ToString(current["Lvl"]));
                         // Form.Tag is an object and holds the current row's tag name, so the
                         // comparisons below go through the object operators.
-                        this.Tag = (Operators.CompareString(current["SubTagName"].ToString(), string.Empty, false) == 0) ? ("SubTag" + Conversions.ToString((int)num3)) : XmlConvert.EncodeName(Strings.Replace(Strings.Replace(Strings.Replace(Strings.Replace(Strings.Replace(current["SubTagName"].ToString(), "$", "", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary), "'", "", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary), "&", " AND ", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary), "#", "No", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary), "@", " at ", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary));
+                        this.Tag = (Operators.CompareString(current["SubTagName"].ToString(), string.Empty, false) == 0) ? ("SubTag" + Conversions.ToString(num3)) : XmlConvert.EncodeName(Strings.Replace(Strings.Replace(Strings.Replace(Strings.Replace(Strings.Replace(current["SubTagName"].ToString(), "$", "", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary), "'", "", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary), "&", " AND ", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary), "#", "No", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary), "@", " at ", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary));
                         // This is the first deeper row with the wanted name. It starts the match
                         // and raises the baseline level to that row.
                         if (Conversions.ToBoolean(Operators.AndObject(num3 > num2, Operators.CompareObjectEqual(tagName, this.Tag, false))))

@@ -261,7 +261,7 @@ namespace XMLConverter
 						// example, a tree height of 301 gives Top 150, because Math.Round rounds
 						// 150.5 to even.
 						this.Refresh();
-						lblOpenTable.Top = checked((int)Math.Round(tvwData.Height / (double)2));
+						lblOpenTable.Top = checked((int)Math.Round(tvwData.Height / 2.0));
 						lblOpenTable.Left = checked(Splitter1.Left + 10);
 						// Mono's DataGridView throws when its source changes under it, so it is unbound
 						// first.

@@ -37,7 +37,7 @@ namespace XMLConverter
 			string strSql;
 			string[,] SplitArr;
 			bool bRtn;
-			string tmpTbl = StringType.FromObject(Interaction.IIf(!ODBC, (object)strFname, RuntimeHelpers.GetObjectValue(Interaction.IIf(StringType.StrCmp(GlobModl.db_ConnStr, "", false) == 0, (object)GlobModl.strGLOBAL_NO_OASIS_EXE_FOUND, (object)GlobModl.db_ConnStr))));
+			string tmpTbl = StringType.FromObject(Interaction.IIf(!ODBC, strFname, RuntimeHelpers.GetObjectValue(Interaction.IIf(StringType.StrCmp(GlobModl.db_ConnStr, "", false) == 0, GlobModl.strGLOBAL_NO_OASIS_EXE_FOUND, GlobModl.db_ConnStr))));
 			lPos = Strings.InStrRev(tmpTbl, ".", -1, CompareMethod.Binary);
 			if (lPos > 0)
 			{

@@ -193,7 +193,6 @@ namespace XMLConverter
                 // Any failure, including a malformed filter expression, is swallowed here and the
                 // grid keeps its current source.
                 ProjectData.SetProjectError(ex);
-                Exception exc = ex;
                 ProjectData.ClearProjectError();
             }
         }
@@ -219,7 +218,6 @@ namespace XMLConverter
                 catch (Exception ex)
                 {
                     ProjectData.SetProjectError(ex);
-                    Exception exBinding = ex;
                     try
                     {
                         var getBindingCol = (CurrencyManager)BindingContext[dsSource.Tables[GlobModl.tableName], DataGridView1.DataMember];
@@ -228,7 +226,6 @@ namespace XMLConverter
                     catch (Exception exbC)
                     {
                         ProjectData.SetProjectError(exbC);
-                        Exception exB = exbC;
                         ProjectData.ClearProjectError();
                         return null;
                     }
@@ -268,7 +265,6 @@ namespace XMLConverter
                             catch (Exception ex)
                             {
                                 ProjectData.SetProjectError(ex);
-                                Exception exc = ex;
                                 ProjectData.ClearProjectError();
                             }
 
@@ -291,7 +287,6 @@ namespace XMLConverter
                             catch (Exception ex)
                             {
                                 ProjectData.SetProjectError(ex);
-                                Exception exc = ex;
                                 ProjectData.ClearProjectError();
                             }
                         }
@@ -340,7 +335,6 @@ namespace XMLConverter
                             catch (Exception ex)
                             {
                                 ProjectData.SetProjectError(ex);
-                                Exception exc = ex;
                                 ProjectData.ClearProjectError();
                             }
                         }
@@ -350,7 +344,6 @@ namespace XMLConverter
             catch (Exception ex)
             {
                 ProjectData.SetProjectError(ex);
-                Exception exc = ex;
                 ProjectData.ClearProjectError();
                 return null;
             }
@@ -384,7 +377,6 @@ namespace XMLConverter
                 catch (Exception ex)
                 {
                     ProjectData.SetProjectError(ex);
-                    Exception exc = ex;
                     ProjectData.ClearProjectError();
                 }
             }
@@ -405,7 +397,6 @@ namespace XMLConverter
             catch (Exception ex)
             {
                 ProjectData.SetProjectError(ex);
-                Exception exc = ex;
                 ProjectData.ClearProjectError();
             }
         }
@@ -423,7 +414,6 @@ namespace XMLConverter
             catch (Exception ex)
             {
                 ProjectData.SetProjectError(ex);
-                Exception exc = ex;
                 ProjectData.ClearProjectError();
             }
         }
@@ -490,7 +480,6 @@ namespace XMLConverter
                 catch (Exception ex)
                 {
                     ProjectData.SetProjectError(ex);
-                    Exception exc = ex;
                     ProjectData.ClearProjectError();
                 }
             }
@@ -552,7 +541,6 @@ namespace XMLConverter
                 catch (Exception ex)
                 {
                     ProjectData.SetProjectError(ex);
-                    Exception exc = ex;
                     ProjectData.ClearProjectError();
                 }
             }
@@ -717,7 +705,6 @@ namespace XMLConverter
             catch (Exception ex)
             {
                 ProjectData.SetProjectError(ex);
-                Exception exc = ex;
                 ProjectData.ClearProjectError();
             }
         }
@@ -733,7 +720,6 @@ namespace XMLConverter
             catch (Exception ex)
             {
                 ProjectData.SetProjectError(ex);
-                Exception exc = ex;
                 ProjectData.ClearProjectError();
             }
         }

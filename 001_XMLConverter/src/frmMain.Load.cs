@@ -54,7 +54,6 @@ namespace XMLConverter
 			catch (Exception ex)
 			{
 				ProjectData.SetProjectError(ex);
-				var ex1 = ex;
 				ProjectData.ClearProjectError();
 			}
 			pnlRight.Visible = true;

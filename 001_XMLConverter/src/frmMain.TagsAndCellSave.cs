@@ -653,7 +653,6 @@ namespace XMLConverter {
                     catch (Exception e4)
                     {
                         ProjectData.SetProjectError(e4);
-                        var err1 = e4;
                         ProjectData.ClearProjectError();
                     }
                     // The row is addressed by its ROWID from dTbl, so dTbl must include a ROWID
@@ -707,7 +706,6 @@ namespace XMLConverter {
                         catch (Exception e7)
                         {
                             ProjectData.SetProjectError(e7);
-                            var err2 = e7;
                             ProjectData.ClearProjectError();
                         }
                         cRow.Delete();
@@ -720,7 +718,6 @@ namespace XMLConverter {
                     catch (Exception e8)
                     {
                         ProjectData.SetProjectError(e8);
-                        var err4 = e8;
                         ActionSucceeded = false;
                         ProjectData.ClearProjectError();
                         return ActionSucceeded;
@@ -741,7 +738,6 @@ namespace XMLConverter {
                     catch (Exception e9)
                     {
                         ProjectData.SetProjectError(e9);
-                        var err3 = e9;
                         ActionSucceeded = false;
                         ProjectData.ClearProjectError();
                         return ActionSucceeded;

@@ -272,7 +272,6 @@ namespace XMLConverter
             catch (Exception exception1)
             {
                 ProjectData.SetProjectError(exception1);
-                Exception exception = exception1;
                 // Any failure reports true, so the caller treats the sub-tag as having data.
                 flag = true;
                 ProjectData.ClearProjectError();
@@ -399,7 +398,6 @@ namespace XMLConverter
                     catch (Exception exception3)
                     {
                         ProjectData.SetProjectError(exception3);
-                        Exception exception2 = exception3;
                         // This path is reached when the table has no DataSet. The table is then
                         // added directly to the new set so GetXmlSchema still sees it.
                         set1.Tables.Add(this.DataGridView1_DataTable());

@@ -31,8 +31,7 @@ namespace XMLConverter
                 tmpTable = tblFrom.Clone();
                 withEventsField_DataGrid2.tblGrid = tblFrom;
                 withEventsField_DataGrid2.ShowDialog();
-                bool argbCancel1 = withEventsField_DataGrid2.Filtered;
-                if (argbCancel1)
+                if (withEventsField_DataGrid2.Filtered)
                 {
                     string strCond, cnv_str;
                     DateTime dayTime;
@@ -571,8 +570,7 @@ namespace XMLConverter
                         "\n[Unique]", "",
                         1, -1, CompareMethod.Binary);
                 withEventsField_DataGrid1.ShowDialog();
-                bool argbCancel1 = withEventsField_DataGrid1.Filtered;
-                if (argbCancel1)
+                if (withEventsField_DataGrid1.Filtered)
                 {
                     string strCond, cnv_str;
                     DateTime dayTime;

@@ -153,7 +153,7 @@ namespace XMLConverter
 					return;
 				}
 			}
-			if (!Conversions.ToBoolean(Operators.AndObject(Operators.AndObject(RuntimeHelpers.GetObjectValue(Interaction.IIf(e.KeyValue == 46, true, false)), Operators.CompareObjectEqual(DataGrid1.Tag, "", false)), dsSource.Tables[0].Rows.Count > 0)))
+			if (!Conversions.ToBoolean(Operators.AndObject(Operators.AndObject(RuntimeHelpers.GetObjectValue(Interaction.IIf(e.KeyCode == Keys.Delete, true, false)), Operators.CompareObjectEqual(DataGrid1.Tag, "", false)), dsSource.Tables[0].Rows.Count > 0)))
 			{
 				return;
 			}

@@ -20,46 +20,46 @@ namespace XMLConverter
             try
             {
                 var frmFilter = new frmFilter();
-                var withEventsField_DataGrid2 = frmFilter;
-                withEventsField_DataGrid2.Title = GlobModl.tableName;
+                var withBlock = frmFilter;
+                withBlock.Title = GlobModl.tableName;
                 // The dialog is made at least as wide as this form.
-                withEventsField_DataGrid2.Width = Conversions.ToInteger(Interaction.IIf(Width < withEventsField_DataGrid2.Width, withEventsField_DataGrid2.Width, Width));
-                withEventsField_DataGrid2.tableName = GlobModl.tableName;
-                withEventsField_DataGrid2.bBtrDGV = true;
+                withBlock.Width = Conversions.ToInteger(Interaction.IIf(Width < withBlock.Width, withBlock.Width, Width));
+                withBlock.tableName = GlobModl.tableName;
+                withBlock.bBtrDGV = true;
                 DataTable tmpTable = new DataTable();
                 DataTable tblFrom = DataGridView1_DataTable();
                 tmpTable = tblFrom.Clone();
-                withEventsField_DataGrid2.tblGrid = tblFrom;
-                withEventsField_DataGrid2.ShowDialog();
-                if (withEventsField_DataGrid2.Filtered)
+                withBlock.tblGrid = tblFrom;
+                withBlock.ShowDialog();
+                if (withBlock.Filtered)
                 {
                     string strCond, cnv_str;
                     DateTime dayTime;
                     strCond = "";
-                    foreach (DataColumn col in withEventsField_DataGrid2.tbl.Columns)
+                    foreach (DataColumn col in withBlock.tbl.Columns)
                     {
                         if (col.ColumnMapping != MappingType.Hidden)
                         {
                             // Only the first row of tbl holds the entered conditions, and an empty
                             // cell means no condition on that column. Columns mapped as Hidden are
                             // skipped.
-                            if (Operators.CompareString(withEventsField_DataGrid2.tbl.Rows[0][col].ToString(), "", false) != 0)
+                            if (Operators.CompareString(withBlock.tbl.Rows[0][col].ToString(), "", false) != 0)
                             {
                                 cnv_str = col.ColumnName + " = ";
                                 // Mid from position 8 drops the 7-character "System." prefix, so
                                 // ColumnDataType gets names like "String" or "Int32". Codes below
                                 // 2 are quoted, 2 becomes a date literal, and 3 or above 5 are
                                 // written bare.
-                                int type3 = ColumnDataType(Strings.Mid(withEventsField_DataGrid2.tbl.Rows[0][col].GetType().ToString(), 8));
+                                int type3 = ColumnDataType(Strings.Mid(withBlock.tbl.Rows[0][col].GetType().ToString(), 8));
                                 if (type3 < 2)
                                 {
                                     // Single quotes inside the value are doubled so they cannot
                                     // close the quoted literal early.
-                                    cnv_str = cnv_str + "'" + Strings.Replace(Conversions.ToString(withEventsField_DataGrid2.tbl.Rows[0][col]), "'", "''", 1, -1, CompareMethod.Binary) + "'";
+                                    cnv_str = cnv_str + "'" + Strings.Replace(Conversions.ToString(withBlock.tbl.Rows[0][col]), "'", "''", 1, -1, CompareMethod.Binary) + "'";
                                 }
                                 else if (type3 == 2)
                                 {
-                                    dayTime = Microsoft.VisualBasic.CompilerServices.Conversions.ToDate(withEventsField_DataGrid2.tbl.Rows[0][col]);
+                                    dayTime = Microsoft.VisualBasic.CompilerServices.Conversions.ToDate(withBlock.tbl.Rows[0][col]);
                                     // Select expressions read #...# dates as month/day/year
                                     // whatever the culture, so day 5 of month 3 is written
                                     // #3/5/yyyy#.
@@ -67,11 +67,11 @@ namespace XMLConverter
                                 }
                                 else if (type3 == 3)
                                 {
-                                    cnv_str = cnv_str + withEventsField_DataGrid2.tbl.Rows[0][col].ToString();
+                                    cnv_str = cnv_str + withBlock.tbl.Rows[0][col].ToString();
                                 }
                                 else if (type3 > 5)
                                 {
-                                    cnv_str = cnv_str + withEventsField_DataGrid2.tbl.Rows[0][col].ToString();
+                                    cnv_str = cnv_str + withBlock.tbl.Rows[0][col].ToString();
                                 }
                                 strCond += cnv_str + " and ";
                             }
@@ -84,20 +84,20 @@ namespace XMLConverter
                         strCond = Strings.Mid(strCond, 1, Strings.Len(strCond) - 5);
                     }
                     string extraCond = "";
-                    foreach (DataColumn col in withEventsField_DataGrid2.tblXtra.Columns)
+                    foreach (DataColumn col in withBlock.tblXtra.Columns)
                     {
                         if (col.ColumnMapping != MappingType.Hidden)
                         {
-                            if (Operators.CompareString(withEventsField_DataGrid2.tblXtra.Rows[0][col].ToString(), "", false) != 0)
+                            if (Operators.CompareString(withBlock.tblXtra.Rows[0][col].ToString(), "", false) != 0)
                             {
                                 string cnv_str2;
                                 // A value starting with "# " holds an operator and an operand
                                 // joined by "^|^". Single quotes are doubled before the operand is
                                 // put between quotes. For example, "# =^|^abc" gives Col='abc'.
-                                if (Operators.CompareString(withEventsField_DataGrid2.tblXtra.Rows[0][col].ToString().Substring(0, 2), "# ", false) == 0)
+                                if (Operators.CompareString(withBlock.tblXtra.Rows[0][col].ToString().Substring(0, 2), "# ", false) == 0)
                                 {
                                     string advFromTo = Strings.Replace(
-                                        withEventsField_DataGrid2.tblXtra.Rows[0][col].ToString().Substring(2), "'", "''",
+                                        withBlock.tblXtra.Rows[0][col].ToString().Substring(2), "'", "''",
                                         1, -1, CompareMethod.Binary);
                                     cnv_str2 = col.ColumnName;
 
@@ -134,7 +134,7 @@ namespace XMLConverter
                                     // space and "^and^" repeats the column name, so
                                     // ">^|^5^and^<^|^9" on Price gives "Price> 5 and Price < 9".
                                     cnv_str2 = col.ColumnName + Strings.Replace(Strings.Replace(
-                                        withEventsField_DataGrid2.tblXtra.Rows[0][col].ToString(),
+                                        withBlock.tblXtra.Rows[0][col].ToString(),
                                         "^|^",
                                         " ", 1, -1, CompareMethod.Binary),
                                         "^and^", " and " + col.ColumnName + " ",
@@ -553,52 +553,52 @@ namespace XMLConverter
             try
             {
                 var frmFilter = new frmFilter();
-                var withEventsField_DataGrid1 = frmFilter;
-                withEventsField_DataGrid1.Title = GlobModl.tableName;
-                withEventsField_DataGrid1.Width = Conversions.ToInteger(Interaction.IIf(Width < withEventsField_DataGrid1.Width, withEventsField_DataGrid1.Width, Width));
-                withEventsField_DataGrid1.tableName = GlobModl.tableName;
-                withEventsField_DataGrid1.bBtrDGV = true;
+                var withBlock = frmFilter;
+                withBlock.Title = GlobModl.tableName;
+                withBlock.Width = Conversions.ToInteger(Interaction.IIf(Width < withBlock.Width, withBlock.Width, Width));
+                withBlock.tableName = GlobModl.tableName;
+                withBlock.bBtrDGV = true;
                 DataTable tmpTable = new DataTable();
                 DataTable tblFrom = this.DataGridView1_DataTable();
                 tmpTable = tblFrom.Clone();
                 tmpTable.TableName = GlobModl.tableName;
-                withEventsField_DataGrid1.tblGrid = tblFrom;
+                withBlock.tblGrid = tblFrom;
                 // Unlike btnFilter_Click, the dialog is told which column was clicked. The marker
                 // is stripped so the name matches the table column.
-                withEventsField_DataGrid1.ColumnName =
+                withBlock.ColumnName =
                     Strings.Replace(DataGridView1.Columns[clickedColumn].HeaderText,
                         "\n[Unique]", "",
                         1, -1, CompareMethod.Binary);
-                withEventsField_DataGrid1.ShowDialog();
-                if (withEventsField_DataGrid1.Filtered)
+                withBlock.ShowDialog();
+                if (withBlock.Filtered)
                 {
                     string strCond, cnv_str;
                     DateTime dayTime;
                     strCond = "";
-                    foreach (DataColumn col in withEventsField_DataGrid1.tbl.Columns)
+                    foreach (DataColumn col in withBlock.tbl.Columns)
                     {
                         if (col.ColumnMapping != MappingType.Hidden)
                         {
-                            if (Operators.CompareString(withEventsField_DataGrid1.tbl.Rows[0][col].ToString(), "", false) != 0)
+                            if (Operators.CompareString(withBlock.tbl.Rows[0][col].ToString(), "", false) != 0)
                             {
                                 cnv_str = col.ColumnName + " = ";
-                                int type3 = ColumnDataType(Strings.Mid(withEventsField_DataGrid1.tbl.Rows[0][col].GetType().ToString(), 8));
+                                int type3 = ColumnDataType(Strings.Mid(withBlock.tbl.Rows[0][col].GetType().ToString(), 8));
                                 if (type3 < 2)
                                 {
-                                    cnv_str = cnv_str + "'" + Strings.Replace(Conversions.ToString(withEventsField_DataGrid1.tbl.Rows[0][col]), "'", "''", 1, -1, CompareMethod.Binary) + "'";
+                                    cnv_str = cnv_str + "'" + Strings.Replace(Conversions.ToString(withBlock.tbl.Rows[0][col]), "'", "''", 1, -1, CompareMethod.Binary) + "'";
                                 }
                                 else if (type3 == 2)
                                 {
-                                    dayTime = Microsoft.VisualBasic.CompilerServices.Conversions.ToDate(withEventsField_DataGrid1.tbl.Rows[0][col]);
+                                    dayTime = Microsoft.VisualBasic.CompilerServices.Conversions.ToDate(withBlock.tbl.Rows[0][col]);
                                     cnv_str = cnv_str + "#" + dayTime.Month + "/" + dayTime.Day + "/" + dayTime.Year + "#";
                                 }
                                 else if (type3 == 3)
                                 {
-                                    cnv_str = cnv_str + withEventsField_DataGrid1.tbl.Rows[0][col].ToString();
+                                    cnv_str = cnv_str + withBlock.tbl.Rows[0][col].ToString();
                                 }
                                 else if (type3 > 5)
                                 {
-                                    cnv_str = cnv_str + withEventsField_DataGrid1.tbl.Rows[0][col].ToString();
+                                    cnv_str = cnv_str + withBlock.tbl.Rows[0][col].ToString();
                                 }
                                 strCond += cnv_str + " and ";
                             }
@@ -609,17 +609,17 @@ namespace XMLConverter
                         strCond = Strings.Mid(strCond, 1, Strings.Len(strCond) - 5);
                     }
                     string extraCond = "";
-                    foreach (DataColumn col in withEventsField_DataGrid1.tblXtra.Columns)
+                    foreach (DataColumn col in withBlock.tblXtra.Columns)
                     {
                         if (col.ColumnMapping != MappingType.Hidden)
                         {
-                            if (Operators.CompareString(withEventsField_DataGrid1.tblXtra.Rows[0][col].ToString(), "", false) != 0)
+                            if (Operators.CompareString(withBlock.tblXtra.Rows[0][col].ToString(), "", false) != 0)
                             {
                                 string cnv_str2;
-                                if (Operators.CompareString(withEventsField_DataGrid1.tblXtra.Rows[0][col].ToString().Substring(0, 2), "# ", false) == 0)
+                                if (Operators.CompareString(withBlock.tblXtra.Rows[0][col].ToString().Substring(0, 2), "# ", false) == 0)
                                 {
                                     string advFromTo = Strings.Replace(
-                                        withEventsField_DataGrid1.tblXtra.Rows[0][col].ToString().Substring(2), "'", "''",
+                                        withBlock.tblXtra.Rows[0][col].ToString().Substring(2), "'", "''",
                                         1, -1, CompareMethod.Binary);
                                     cnv_str2 = col.ColumnName;
 
@@ -649,7 +649,7 @@ namespace XMLConverter
                                 else
                                 {
                                     cnv_str2 = col.ColumnName + Strings.Replace(Strings.Replace(
-                                        withEventsField_DataGrid1.tblXtra.Rows[0][col].ToString(),
+                                        withBlock.tblXtra.Rows[0][col].ToString(),
                                         "^|^",
                                         " ", 1, -1, CompareMethod.Binary),
                                         "^and^", " and " + col.ColumnName + " ",

@@ -233,9 +233,9 @@ namespace XMLConverter
                 }
 
                 ShowProgress(30, "Creating Database Schema");
-                string tereo = "workbook" + ".mdb";
+                string mdbFile = "workbook" + ".mdb";
 
-                string target = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + GlobModl.TempDir + tereo;
+                string target = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + GlobModl.TempDir + mdbFile;
 
                 var dbSchema = new OleDbConnection(target);
                 dbWorkbook = new OleDbConnection(connString);

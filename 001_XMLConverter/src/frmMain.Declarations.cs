@@ -49,7 +49,7 @@ namespace XMLConverter
         internal PrintDialog PrintDialog1;
         internal PageSetupDialog PageSetupDialog1;
 
-        // State. strFname is the source file or database name, targetExt the output extension.
+        // State kept between events; targetExt is the extension of the output shown (dtd, xsd or xml).
         private int selectedRow, lastColumnIndex, currentRow, currentColumn, editedRow, hiddenPaneWidth, hiddenPane, clickedColumn, editState, headerHeight, splitStart, objectCount, SheetsInWBk;
         private bool isSplitting, allTablesChecked, allViewsChecked, allSynonymsChecked, isTableEmpty, isBusy, isModified;
         private string targetExt, sourceTableName, sourceColName, currentCellValue, dbName;

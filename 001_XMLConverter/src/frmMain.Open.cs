@@ -15,11 +15,6 @@ namespace XMLConverter
 	// Txt2Mdb and tvwData_AfterSelect call.
 	public partial class frmMain
 	{
-		// The file name picked in Load_Data names the Word/text table and the JSON root.
-		private string akg { get => strFname; set => strFname = value; }
-
-		private string DB_FileName { get => strFname; set => strFname = value; }
-
 		// Loads the table being added to the tree, so Load_Data can count its columns and rows.
 		// Every row is read, not only counted: a value that cannot be read (text in a Date column)
 		// fails the load here, before the table's properties are listed.
@@ -34,22 +29,22 @@ namespace XMLConverter
 			dsSource = ReadTable(SelectAll(), new OleDbConnection(GlobModl.strConn));
 		}
 
-		// An Oracle table opened for editing: ROWID comes last, akr stays open for the writes and
-		// the table's Prefix "Table" lets SaveCellToDatabase save its cells.
+		// An Oracle table opened for editing: ROWID comes last, ADODataBase stays open for the writes
+		// and the table's Prefix "Table" lets SaveCellToDatabase save its cells.
 		private void FillTableForEdit()
 		{
 			try
 			{
-				akr.Close();
+				ADODataBase.Close();
 			}
 			catch (Exception ex)
 			{
 				ProjectData.SetProjectError(ex);
 				ProjectData.ClearProjectError();
 			}
-			akr = new OleDbConnection(GlobModl.strConn);
-			akr.Open();
-			dsSource = ReadTable("SELECT " + GlobModl.tableName + ".*, ROWID FROM " + GlobModl.tableName, akr);
+			ADODataBase = new OleDbConnection(GlobModl.strConn);
+			ADODataBase.Open();
+			dsSource = ReadTable("SELECT " + GlobModl.tableName + ".*, ROWID FROM " + GlobModl.tableName, ADODataBase);
 			dsSource.Tables[GlobModl.tableName].Prefix = "Table";
 		}
 
@@ -123,7 +118,7 @@ namespace XMLConverter
 		// does for a .doc: lines longer than WordWdth are cut into rows of WordWdth characters.
 		public bool DocX2XML()
 		{
-			string TabName = akg;
+			string TabName = strFname;
 			int pos = Strings.InStrRev(TabName, ".");
 			if (pos > 0)
 			{
@@ -141,7 +136,7 @@ namespace XMLConverter
 				XmlNamespaceManager names = new XmlNamespaceManager(document.NameTable);
 				names.AddNamespace("w", "http://schemas.openxmlformats.org/wordprocessingml/2006/main");
 
-				ឨᙆ(20, GlobModl.strGLOBAL_DELETE_EXISTING_FILES);
+				ShowProgress(20, GlobModl.strGLOBAL_DELETE_EXISTING_FILES);
 				try
 				{
 					FileSystem.Kill(GlobModl.TempDir + GlobModl.JRO_MDB_NAME);
@@ -153,7 +148,7 @@ namespace XMLConverter
 				}
 				WriteTempMdb();
 
-				ឨᙆ(50, GlobModl.strGLOBAL_CREATE_TABLE);
+				ShowProgress(50, GlobModl.strGLOBAL_CREATE_TABLE);
 				OleDbConnection connection = new OleDbConnection(GlobModl.ACCESS_OPENSTR + GlobModl.TempDir + GlobModl.JRO_MDB_NAME);
 				connection.Open();
 				new OleDbCommand(GlobModl.strCRT_TBL + TabName + GlobModl.strGLOBAL_OPEN_PAREN + TabName + GlobModl.strGLOBAL_2ND_SQTBL + ")", connection).ExecuteNonQuery();

@@ -54,7 +54,7 @@ namespace XMLConverter
             GlobModl.tag1Field = p[6]; GlobModl.tag2Field = p[7]; GlobModl.tag3Field = p[8]; GlobModl.tag4Field = p[9]; GlobModl.tagEndField = end(p[6], p[7]);
         }
 
-        private void alv()
+        private void CreateXml()
         {
             try
             {
@@ -85,18 +85,18 @@ namespace XMLConverter
             }
         }
 
-        private void alt()
+        private void CreateDtd()
         {
-            this.alu("");
+            this.CreateDtdFor("");
         }
 
         /// <summary>The DTD of the XML that Create XML makes with the same tags and mapping method; tableName ""
         /// means the open table, or the checked ones in multi-table mode.</summary>
-        private void alu(string tableName)
+        private void CreateDtdFor(string tableName)
         {
             try
             {
-                DataTable[] tables = tableName == "" ? this.OutputTables() : new[] { this.akp.Tables[tableName] };
+                DataTable[] tables = tableName == "" ? this.OutputTables() : new[] { this.dsSource.Tables[tableName] };
                 if (tables == null) return;
                 this.ShowBar(10, "Create DTD");
                 this.ShowOutput(DtdOf(this.BuildXml(tables, GlobModl.WritMeth == 5 ? 5 : 1)), "dtd");
@@ -151,8 +151,8 @@ namespace XMLConverter
             int num = this.OutputTableCount();
             if (num < 0) return null;
             if (GlobModl.MultipleTables) return this.CheckedTables(num);
-            if (GlobModl.fType == 8) return this.akp.Tables.Cast<DataTable>().ToArray();
-            return new[] { this.DataGridView1_DataTable() ?? this.akp.Tables[GlobModl.tableName] };
+            if (GlobModl.fType == 8) return this.dsSource.Tables.Cast<DataTable>().ToArray();
+            return new[] { this.DataGridView1_DataTable() ?? this.dsSource.Tables[GlobModl.tableName] };
         }
 
         /// <summary>A table name as the XML has it: Excel's $ and ' dropped ("Sheet1$" gives "Sheet1").</summary>
@@ -161,25 +161,25 @@ namespace XMLConverter
             return Strings.Replace(Strings.Replace(tableName, "$", "", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary), "'", "", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary);
         }
 
-        /// <summary>The first num tables CollectCheckedTables put in akq; one the grid has not loaded is read by
-        /// FillTable, as a click on it would.</summary>
+        /// <summary>The first num tables CollectCheckedTables put in selectedTables; one the grid has not loaded
+        /// is read by FillTable, as a click on it would.</summary>
         private DataTable[] CheckedTables(int num)
         {
-            DataSet shown = this.akp;
+            DataSet shown = this.dsSource;
             string name = GlobModl.tableName;
             var tables = new List<DataTable>();
             try
             {
-                foreach (string n in this.akq.Take(num))
+                foreach (string n in this.selectedTables.Take(num))
                 {
                     GlobModl.tableName = n;
                     if (shown == null || !shown.Tables.Contains(n)) this.FillTable();
-                    tables.Add(shown != null && shown.Tables.Contains(n) ? shown.Tables[n] : this.akp.Tables[n]);
+                    tables.Add(shown != null && shown.Tables.Contains(n) ? shown.Tables[n] : this.dsSource.Tables[n]);
                 }
             }
             finally
             {
-                this.akp = shown;
+                this.dsSource = shown;
                 GlobModl.tableName = name;
             }
             return tables.ToArray();
@@ -195,9 +195,9 @@ namespace XMLConverter
         /// <summary>Shows an output in the XML view: the editor font, the source's name and a tab of kind ext.</summary>
         private void ShowInView(string text, string ext)
         {
-            this.XMLVw.rchTextBox.Font = new Font(GlobModl.EditFont, (float) Conversions.ToInteger(GlobModl.EditSize), this.XMLVw.XMLTrVw.FontValue(GlobModl.EditStyle));
+            this.XMLVw.rchTextBox.Font = new Font(GlobModl.EditFont, Conversions.ToInteger(GlobModl.EditSize), this.XMLVw.XMLTrVw.FontValue(GlobModl.EditStyle));
             this.XMLVw.Visible = true;
-            this.XMLVw.XMLfileName = this.akg;
+            this.XMLVw.XMLfileName = this.strFname;
             this.XMLVw.PopulateTabs(text, 0, ext);
         }
 
@@ -217,7 +217,7 @@ namespace XMLConverter
             for (int i = 0; i < tables.Length; i++)
             {
                 DataTable src = tables[i];
-                this.aki = XmlTableName(src.TableName);
+                this.sourceTableName = XmlTableName(src.TableName);
                 var ds = new DataSet();
                 DataTable t = src.Clone();
                 ds.Tables.Add(t);
@@ -250,7 +250,7 @@ namespace XMLConverter
                 DataTable scenario = GlobModl.Scenario && GlobModl.MappMeth == 1 && writMeth != 3 ? ScenarioRows(src) : null;
                 string rows = scenario != null ? this.ScenarioRecords(t, scenario) : writMeth == 3 ? NoDecl(sw.ToString()) + "\n" : this.RenameRows(sw.ToString(), src);
                 // As in the console, the encoded table name becomes the one without $ and ' wherever it occurs.
-                sb.Append(Strings.Replace(rows, XmlConvert.EncodeName(src.TableName), XmlConvert.EncodeName(Conversions.ToString(this.aki))));
+                sb.Append(Strings.Replace(rows, XmlConvert.EncodeName(src.TableName), XmlConvert.EncodeName(this.sourceTableName)));
                 if (writMeth == 5) sb.Append("</dataset>\n");
                 sb.Append("</" + this.BuildEndTag(2, i + 1) + ">\n");
             }
@@ -261,7 +261,7 @@ namespace XMLConverter
             // A date whose time part is midnight is cut down to the date.
             body = Strings.Replace(Strings.Replace(body, " 12:00:00 AM<", "<"), " 12:00:00 AM\"", "\"");
             string decl = "<?xml version=\"1.0\" encoding=\"UTF-8\" ?>\n";
-            if (GlobModl.allowXSL && writMeth <= 2 && GlobModl.MappMeth <= 2 && Conversions.ToString(this.akh) == "xml")
+            if (GlobModl.allowXSL && writMeth <= 2 && GlobModl.MappMeth <= 2 && this.targetExt == "xml")
             {
                 // The stylesheet goes to TempDir (removed at exit) and is referenced by its file name from the
                 // XML, which the view keeps beside it (TempDir + "Temp.xml").
@@ -331,11 +331,11 @@ namespace XMLConverter
             return sb.ToString();
         }
 
-        // The count of tables CollectCheckedTables sizes akq by: the file's tables (Load_Data) or the
-        // database's tables and views (OpenDatabase).
-        private int akf => GlobModl.fType < 5 ? this.intSheets : this.objectCount;
+        // The count of tables CollectCheckedTables sizes selectedTables by: the file's tables (Load_Data) or
+        // the database's tables and views (OpenDatabase).
+        private int sourceTableCount => GlobModl.fType < 5 ? this.intSheets : this.objectCount;
 
-        private int amd(string level)
+        private int LevelOf(string level)
         {
             return Math.Max(1, (int)Conversion.Val(level));
         }
@@ -398,7 +398,7 @@ namespace XMLConverter
                 foreach (DataRow s in scenario.Rows)
                 {
                     col++;
-                    int lvl = amd(s["Lvl"].ToString());
+                    int lvl = LevelOf(s["Lvl"].ToString());
                     string sub = s["SubTagName"].ToString() == "" ? "SubTag" + lvl : enc(s["SubTagName"].ToString());
                     string rows = Conversions.ToBoolean(s["RowFlag"]) ? enc(Strings.Replace(s["RowsTagName"].ToString(), " ", "_")) : "";
                     while (open.Count + 1 > lvl || (lvl > 1 && open.Count + 1 == lvl && open[open.Count - 1].Item1 != sub)) close();
@@ -411,7 +411,7 @@ namespace XMLConverter
                         open.Add(Tuple.Create(name, open.Count + 2 == lvl ? rows : "", written));
                     }
                     if ((open.Count > 0 && !open[open.Count - 1].Item3) || !t.Columns.Contains(s["ColumnName"].ToString())) continue;
-                    this.akj = s["TagName"].ToString();
+                    this.sourceColName = s["TagName"].ToString();
                     string v = Convert.ToString(r[s["ColumnName"].ToString()]);
                     string tag = this.BuildStartTag(4, col, s["ColDataType"].ToString());
                     sb.Append(new string(' ', open.Count * 2 + 4) + "<" + tag + (v == "" ? " />\n" : ">" + Esc(s["Prefix"] + v + s["Suffix"], false) + "</" + this.BuildEndTag(4, col) + ">\n"));
@@ -422,10 +422,10 @@ namespace XMLConverter
             return sb.ToString();
         }
 
-        /// <summary>The source column a written name stands for; akj is set for the tag builders.</summary>
+        /// <summary>The source column a written name stands for; sourceColName is set for the tag builders.</summary>
         private DataColumn FieldOf(DataTable src, string writtenName)
         {
-            this.akj = XmlConvert.DecodeName(writtenName);
+            this.sourceColName = XmlConvert.DecodeName(writtenName);
             return src.Columns[XmlConvert.DecodeName(writtenName)];
         }
 
@@ -552,7 +552,7 @@ namespace XMLConverter
             sb.Append("<table  bgcolor=\"" + GlobModl.BgClr + "\" border=\"" + GlobModl.BorderW + "\" bordercolor=\"" + GlobModl.BorderClr + "\" bordercolorlight=\"" + GlobModl.BorderClrLgt + "\" bordercolordark=\"" + GlobModl.BorderClrDrk + "\" cellpadding=\"" + GlobModl.CellP + "\" cellspacing=\"" + GlobModl.CellS + "\">\n");
             for (int n = 0; n < tables.Length; n++)
             {
-                this.aki = XmlTableName(tables[n].TableName);
+                this.sourceTableName = XmlTableName(tables[n].TableName);
                 sb.Append("<xsl:for-each select=\"" + (writMeth == 2 ? "/NewDataSet" : "") + (root ? "/" + this.BuildEndTag(1) : "") + "/" + this.BuildEndTag(2, n + 1) + "/" + this.BuildEndTag(3) + "\">\n\t<tr>\n\t<xsl:variable name=\"RowPos\" select=\"position() mod 2\"/>\n\t<xsl:choose>\n\t\t<xsl:when test=\"position() = 1\">\n\t<tr>\n");
                 var shown = tables[n].Columns.Cast<DataColumn>().Where(c => c.ColumnMapping != MappingType.Hidden).ToList();
                 foreach (DataColumn c in shown)
@@ -589,7 +589,7 @@ namespace XMLConverter
         /// column of its name, else the mapping's value. Null when the dialog is cancelled.</summary>
         private string XsdMappedXml(DataTable src)
         {
-            var frm = new frmXSD { DatabaseXMLName = Conversions.ToString(this.akg) };
+            var frm = new frmXSD { DatabaseXMLName = this.strFname };
             frm.ShowDialog();
             DataSet map = frm.XMLTrVw.DataSet;
             frm.Dispose();

@@ -10,22 +10,22 @@ namespace XMLConverter {
 
         private void RunButton_Click(object sender, System.EventArgs e)
         {
-            ឲᙆ();
+            Run();
         }
 
         private void ExportButton_Click(object sender, System.EventArgs e)
         {
-            amb(1);
+            Export(1);
         }
 
         private void ExecuteButton_Click(object sender, System.EventArgs e)
         {
-            amc();
+            Execute();
         }
 
         private void ExportDefaultButton_Click(object sender, System.EventArgs e)
         {
-            amb(0);
+            Export(0);
         }
 
         /// <summary>
@@ -84,7 +84,7 @@ namespace XMLConverter {
             }
 
             // The second part only picks which value is inserted, by the keyword it contains; it
-            // is not copied into the tag. Level 1 always uses akg. With no keyword S stays null,
+            // is not copied into the tag. Level 1 always uses strFname. With no keyword S stays null,
             // so nothing is appended, or "" after "=".
             if (Operators.CompareString(d, "", false) != 0)
             {
@@ -94,7 +94,7 @@ namespace XMLConverter {
                         {
                             // Names are decoded from their XML-encoded form, and "&" becomes
                             // "And".
-                            S = Strings.Replace(XmlConvert.DecodeName(akg), "&", "And", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary);
+                            S = Strings.Replace(XmlConvert.DecodeName(strFname), "&", "And", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary);
                             break;
                         }
 
@@ -102,7 +102,7 @@ namespace XMLConverter {
                         {
                             if (Strings.InStr(d, "SourceTableName", CompareMethod.Binary) > 0)
                             {
-                                S = Strings.Replace(XmlConvert.DecodeName(aki), "&", "And", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary);
+                                S = Strings.Replace(XmlConvert.DecodeName(sourceTableName), "&", "And", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary);
                             }
                             else if (Strings.InStr(d, "SourceTableNumber", CompareMethod.Binary) > 0)
                             {
@@ -115,7 +115,7 @@ namespace XMLConverter {
                         {
                             if (Strings.InStr(d, "SourceTableName", CompareMethod.Binary) > 0)
                             {
-                                S = Strings.Replace(XmlConvert.DecodeName(aki), "&", "And", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary);
+                                S = Strings.Replace(XmlConvert.DecodeName(sourceTableName), "&", "And", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary);
                             }
                             else if (Strings.InStr(d, "SourceRecordNumber", CompareMethod.Binary) > 0)
                             {
@@ -128,7 +128,7 @@ namespace XMLConverter {
                         {
                             if (Strings.InStr(d, "SourceColName", CompareMethod.Binary) > 0)
                             {
-                                S = Strings.Replace(XmlConvert.DecodeName(akj), "&", "And", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary);
+                                S = Strings.Replace(XmlConvert.DecodeName(sourceColName), "&", "And", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary);
                             }
                             else if (Strings.InStr(d, "SourceColNumber", CompareMethod.Binary) > 0)
                             {
@@ -209,14 +209,14 @@ namespace XMLConverter {
 
             // A "|" marks where the name goes. Text before the first "|" is kept, everything from
             // it on is dropped, and the encoded name or number is appended. Level 1 always appends
-            // akg.
+            // strFname.
             if (Strings.InStr(p, "|", CompareMethod.Binary) > 0)
             {
                 switch (level)
                 {
                     case 1:
                         {
-                            p = Strings.Mid(p, 1, Strings.InStr(p, "|", CompareMethod.Binary) - 1) + XmlConvert.EncodeName(Strings.Replace(XmlConvert.DecodeName(akg), "&", "And", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary));
+                            p = Strings.Mid(p, 1, Strings.InStr(p, "|", CompareMethod.Binary) - 1) + XmlConvert.EncodeName(Strings.Replace(XmlConvert.DecodeName(strFname), "&", "And", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary));
                             break;
                         }
 
@@ -227,7 +227,7 @@ namespace XMLConverter {
                             // intact.
                             if (Strings.InStr(p, "SourceTableName", CompareMethod.Binary) > 0)
                             {
-                                p = Strings.Mid(p, 1, Strings.InStr(p, "|", CompareMethod.Binary) - 1) + XmlConvert.EncodeName(Strings.Replace(XmlConvert.DecodeName(aki), "&", "And", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary));
+                                p = Strings.Mid(p, 1, Strings.InStr(p, "|", CompareMethod.Binary) - 1) + XmlConvert.EncodeName(Strings.Replace(XmlConvert.DecodeName(sourceTableName), "&", "And", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary));
                             }
                             else if (Strings.InStr(p, "SourceTableNumber", CompareMethod.Binary) > 0)
                             {
@@ -241,7 +241,7 @@ namespace XMLConverter {
                         {
                             if (Strings.InStr(p, "SourceTableName", CompareMethod.Binary) > 0)
                             {
-                                p = Strings.Mid(p, 1, Strings.InStr(p, "|", CompareMethod.Binary) - 1) + XmlConvert.EncodeName(Strings.Replace(XmlConvert.DecodeName(aki), "&", "And", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary));
+                                p = Strings.Mid(p, 1, Strings.InStr(p, "|", CompareMethod.Binary) - 1) + XmlConvert.EncodeName(Strings.Replace(XmlConvert.DecodeName(sourceTableName), "&", "And", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary));
                             }
                             else if (Strings.InStr(p, "SourceRecordNumber", CompareMethod.Binary) > 0)
                             {
@@ -254,7 +254,7 @@ namespace XMLConverter {
                         {
                             if (Strings.InStr(p, "SourceColName", CompareMethod.Binary) > 0)
                             {
-                                p = Strings.Mid(p, 1, Strings.InStr(p, "|", CompareMethod.Binary) - 1) + XmlConvert.EncodeName(Strings.Replace(XmlConvert.DecodeName(akj), "&", "And", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary));
+                                p = Strings.Mid(p, 1, Strings.InStr(p, "|", CompareMethod.Binary) - 1) + XmlConvert.EncodeName(Strings.Replace(XmlConvert.DecodeName(sourceColName), "&", "And", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary));
                             }
                             else if (Strings.InStr(p, "SourceColNumber", CompareMethod.Binary) > 0)
                             {
@@ -445,7 +445,7 @@ namespace XMLConverter {
             }
 
             // Only Oracle tables are saved here
-            if (!(GlobModl.fType > 4 & Operators.CompareString(akp.Tables[GlobModl.tableName].Prefix, "Table", false) == 0))
+            if (!(GlobModl.fType > 4 & Operators.CompareString(dsSource.Tables[GlobModl.tableName].Prefix, "Table", false) == 0))
             {
                 return ActionSucceeded;
             }
@@ -472,9 +472,9 @@ namespace XMLConverter {
             }
 
             // If wasn't a modification
-            if (aky & akv == (akp.Tables[0].Rows.Count > 0 ? DataGrid1.CurrentRowIndex : 0))
+            if (isTableEmpty & editedRow == (dsSource.Tables[0].Rows.Count > 0 ? DataGrid1.CurrentRowIndex : 0))
             {
-                // == binds tighter than &. This is reached when aky is set and akv equals the
+                // == binds tighter than &. This is reached when isTableEmpty is set and editedRow equals the
                 // current row, or 0 for an empty table.
                 ActionSucceeded = true;
                 return ActionSucceeded;
@@ -483,21 +483,21 @@ namespace XMLConverter {
             // Check if data was not really edited
             try
             {
-                if ((this.akp.Tables[GlobModl.tableName].Rows.Count == 0))
+                if ((this.dsSource.Tables[GlobModl.tableName].Rows.Count == 0))
                 {
                     ColVal = null;
                 }
-                else if ((Information.IsDBNull(DataGrid1[akt, aku])))
+                else if ((Information.IsDBNull(DataGrid1[currentRow, currentColumn])))
                 {
                     ColVal = null;
                 }
                 else
                 {
-                    ColVal = Conversions.ToString(DataGrid1[akt, aku]);
+                    ColVal = Conversions.ToString(DataGrid1[currentRow, currentColumn]);
                 }
                 // CompareString treats null and "" as equal, so a change between empty and DBNull
                 // counts as no edit.
-                if (Operators.CompareString(ColVal, akx, false) == 0)
+                if (Operators.CompareString(ColVal, currentCellValue, false) == 0)
                 {
                     ActionSucceeded = true;
                     return ActionSucceeded;
@@ -513,8 +513,8 @@ namespace XMLConverter {
                 return ActionSucceeded;
             }
             // Try to save it
-            dTbl = this.akp.Tables[0];
-            cS = DataGrid1.TableStyles[0].GridColumnStyles[aku];
+            dTbl = this.dsSource.Tables[0];
+            cS = DataGrid1.TableStyles[0].GridColumnStyles[currentColumn];
             success = false;
 
             try
@@ -525,7 +525,7 @@ namespace XMLConverter {
                 // The table is read again only for its current row count and column types. The
                 // mapping above names the result RCnt.
                 string newSql = "select * from " + GlobModl.tableName;
-                System.Data.OleDb.OleDbCommand updtCmd = new System.Data.OleDb.OleDbCommand(newSql, akr);
+                System.Data.OleDb.OleDbCommand updtCmd = new System.Data.OleDb.OleDbCommand(newSql, ADODataBase);
                 updtCmd.CommandType = CommandType.Text;
                 tempAdapt.SelectCommand = updtCmd;
                 tempAdapt.Fill(tempSet);
@@ -539,13 +539,13 @@ namespace XMLConverter {
                 string[] svValue = new string[tempTbl.Columns.Count + 1];
                 int imax;
                 // A grid row at or beyond the database row count is new, so every column is
-                // prepared for an INSERT. Otherwise only column aku is prepared for an UPDATE.
-                i = RCount <= this.akt ? 0 : aku;
-                imax = RCount <= this.akt ? tempTbl.Columns.Count - 1 : aku;
+                // prepared for an INSERT. Otherwise only column currentColumn is prepared for an UPDATE.
+                i = RCount <= this.currentRow ? 0 : currentColumn;
+                imax = RCount <= this.currentRow ? tempTbl.Columns.Count - 1 : currentColumn;
                 while (i <= imax)
                 {
                     // For empty value then NULL element
-                    if ((Information.IsDBNull(DataGrid1[akt, i])))
+                    if ((Information.IsDBNull(DataGrid1[currentRow, i])))
                     {
                         // svString holds each column's SQL fragment and svValue its parameter.
                         // Every "?" fragment comes with a non-null svValue, and "Null" comes
@@ -557,14 +557,14 @@ namespace XMLConverter {
                     else if (XlsColDataType(Strings.Mid(tempTbl.Columns[i].DataType.ToString(), 8)) < 2)
                     {
                         // Mid from 8 drops "System.", so System.Int32 is passed as Int32.
-                        svValue[i] = Conversions.ToString(DataGrid1[akt, i]);
+                        svValue[i] = Conversions.ToString(DataGrid1[currentRow, i]);
                         svString[i] = "?";
                         // Date time
                     }
                     else if (XlsColDataType(Strings.Mid(tempTbl.Columns[i].DataType.ToString(), 8)) == 2)
                     {
                         // Written as mm/dd/yyyy HH24:MI:SS whatever the culture, for the first to_date below.
-                        svValue[i] = Conversions.ToDate(DataGrid1[akt, i]).ToString("MM/dd/yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture);
+                        svValue[i] = Conversions.ToDate(DataGrid1[currentRow, i]).ToString("MM/dd/yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture);
                         svString[i] = "?";
                         // A value with "/" is read as date and time, and one with ":" but no "/"
                         // as time only. Any other form is bound as plain text.
@@ -580,7 +580,7 @@ namespace XMLConverter {
                     }
                     else if (XlsColDataType(Strings.Mid(tempTbl.Columns[i].DataType.ToString(), 8)) == 3)
                     {
-                        svValue[i] = Conversions.ToString(DataGrid1[akt, i]);
+                        svValue[i] = Conversions.ToString(DataGrid1[currentRow, i]);
                         svString[i] = "?";
                         // MoneyCurrency
                     }
@@ -592,32 +592,32 @@ namespace XMLConverter {
                     }
                     else if (XlsColDataType(Strings.Mid(tempTbl.Columns[i].DataType.ToString(), 8)) == 6)
                     {
-                        svValue[i] = Conversions.ToString(DataGrid1[akt, i]);
+                        svValue[i] = Conversions.ToString(DataGrid1[currentRow, i]);
                         svString[i] = "?";
                         // Long Number
                     }
                     else if (XlsColDataType(Strings.Mid(tempTbl.Columns[i].DataType.ToString(), 8)) == 7)
                     {
-                        svValue[i] = Conversions.ToString(DataGrid1[akt, i]);
+                        svValue[i] = Conversions.ToString(DataGrid1[currentRow, i]);
                         svString[i] = "?";
                         // Float Number
                     }
                     else if (XlsColDataType(Strings.Mid(tempTbl.Columns[i].DataType.ToString(), 8)) == 8)
                     {
-                        svValue[i] = Conversions.ToString(DataGrid1[akt, i]);
+                        svValue[i] = Conversions.ToString(DataGrid1[currentRow, i]);
                         svString[i] = "?";
                         // Decimal Number
                     }
                     else if (XlsColDataType(Strings.Mid(tempTbl.Columns[i].DataType.ToString(), 8)) == 9)
                     {
-                        svValue[i] = Conversions.ToString(DataGrid1[akt, i]);
+                        svValue[i] = Conversions.ToString(DataGrid1[currentRow, i]);
                         svString[i] = "?";
                     }
                     // All the others none
                     i = i + 1;
                 }
                 // Add or update the row
-                if (RCount <= this.akt)
+                if (RCount <= this.currentRow)
                 {
                     success = true;
                     // Insert a new row
@@ -629,7 +629,7 @@ namespace XMLConverter {
                     // Drops the trailing ", ". With three columns the text ends "values(?, Null,
                     // ?)".
                     newSql = Strings.Mid(newSql, 1, Strings.Len(newSql) - 2) + ")";
-                    updtCmd = new System.Data.OleDb.OleDbCommand(newSql, this.akr);
+                    updtCmd = new System.Data.OleDb.OleDbCommand(newSql, this.ADODataBase);
                     for (i = 0; i <= tempTbl.Columns.Count - 1; i++)
                     {
                         if (svValue[i] != null)
@@ -648,42 +648,41 @@ namespace XMLConverter {
                     // Update an old row
                     try
                     {
-                        cRow = dTbl.Rows[this.akt];
+                        cRow = dTbl.Rows[this.currentRow];
                     }
                     catch (Exception e4)
                     {
                         ProjectData.SetProjectError(e4);
-                        var err1 = e4;
                         ProjectData.ClearProjectError();
                     }
                     // The row is addressed by its ROWID from dTbl, so dTbl must include a ROWID
-                    // column. Only column aku changes.
-                    newSql = "UPDATE " + GlobModl.tableName + " SET " + dTbl.Columns[aku].ColumnName + "=" + svString[aku] + " where ROWID=?";
+                    // column. Only column currentColumn changes.
+                    newSql = "UPDATE " + GlobModl.tableName + " SET " + dTbl.Columns[currentColumn].ColumnName + "=" + svString[currentColumn] + " where ROWID=?";
                     string rowId = Conversions.ToString(cRow["ROWID"]);
-                    updtCmd = new System.Data.OleDb.OleDbCommand(newSql, this.akr);
-                    if (svValue[aku] != null)
+                    updtCmd = new System.Data.OleDb.OleDbCommand(newSql, this.ADODataBase);
+                    if (svValue[currentColumn] != null)
                     {
-                        updtCmd.Parameters.AddWithValue("?", svValue[aku]);
+                        updtCmd.Parameters.AddWithValue("?", svValue[currentColumn]);
                     }
                     updtCmd.Parameters.AddWithValue("?", rowId);
                     updtCmd.ExecuteNonQuery();
 
                     updtCmd.Cancel();
                 }
-                // COMMIT is sent as its own statement on akr after either the INSERT or the
+                // COMMIT is sent as its own statement on ADODataBase after either the INSERT or the
                 // UPDATE.
-                updtCmd = new System.Data.OleDb.OleDbCommand("COMMIT", akr);
+                updtCmd = new System.Data.OleDb.OleDbCommand("COMMIT", ADODataBase);
                 updtCmd.ExecuteNonQuery();
                 updtCmd.Cancel();
 
                 // success is set only on the INSERT path. After an insert the grid is rebound and
-                // the cursor returns to row akt.
+                // the cursor returns to row currentRow.
                 if (success)
                 {
-                    ធᙆ();
-                    DataGrid1.SetDataBinding(akp, GlobModl.tableName);
+                    FillTableForEdit();
+                    DataGrid1.SetDataBinding(dsSource, GlobModl.tableName);
                     DataGrid1.Refresh();
-                    DataGrid1.CurrentRowIndex = akt;
+                    DataGrid1.CurrentRowIndex = currentRow;
                 }
 
                 ActionSucceeded = true;
@@ -694,7 +693,7 @@ namespace XMLConverter {
                 err = e6;
                 MessageBox.Show(err.Message, "Oracle Database Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                 // After a failed INSERT the unsaved row is removed locally. After a failed UPDATE
-                // the cell is reset to akx, with an empty akx restored as DBNull. AcceptChanges
+                // the cell is reset to currentCellValue, with an empty currentCellValue restored as DBNull. AcceptChanges
                 // leaves neither pending. Errors here also return false.
                 if (success)
                 {
@@ -702,25 +701,23 @@ namespace XMLConverter {
                     {
                         try
                         {
-                            cRow = dTbl.Rows[this.akt];
+                            cRow = dTbl.Rows[this.currentRow];
                         }
                         catch (Exception e7)
                         {
                             ProjectData.SetProjectError(e7);
-                            var err2 = e7;
                             ProjectData.ClearProjectError();
                         }
                         cRow.Delete();
                         dTbl.AcceptChanges();
-                        akp.AcceptChanges();
-                        akp.GetChanges();
-                        DataGrid1.SetDataBinding(akp, GlobModl.tableName);
+                        dsSource.AcceptChanges();
+                        dsSource.GetChanges();
+                        DataGrid1.SetDataBinding(dsSource, GlobModl.tableName);
                         DataGrid1.Refresh();
                     }
                     catch (Exception e8)
                     {
                         ProjectData.SetProjectError(e8);
-                        var err4 = e8;
                         ActionSucceeded = false;
                         ProjectData.ClearProjectError();
                         return ActionSucceeded;
@@ -730,18 +727,17 @@ namespace XMLConverter {
                 {
                     try
                     {
-                        cRow = dTbl.Rows[this.akt];
+                        cRow = dTbl.Rows[this.currentRow];
                         cRow.BeginEdit();
-                        cRow[aku] = System.Runtime.CompilerServices.RuntimeHelpers.GetObjectValue(Interaction.IIf(Operators.CompareString(this.akx, string.Empty, false) == 0, System.DBNull.Value, akx));
+                        cRow[currentColumn] = System.Runtime.CompilerServices.RuntimeHelpers.GetObjectValue(Interaction.IIf(Operators.CompareString(this.currentCellValue, string.Empty, false) == 0, System.DBNull.Value, currentCellValue));
                         cRow.AcceptChanges();
-                        akp.AcceptChanges();
-                        akp.GetChanges();
+                        dsSource.AcceptChanges();
+                        dsSource.GetChanges();
                         DataGrid1.Refresh();
                     }
                     catch (Exception e9)
                     {
                         ProjectData.SetProjectError(e9);
-                        var err3 = e9;
                         ActionSucceeded = false;
                         ProjectData.ClearProjectError();
                         return ActionSucceeded;

@@ -20,47 +20,46 @@ namespace XMLConverter
             try
             {
                 var frmFilter = new frmFilter();
-                var withEventsField_DataGrid2 = frmFilter;
-                withEventsField_DataGrid2.Title = GlobModl.tableName;
+                var withBlock = frmFilter;
+                withBlock.Title = GlobModl.tableName;
                 // The dialog is made at least as wide as this form.
-                withEventsField_DataGrid2.Width = Conversions.ToInteger(Interaction.IIf(Width < withEventsField_DataGrid2.Width, withEventsField_DataGrid2.Width, Width));
-                withEventsField_DataGrid2.tableName = GlobModl.tableName;
-                withEventsField_DataGrid2.bBtrDGV = true;
+                withBlock.Width = Conversions.ToInteger(Interaction.IIf(Width < withBlock.Width, withBlock.Width, Width));
+                withBlock.tableName = GlobModl.tableName;
+                withBlock.bBtrDGV = true;
                 DataTable tmpTable = new DataTable();
                 DataTable tblFrom = DataGridView1_DataTable();
                 tmpTable = tblFrom.Clone();
-                withEventsField_DataGrid2.tblGrid = tblFrom;
-                withEventsField_DataGrid2.ShowDialog();
-                bool argbCancel1 = withEventsField_DataGrid2.Filtered;
-                if (argbCancel1)
+                withBlock.tblGrid = tblFrom;
+                withBlock.ShowDialog();
+                if (withBlock.Filtered)
                 {
                     string strCond, cnv_str;
                     DateTime dayTime;
                     strCond = "";
-                    foreach (DataColumn col in withEventsField_DataGrid2.tbl.Columns)
+                    foreach (DataColumn col in withBlock.tbl.Columns)
                     {
                         if (col.ColumnMapping != MappingType.Hidden)
                         {
                             // Only the first row of tbl holds the entered conditions, and an empty
                             // cell means no condition on that column. Columns mapped as Hidden are
                             // skipped.
-                            if (Operators.CompareString(withEventsField_DataGrid2.tbl.Rows[0][col].ToString(), "", false) != 0)
+                            if (Operators.CompareString(withBlock.tbl.Rows[0][col].ToString(), "", false) != 0)
                             {
                                 cnv_str = col.ColumnName + " = ";
                                 // Mid from position 8 drops the 7-character "System." prefix, so
                                 // ColumnDataType gets names like "String" or "Int32". Codes below
                                 // 2 are quoted, 2 becomes a date literal, and 3 or above 5 are
                                 // written bare.
-                                int type3 = ColumnDataType(Strings.Mid(withEventsField_DataGrid2.tbl.Rows[0][col].GetType().ToString(), 8));
+                                int type3 = ColumnDataType(Strings.Mid(withBlock.tbl.Rows[0][col].GetType().ToString(), 8));
                                 if (type3 < 2)
                                 {
                                     // Single quotes inside the value are doubled so they cannot
                                     // close the quoted literal early.
-                                    cnv_str = cnv_str + "'" + Strings.Replace(Conversions.ToString(withEventsField_DataGrid2.tbl.Rows[0][col]), "'", "''", 1, -1, CompareMethod.Binary) + "'";
+                                    cnv_str = cnv_str + "'" + Strings.Replace(Conversions.ToString(withBlock.tbl.Rows[0][col]), "'", "''", 1, -1, CompareMethod.Binary) + "'";
                                 }
                                 else if (type3 == 2)
                                 {
-                                    dayTime = Microsoft.VisualBasic.CompilerServices.Conversions.ToDate(withEventsField_DataGrid2.tbl.Rows[0][col]);
+                                    dayTime = Microsoft.VisualBasic.CompilerServices.Conversions.ToDate(withBlock.tbl.Rows[0][col]);
                                     // Select expressions read #...# dates as month/day/year
                                     // whatever the culture, so day 5 of month 3 is written
                                     // #3/5/yyyy#.
@@ -68,11 +67,11 @@ namespace XMLConverter
                                 }
                                 else if (type3 == 3)
                                 {
-                                    cnv_str = cnv_str + withEventsField_DataGrid2.tbl.Rows[0][col].ToString();
+                                    cnv_str = cnv_str + withBlock.tbl.Rows[0][col].ToString();
                                 }
                                 else if (type3 > 5)
                                 {
-                                    cnv_str = cnv_str + withEventsField_DataGrid2.tbl.Rows[0][col].ToString();
+                                    cnv_str = cnv_str + withBlock.tbl.Rows[0][col].ToString();
                                 }
                                 strCond += cnv_str + " and ";
                             }
@@ -85,20 +84,20 @@ namespace XMLConverter
                         strCond = Strings.Mid(strCond, 1, Strings.Len(strCond) - 5);
                     }
                     string extraCond = "";
-                    foreach (DataColumn col in withEventsField_DataGrid2.tblXtra.Columns)
+                    foreach (DataColumn col in withBlock.tblXtra.Columns)
                     {
                         if (col.ColumnMapping != MappingType.Hidden)
                         {
-                            if (Operators.CompareString(withEventsField_DataGrid2.tblXtra.Rows[0][col].ToString(), "", false) != 0)
+                            if (Operators.CompareString(withBlock.tblXtra.Rows[0][col].ToString(), "", false) != 0)
                             {
                                 string cnv_str2;
                                 // A value starting with "# " holds an operator and an operand
                                 // joined by "^|^". Single quotes are doubled before the operand is
                                 // put between quotes. For example, "# =^|^abc" gives Col='abc'.
-                                if (Operators.CompareString(withEventsField_DataGrid2.tblXtra.Rows[0][col].ToString().Substring(0, 2), "# ", false) == 0)
+                                if (Operators.CompareString(withBlock.tblXtra.Rows[0][col].ToString().Substring(0, 2), "# ", false) == 0)
                                 {
                                     string advFromTo = Strings.Replace(
-                                        withEventsField_DataGrid2.tblXtra.Rows[0][col].ToString().Substring(2), "'", "''",
+                                        withBlock.tblXtra.Rows[0][col].ToString().Substring(2), "'", "''",
                                         1, -1, CompareMethod.Binary);
                                     cnv_str2 = col.ColumnName;
 
@@ -135,7 +134,7 @@ namespace XMLConverter
                                     // space and "^and^" repeats the column name, so
                                     // ">^|^5^and^<^|^9" on Price gives "Price> 5 and Price < 9".
                                     cnv_str2 = col.ColumnName + Strings.Replace(Strings.Replace(
-                                        withEventsField_DataGrid2.tblXtra.Rows[0][col].ToString(),
+                                        withBlock.tblXtra.Rows[0][col].ToString(),
                                         "^|^",
                                         " ", 1, -1, CompareMethod.Binary),
                                         "^and^", " and " + col.ColumnName + " ",
@@ -193,7 +192,6 @@ namespace XMLConverter
                 // Any failure, including a malformed filter expression, is swallowed here and the
                 // grid keeps its current source.
                 ProjectData.SetProjectError(ex);
-                Exception exc = ex;
                 ProjectData.ClearProjectError();
             }
         }
@@ -219,16 +217,14 @@ namespace XMLConverter
                 catch (Exception ex)
                 {
                     ProjectData.SetProjectError(ex);
-                    Exception exBinding = ex;
                     try
                     {
-                        var getBindingCol = (CurrencyManager)BindingContext[akp.Tables[GlobModl.tableName], DataGridView1.DataMember];
+                        var getBindingCol = (CurrencyManager)BindingContext[dsSource.Tables[GlobModl.tableName], DataGridView1.DataMember];
                         getDataGridView = ((DataView)getBindingCol.List).Table;
                     }
                     catch (Exception exbC)
                     {
                         ProjectData.SetProjectError(exbC);
-                        Exception exB = exbC;
                         ProjectData.ClearProjectError();
                         return null;
                     }
@@ -268,7 +264,6 @@ namespace XMLConverter
                             catch (Exception ex)
                             {
                                 ProjectData.SetProjectError(ex);
-                                Exception exc = ex;
                                 ProjectData.ClearProjectError();
                             }
 
@@ -291,7 +286,6 @@ namespace XMLConverter
                             catch (Exception ex)
                             {
                                 ProjectData.SetProjectError(ex);
-                                Exception exc = ex;
                                 ProjectData.ClearProjectError();
                             }
                         }
@@ -340,7 +334,6 @@ namespace XMLConverter
                             catch (Exception ex)
                             {
                                 ProjectData.SetProjectError(ex);
-                                Exception exc = ex;
                                 ProjectData.ClearProjectError();
                             }
                         }
@@ -350,7 +343,6 @@ namespace XMLConverter
             catch (Exception ex)
             {
                 ProjectData.SetProjectError(ex);
-                Exception exc = ex;
                 ProjectData.ClearProjectError();
                 return null;
             }
@@ -376,15 +368,14 @@ namespace XMLConverter
             {
                 try
                 {
-                    // ᠲᙆ holds the column index of the last clicked cell. The hidden column is
-                    // also moved to the first display position.
-                    DataGridView1.Columns[ᠲᙆ].Visible = false;
-                    DataGridView1.Columns[ᠲᙆ].DisplayIndex = 0;
+                    // clickedColumn holds the column index of the last clicked cell. The hidden column
+                    // is also moved to the first display position.
+                    DataGridView1.Columns[clickedColumn].Visible = false;
+                    DataGridView1.Columns[clickedColumn].DisplayIndex = 0;
                 }
                 catch (Exception ex)
                 {
                     ProjectData.SetProjectError(ex);
-                    Exception exc = ex;
                     ProjectData.ClearProjectError();
                 }
             }
@@ -399,13 +390,12 @@ namespace XMLConverter
             {
                 // DisplayIndex must stay between 0 and the column count minus 1. Moving past
                 // either edge throws and is swallowed, so the column stays put.
-                SetDisplayIndex(DataGridView1.Columns[ᠲᙆ],
-                    checked(DataGridView1.Columns[ᠲᙆ].DisplayIndex + 1));
+                SetDisplayIndex(DataGridView1.Columns[clickedColumn],
+                    checked(DataGridView1.Columns[clickedColumn].DisplayIndex + 1));
             }
             catch (Exception ex)
             {
                 ProjectData.SetProjectError(ex);
-                Exception exc = ex;
                 ProjectData.ClearProjectError();
             }
         }
@@ -417,13 +407,12 @@ namespace XMLConverter
         {
             try
             {
-                SetDisplayIndex(DataGridView1.Columns[ᠲᙆ],
-                    checked(DataGridView1.Columns[ᠲᙆ].DisplayIndex - 1));
+                SetDisplayIndex(DataGridView1.Columns[clickedColumn],
+                    checked(DataGridView1.Columns[clickedColumn].DisplayIndex - 1));
             }
             catch (Exception ex)
             {
                 ProjectData.SetProjectError(ex);
-                Exception exc = ex;
                 ProjectData.ClearProjectError();
             }
         }
@@ -451,20 +440,20 @@ namespace XMLConverter
                     // Freezing a DataGridView column also freezes the columns displayed to its
                     // left, and unfreezing releases those to its right. The headers of the
                     // affected range are set to italic or regular to match.
-                    if (DataGridView1.Columns[ᠲᙆ].Frozen)
+                    if (DataGridView1.Columns[clickedColumn].Frozen)
                     {
                         int i;
                         int UB;
-                        DataGridView1.Columns[ᠲᙆ].Frozen = false;
+                        DataGridView1.Columns[clickedColumn].Frozen = false;
                         // The font size is rounded to a whole number before use.
                         var selFont =
                             new Font(GlobModl.GridFont, (float)Conversions.ToInteger(GlobModl.GridFontSize),
                                 XMLTrVw.FontValue("Regular"));
-                        DataGridView1.Columns[ᠲᙆ].HeaderCell.Style.Font = selFont;
-                        if (ᠲᙆ < checked(DataGridView1.Columns.Count - 1))
+                        DataGridView1.Columns[clickedColumn].HeaderCell.Style.Font = selFont;
+                        if (clickedColumn < checked(DataGridView1.Columns.Count - 1))
                         {
                             UB = checked(DataGridView1.Columns.Count - 1);
-                            int key4 = checked(ᠲᙆ + 1);
+                            int key4 = checked(clickedColumn + 1);
                             for (i = key4; i <= UB; i++)
                                 DataGridView1.Columns[i].HeaderCell.Style.Font = selFont;
                         }
@@ -473,15 +462,15 @@ namespace XMLConverter
                     {
                         int i;
                         int UB;
-                        DataGridView1.Columns[ᠲᙆ].Frozen = true;
+                        DataGridView1.Columns[clickedColumn].Frozen = true;
                         var selFont =
                             new Font(GlobModl.GridFont, (float)Conversions.ToInteger(GlobModl.GridFontSize),
                                 XMLTrVw.FontValue("Italic"));
-                        DataGridView1.Columns[ᠲᙆ].HeaderCell.Style.Font = selFont;
-                        if (ᠲᙆ > 0)
+                        DataGridView1.Columns[clickedColumn].HeaderCell.Style.Font = selFont;
+                        if (clickedColumn > 0)
                         {
                             int key2 = 0;
-                            UB = checked(ᠲᙆ - 1);
+                            UB = checked(clickedColumn - 1);
                             for (i = key2; i <= UB; i++)
                                 DataGridView1.Columns[i].HeaderCell.Style.Font = selFont;
                         }
@@ -490,7 +479,6 @@ namespace XMLConverter
                 catch (Exception ex)
                 {
                     ProjectData.SetProjectError(ex);
-                    Exception exc = ex;
                     ProjectData.ClearProjectError();
                 }
             }
@@ -520,11 +508,11 @@ namespace XMLConverter
                     // The "\n[Unique]" marker in the header tells whether the grid is showing
                     // distinct values. The action toggles between the distinct view and the full
                     // table.
-                    if (Strings.InStr(DataGridView1.Columns[ᠲᙆ].HeaderText, "\n[Unique]",
+                    if (Strings.InStr(DataGridView1.Columns[clickedColumn].HeaderText, "\n[Unique]",
                             CompareMethod.Binary) > 0)
                     {
-                        DataGridView1.Columns[ᠲᙆ].HeaderText = Strings.Replace(
-                            DataGridView1.Columns[ᠲᙆ].HeaderText, "\n[Unique]", "", 1, -1,
+                        DataGridView1.Columns[clickedColumn].HeaderText = Strings.Replace(
+                            DataGridView1.Columns[clickedColumn].HeaderText, "\n[Unique]", "", 1, -1,
                             CompareMethod.Binary);
                         DataGridView1.DataSource = BindingSource1; // the full table, as picking it in the tree binds it
                     }
@@ -533,13 +521,13 @@ namespace XMLConverter
                         // The name is kept because setting DataSource rebuilds the grid's
                         // columns (without the hidden ones). The marker goes on the column of
                         // that name after rebinding.
-                        string gridCurrentIndex = DataGridView1.Columns[ᠲᙆ].Name;
+                        string gridCurrentIndex = DataGridView1.Columns[clickedColumn].Name;
                         var distFilter = new DataTableDistinct();
                         var distTable = new DataTable();
                         // The header text is passed before the marker is added, so it is the plain
                         // column name.
                         distTable = distFilter.SelectDistinct(this.DataGridView1_DataTable(),
-                            DataGridView1.Columns[ᠲᙆ].HeaderText, true, "");
+                            DataGridView1.Columns[clickedColumn].HeaderText, true, "");
                         distTable.TableName = GlobModl.tableName;
                         DataGridView1.DataSource = distTable;
                         {
@@ -552,7 +540,6 @@ namespace XMLConverter
                 catch (Exception ex)
                 {
                     ProjectData.SetProjectError(ex);
-                    Exception exc = ex;
                     ProjectData.ClearProjectError();
                 }
             }
@@ -566,53 +553,52 @@ namespace XMLConverter
             try
             {
                 var frmFilter = new frmFilter();
-                var withEventsField_DataGrid1 = frmFilter;
-                withEventsField_DataGrid1.Title = GlobModl.tableName;
-                withEventsField_DataGrid1.Width = Conversions.ToInteger(Interaction.IIf(Width < withEventsField_DataGrid1.Width, withEventsField_DataGrid1.Width, Width));
-                withEventsField_DataGrid1.tableName = GlobModl.tableName;
-                withEventsField_DataGrid1.bBtrDGV = true;
+                var withBlock = frmFilter;
+                withBlock.Title = GlobModl.tableName;
+                withBlock.Width = Conversions.ToInteger(Interaction.IIf(Width < withBlock.Width, withBlock.Width, Width));
+                withBlock.tableName = GlobModl.tableName;
+                withBlock.bBtrDGV = true;
                 DataTable tmpTable = new DataTable();
                 DataTable tblFrom = this.DataGridView1_DataTable();
                 tmpTable = tblFrom.Clone();
                 tmpTable.TableName = GlobModl.tableName;
-                withEventsField_DataGrid1.tblGrid = tblFrom;
+                withBlock.tblGrid = tblFrom;
                 // Unlike btnFilter_Click, the dialog is told which column was clicked. The marker
                 // is stripped so the name matches the table column.
-                withEventsField_DataGrid1.ColumnName =
-                    Strings.Replace(DataGridView1.Columns[ᠲᙆ].HeaderText,
+                withBlock.ColumnName =
+                    Strings.Replace(DataGridView1.Columns[clickedColumn].HeaderText,
                         "\n[Unique]", "",
                         1, -1, CompareMethod.Binary);
-                withEventsField_DataGrid1.ShowDialog();
-                bool argbCancel1 = withEventsField_DataGrid1.Filtered;
-                if (argbCancel1)
+                withBlock.ShowDialog();
+                if (withBlock.Filtered)
                 {
                     string strCond, cnv_str;
                     DateTime dayTime;
                     strCond = "";
-                    foreach (DataColumn col in withEventsField_DataGrid1.tbl.Columns)
+                    foreach (DataColumn col in withBlock.tbl.Columns)
                     {
                         if (col.ColumnMapping != MappingType.Hidden)
                         {
-                            if (Operators.CompareString(withEventsField_DataGrid1.tbl.Rows[0][col].ToString(), "", false) != 0)
+                            if (Operators.CompareString(withBlock.tbl.Rows[0][col].ToString(), "", false) != 0)
                             {
                                 cnv_str = col.ColumnName + " = ";
-                                int type3 = ColumnDataType(Strings.Mid(withEventsField_DataGrid1.tbl.Rows[0][col].GetType().ToString(), 8));
+                                int type3 = ColumnDataType(Strings.Mid(withBlock.tbl.Rows[0][col].GetType().ToString(), 8));
                                 if (type3 < 2)
                                 {
-                                    cnv_str = cnv_str + "'" + Strings.Replace(Conversions.ToString(withEventsField_DataGrid1.tbl.Rows[0][col]), "'", "''", 1, -1, CompareMethod.Binary) + "'";
+                                    cnv_str = cnv_str + "'" + Strings.Replace(Conversions.ToString(withBlock.tbl.Rows[0][col]), "'", "''", 1, -1, CompareMethod.Binary) + "'";
                                 }
                                 else if (type3 == 2)
                                 {
-                                    dayTime = Microsoft.VisualBasic.CompilerServices.Conversions.ToDate(withEventsField_DataGrid1.tbl.Rows[0][col]);
+                                    dayTime = Microsoft.VisualBasic.CompilerServices.Conversions.ToDate(withBlock.tbl.Rows[0][col]);
                                     cnv_str = cnv_str + "#" + dayTime.Month + "/" + dayTime.Day + "/" + dayTime.Year + "#";
                                 }
                                 else if (type3 == 3)
                                 {
-                                    cnv_str = cnv_str + withEventsField_DataGrid1.tbl.Rows[0][col].ToString();
+                                    cnv_str = cnv_str + withBlock.tbl.Rows[0][col].ToString();
                                 }
                                 else if (type3 > 5)
                                 {
-                                    cnv_str = cnv_str + withEventsField_DataGrid1.tbl.Rows[0][col].ToString();
+                                    cnv_str = cnv_str + withBlock.tbl.Rows[0][col].ToString();
                                 }
                                 strCond += cnv_str + " and ";
                             }
@@ -623,17 +609,17 @@ namespace XMLConverter
                         strCond = Strings.Mid(strCond, 1, Strings.Len(strCond) - 5);
                     }
                     string extraCond = "";
-                    foreach (DataColumn col in withEventsField_DataGrid1.tblXtra.Columns)
+                    foreach (DataColumn col in withBlock.tblXtra.Columns)
                     {
                         if (col.ColumnMapping != MappingType.Hidden)
                         {
-                            if (Operators.CompareString(withEventsField_DataGrid1.tblXtra.Rows[0][col].ToString(), "", false) != 0)
+                            if (Operators.CompareString(withBlock.tblXtra.Rows[0][col].ToString(), "", false) != 0)
                             {
                                 string cnv_str2;
-                                if (Operators.CompareString(withEventsField_DataGrid1.tblXtra.Rows[0][col].ToString().Substring(0, 2), "# ", false) == 0)
+                                if (Operators.CompareString(withBlock.tblXtra.Rows[0][col].ToString().Substring(0, 2), "# ", false) == 0)
                                 {
                                     string advFromTo = Strings.Replace(
-                                        withEventsField_DataGrid1.tblXtra.Rows[0][col].ToString().Substring(2), "'", "''",
+                                        withBlock.tblXtra.Rows[0][col].ToString().Substring(2), "'", "''",
                                         1, -1, CompareMethod.Binary);
                                     cnv_str2 = col.ColumnName;
 
@@ -663,7 +649,7 @@ namespace XMLConverter
                                 else
                                 {
                                     cnv_str2 = col.ColumnName + Strings.Replace(Strings.Replace(
-                                        withEventsField_DataGrid1.tblXtra.Rows[0][col].ToString(),
+                                        withBlock.tblXtra.Rows[0][col].ToString(),
                                         "^|^",
                                         " ", 1, -1, CompareMethod.Binary),
                                         "^and^", " and " + col.ColumnName + " ",
@@ -717,7 +703,6 @@ namespace XMLConverter
             catch (Exception ex)
             {
                 ProjectData.SetProjectError(ex);
-                Exception exc = ex;
                 ProjectData.ClearProjectError();
             }
         }
@@ -728,12 +713,11 @@ namespace XMLConverter
             {
                 // ColumnIndex is -1 for a row header click. The column menus then fail on
                 // Columns[-1] inside their try and do nothing.
-                ᠲᙆ = e.ColumnIndex;
+                clickedColumn = e.ColumnIndex;
             }
             catch (Exception ex)
             {
                 ProjectData.SetProjectError(ex);
-                Exception exc = ex;
                 ProjectData.ClearProjectError();
             }
         }

@@ -43,11 +43,11 @@ namespace XMLConverter
                 {
                     try
                     {
-                        if (this.akh != null)
+                        if (this.targetExt != null)
                         {
                             // TempDir is concatenated directly, so it must end with a path
                             // separator.
-                            string path = GlobModl.TempDir + "Temp." + this.akh;
+                            string path = GlobModl.TempDir + "Temp." + this.targetExt;
                             // The preview is written only when Temp.<extension> already exists.
                             // Otherwise nothing opens and no message is shown.
                             if (File.Exists(path))
@@ -60,7 +60,7 @@ namespace XMLConverter
                     catch (Exception exception1)
                     {
                         ProjectData.SetProjectError(exception1);
-                        MessageBox.Show(exception1.Message + ("\nCannot show " + Strings.UCase(this.akh) + " file by using your browser"), ᙵ.vo);
+                        MessageBox.Show(exception1.Message + ("\nCannot show " + Strings.UCase(this.targetExt) + " file by using your browser"), ᙵ.vo);
                         ProjectData.ClearProjectError();
                     }
                 }
@@ -69,21 +69,21 @@ namespace XMLConverter
 
         private void SaveTarget()
         {
-            // For fType 8 the target is always XML. Dots in akg become underscores, so "a.b" gives
+            // For fType 8 the target is always XML. Dots in strFname become underscores, so "a.b" gives
             // "a_b.xml". The preview and table-name checks below are skipped in this case.
             if (GlobModl.fType == 8)
             {
-                this.akh = "xml";
-                this.dlgSave.FileName = Strings.Replace(this.akg, ".", "_", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary) + "." + this.akh;
+                this.targetExt = "xml";
+                this.dlgSave.FileName = Strings.Replace(this.strFname, ".", "_", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary) + "." + this.targetExt;
             }
             else
             {
                 // Other types need a visible preview, a table name and an extension before saving.
-                if (!this.XMLVw.Visible || (GlobModl.tableName == null) || (this.akh == null))
+                if (!this.XMLVw.Visible || (GlobModl.tableName == null) || (this.targetExt == null))
                 {
                     return;
                 }
-                this.dlgSave.FileName = GlobModl.tableName + "." + this.akh;
+                this.dlgSave.FileName = GlobModl.tableName + "." + this.targetExt;
             }
             // An expired trial gets the registration dialog instead of the save dialog.
             if (GlobModl.bConsoleAppExprd)
@@ -104,20 +104,19 @@ namespace XMLConverter
                     this.lblStatus.Text = "Save target file by dialog";
                     this.StatusStrip1.Refresh();
                     this.dlgSave.Title = "Save Data Target";
-                    string akh = this.akh;
                     // An extension other than these three keeps whatever filter the dialog already
                     // had.
-                    if (Operators.CompareString(akh, "dtd", false) == 0)
+                    if (Operators.CompareString(this.targetExt, "dtd", false) == 0)
                     {
-                        this.dlgSave.Filter = "Document type definition(*.dtd)|*." + this.akh;
+                        this.dlgSave.Filter = "Document type definition(*.dtd)|*." + this.targetExt;
                     }
-                    else if (Operators.CompareString(akh, "xsd", false) == 0)
+                    else if (Operators.CompareString(this.targetExt, "xsd", false) == 0)
                     {
-                        this.dlgSave.Filter = "XML Schema Definition(*.xsd)|*." + this.akh;
+                        this.dlgSave.Filter = "XML Schema Definition(*.xsd)|*." + this.targetExt;
                     }
-                    else if (Operators.CompareString(akh, "xml", false) == 0)
+                    else if (Operators.CompareString(this.targetExt, "xml", false) == 0)
                     {
-                        this.dlgSave.Filter = "XML Documets(*.xml)|*." + this.akh;
+                        this.dlgSave.Filter = "XML Documets(*.xml)|*." + this.targetExt;
                     }
                     this.dlgSave.ShowDialog();
                 }
@@ -136,12 +135,12 @@ namespace XMLConverter
 
         private void OpenItem_Click(object sender, EventArgs e)
         {
-            this.ᝫᙆ("");
+            this.Load_Data("");
         }
 
         private void ProcessItem_Click(object sender, EventArgs e)
         {
-            this.ᝬᙆ(false);
+            this.OpenDatabase(false);
         }
 
         private void SaveTargetItem_Click(object sender, EventArgs e)
@@ -150,14 +149,14 @@ namespace XMLConverter
         }
 
         /// <summary>
-        /// akh must be set before generating, because the save and browser paths use it as the file
-        /// extension.
+        /// targetExt must be set before generating, because the save and browser paths use it as the
+        /// file extension.
         /// </summary>
         private void CreateDtdItem_Click(object sender, EventArgs e)
         {
-            this.akh = "dtd";
-            this.alt();
-            if (this.akz == 2)
+            this.targetExt = "dtd";
+            this.CreateDtd();
+            if (this.hiddenPane == 2)
             {
                 this.btnSourceTarget.PerformClick();
             }
@@ -165,9 +164,9 @@ namespace XMLConverter
 
         private void CreateXsdItem_Click(object sender, EventArgs e)
         {
-            this.akh = "xsd";
+            this.targetExt = "xsd";
             this.CreateXsdSchema();
-            if (this.akz == 2)
+            if (this.hiddenPane == 2)
             {
                 this.btnSourceTarget.PerformClick();
             }
@@ -175,9 +174,9 @@ namespace XMLConverter
 
         private void CreateXmlItem_Click(object sender, EventArgs e)
         {
-            this.akh = "xml";
-            this.alv();
-            if (this.akz == 2)
+            this.targetExt = "xml";
+            this.CreateXml();
+            if (this.hiddenPane == 2)
             {
                 this.btnSourceTarget.PerformClick();
             }
@@ -207,23 +206,23 @@ namespace XMLConverter
                 bool flag3 = false;
                 // The start level comes from the first row. An empty rows collection throws here,
                 // and the catch below turns that into true.
-                int num = amd(Conversions.ToString(rows[0]["Lvl"]));
+                int num = LevelOf(Conversions.ToString(rows[0]["Lvl"]));
                 int num2 = num;
                 // Tag names are built by stripping $ and ', replacing & with " AND ", # with "No"
                 // and @ with " at ", then XML-encoding. For example, "R&D #1" becomes
                 // "R_x0020_AND_x0020_D_x0020_No1". A blank SubTagName gives "SubTag" plus the
                 // level, e.g. "SubTag2".
-                string str = Operators.CompareString(rows[0]["SubTagName"].ToString(), string.Empty, false) == 0 ? ("SubTag" + Conversions.ToString((int)num)) : XmlConvert.EncodeName(Strings.Replace(Strings.Replace(Strings.Replace(Strings.Replace(Strings.Replace(rows[0]["SubTagName"].ToString(), "$", "", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary), "'", "", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary), "&", " AND ", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary), "#", "No", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary), "@", " at ", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary));
+                string str = Operators.CompareString(rows[0]["SubTagName"].ToString(), string.Empty, false) == 0 ? ("SubTag" + Conversions.ToString(num)) : XmlConvert.EncodeName(Strings.Replace(Strings.Replace(Strings.Replace(Strings.Replace(Strings.Replace(rows[0]["SubTagName"].ToString(), "$", "", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary), "'", "", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary), "&", " AND ", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary), "#", "No", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary), "@", " at ", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary));
                 try
                 {
                     enumerator = rows.GetEnumerator();
                     while (enumerator.MoveNext())
                     {
                         DataRow current = (DataRow) enumerator.Current;
-                        int num3 = amd(Conversions.ToString(current["Lvl"]));
+                        int num3 = LevelOf(Conversions.ToString(current["Lvl"]));
                         // Form.Tag is an object and holds the current row's tag name, so the
                         // comparisons below go through the object operators.
-                        this.Tag = (Operators.CompareString(current["SubTagName"].ToString(), string.Empty, false) == 0) ? ("SubTag" + Conversions.ToString((int)num3)) : XmlConvert.EncodeName(Strings.Replace(Strings.Replace(Strings.Replace(Strings.Replace(Strings.Replace(current["SubTagName"].ToString(), "$", "", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary), "'", "", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary), "&", " AND ", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary), "#", "No", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary), "@", " at ", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary));
+                        this.Tag = (Operators.CompareString(current["SubTagName"].ToString(), string.Empty, false) == 0) ? ("SubTag" + Conversions.ToString(num3)) : XmlConvert.EncodeName(Strings.Replace(Strings.Replace(Strings.Replace(Strings.Replace(Strings.Replace(current["SubTagName"].ToString(), "$", "", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary), "'", "", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary), "&", " AND ", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary), "#", "No", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary), "@", " at ", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary));
                         // This is the first deeper row with the wanted name. It starts the match
                         // and raises the baseline level to that row.
                         if (Conversions.ToBoolean(Operators.AndObject(num3 > num2, Operators.CompareObjectEqual(tagName, this.Tag, false))))
@@ -273,7 +272,6 @@ namespace XMLConverter
             catch (Exception exception1)
             {
                 ProjectData.SetProjectError(exception1);
-                Exception exception = exception1;
                 // Any failure reports true, so the caller treats the sub-tag as having data.
                 flag = true;
                 ProjectData.ClearProjectError();
@@ -282,8 +280,8 @@ namespace XMLConverter
         }
 
         /// <summary>
-        /// Fills akq with the names of checked nodes and returns their count. Slots past the count
-        /// stay null.
+        /// Fills selectedTables with the names of checked nodes and returns their count. Slots past the
+        /// count stay null.
         /// </summary>
         private int CollectCheckedTables()
         {
@@ -291,8 +289,9 @@ namespace XMLConverter
             IEnumerator enumerator2 = null;
             IEnumerator enumerator3 = null;
             int num2 = 0;
-            // akq has akf + 1 slots, so more checked nodes than that would throw.
-            this.akq = new string[(this.akf + 1)];
+            // selectedTables has sourceTableCount + 1 slots, so more checked nodes than that would
+            // throw.
+            this.selectedTables = new string[(this.sourceTableCount + 1)];
             if (GlobModl.fType < 5)
             {
                 try
@@ -305,7 +304,7 @@ namespace XMLConverter
                         // collected.
                         if ((current.Index > 0) && current.Checked)
                         {
-                            this.akq[num2] = current.Text;
+                            this.selectedTables[num2] = current.Text;
                             num2++;
                         }
                     }
@@ -338,7 +337,7 @@ namespace XMLConverter
                                 TreeNode node = (TreeNode) enumerator3.Current;
                                 if (node.Checked)
                                 {
-                                    this.akq[num2] = node.Text;
+                                    this.selectedTables[num2] = node.Text;
                                     num2++;
                                 }
                             }
@@ -375,7 +374,7 @@ namespace XMLConverter
                 this.prgrBar.Visible = true;
                 this.lblPrg.Visible = true;
                 this.Refresh();
-                this.ឨᙆ(10, "Create XSD schema");
+                this.ShowProgress(10, "Create XSD schema");
                 string xmlFileText = string.Empty;
                 if (GlobModl.MultipleTables)
                 {
@@ -394,12 +393,11 @@ namespace XMLConverter
                     try
                     {
                         // Clone copies the schema without rows; a JSON file's data is one set.
-                        set1 = (GlobModl.fType == 8 ? this.akp : this.DataGridView1_DataTable().DataSet).Clone();
+                        set1 = (GlobModl.fType == 8 ? this.dsSource : this.DataGridView1_DataTable().DataSet).Clone();
                     }
                     catch (Exception exception3)
                     {
                         ProjectData.SetProjectError(exception3);
-                        Exception exception2 = exception3;
                         // This path is reached when the table has no DataSet. The table is then
                         // added directly to the new set so GetXmlSchema still sees it.
                         set1.Tables.Add(this.DataGridView1_DataTable());
@@ -410,7 +408,7 @@ namespace XMLConverter
                 // GetXmlSchema returns a string declared as utf-16. The declaration is stripped of
                 // its encoding so a saved file does not claim utf-16.
                 xmlFileText = Strings.Replace(xmlFileText, "<?xml version=\"1.0\" encoding=\"utf-16\"?>", "<?xml version=\"1.0\"?>", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary);
-                this.ឨᙆ(70, "Create XSD schema");
+                this.ShowProgress(70, "Create XSD schema");
                 if (GlobModl.fType == 2)
                 {
                     // For fType 2 the encoded table name is replaced by one without $ and '. For
@@ -419,9 +417,9 @@ namespace XMLConverter
                     xmlFileText = Strings.Replace(xmlFileText, XmlConvert.EncodeName(GlobModl.tableName), XmlConvert.EncodeName(XmlTableName(GlobModl.tableName)), 1, -1, Microsoft.VisualBasic.CompareMethod.Binary);
                 }
                 this.ShowInView(xmlFileText, "xsd");
-                this.ឨᙆ(90, "Create XSD schema");
+                this.ShowProgress(90, "Create XSD schema");
                 this.Refresh();
-                this.ឨᙆ(100, "Done");
+                this.ShowProgress(100, "Done");
                 this.prgrBar.Visible = false;
                 this.lblPrg.Visible = false;
             }

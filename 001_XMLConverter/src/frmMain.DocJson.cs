@@ -22,41 +22,41 @@ namespace XMLConverter
             {
                 if (!GlobModl.MultipleTables)
                     return;
-                if (GlobModl.fType < 5 & (this.tvwData.Nodes[0].Checked && !this.akk || !this.tvwData.Nodes[0].Checked && this.akk))
+                if (GlobModl.fType < 5 & (this.tvwData.Nodes[0].Checked && !this.allTablesChecked || !this.tvwData.Nodes[0].Checked && this.allTablesChecked))
                 {
-                    this.akk = this.tvwData.Nodes[0].Checked;
+                    this.allTablesChecked = this.tvwData.Nodes[0].Checked;
                     foreach (TreeNode index in this.tvwData.Nodes[0].Nodes)
                     {
-                        index.Checked = this.akk;
+                        index.Checked = this.allTablesChecked;
                         if (index.Index == 0)
                             index.Checked = false;
                     }
                 }
                 else
                 {
-                    if (Operators.CompareString(e.Node.Text, "Tables", false) == 0 && (e.Node.Checked && !this.akk || !e.Node.Checked && this.akk))
+                    if (Operators.CompareString(e.Node.Text, "Tables", false) == 0 && (e.Node.Checked && !this.allTablesChecked || !e.Node.Checked && this.allTablesChecked))
                     {
-                        this.akk = e.Node.Checked;
+                        this.allTablesChecked = e.Node.Checked;
                         foreach (TreeNode index1 in e.Node.Nodes)
-                            index1.Checked = this.akk;
+                            index1.Checked = this.allTablesChecked;
                     }
-                    if (Operators.CompareString(e.Node.Text, "Views", false) == 0 && (e.Node.Checked && !this.akl || !e.Node.Checked && this.akl))
+                    if (Operators.CompareString(e.Node.Text, "Views", false) == 0 && (e.Node.Checked && !this.allViewsChecked || !e.Node.Checked && this.allViewsChecked))
                     {
-                        this.akl = e.Node.Checked;
+                        this.allViewsChecked = e.Node.Checked;
                         foreach (TreeNode index in e.Node.Nodes)
-                            index.Checked = this.akl;
+                            index.Checked = this.allViewsChecked;
                     }
-                    if (Operators.CompareString(e.Node.Text, "Synonyms", false) == 0 && (e.Node.Checked && !this.akm || !e.Node.Checked && this.akm))
+                    if (Operators.CompareString(e.Node.Text, "Synonyms", false) == 0 && (e.Node.Checked && !this.allSynonymsChecked || !e.Node.Checked && this.allSynonymsChecked))
                     {
-                        this.akm = e.Node.Checked;
+                        this.allSynonymsChecked = e.Node.Checked;
                         foreach (TreeNode index in e.Node.Nodes)
-                            index.Checked = this.akm;
+                            index.Checked = this.allSynonymsChecked;
                     }
-                    if (Operators.CompareString(e.Node.Text, "SQLViews", false) == 0 && (e.Node.Checked && !this.akl || !e.Node.Checked && this.akl))
+                    if (Operators.CompareString(e.Node.Text, "SQLViews", false) == 0 && (e.Node.Checked && !this.allViewsChecked || !e.Node.Checked && this.allViewsChecked))
                     {
-                        this.akl = e.Node.Checked;
+                        this.allViewsChecked = e.Node.Checked;
                         foreach (TreeNode index in e.Node.Nodes)
-                            index.Checked = this.akl;
+                            index.Checked = this.allViewsChecked;
                     }
                 }
             }
@@ -70,7 +70,7 @@ namespace XMLConverter
         [MethodImpl(MethodImplOptions.NoInlining)]
         public bool Doc2Mdb()
         {
-            string TabName = this.akg;
+            string TabName = this.strFname;
             long pos = Strings.InStrRev(TabName, ".", -1, CompareMethod.Binary);
             if (pos > 0L)
                 TabName = Strings.Left(TabName, checked((int)(pos - 1L)));
@@ -188,16 +188,16 @@ namespace XMLConverter
             try
             {
                 this.Refresh();
-                ឨᙆ(20, ᙵ.agf);
+                ShowProgress(20, ᙵ.agf);
                 FileInfo tempFile = new FileInfo(GlobModl.TempDir + ᙵ.agh);
                 if (tempFile.Exists)
                 {
                     try
                     {
-                        this.aks.Close();
-                        this.aks.Dispose();
-                        this.akr.Close();
-                        this.akr.Dispose();
+                        this.ADOAccess.Close();
+                        this.ADOAccess.Dispose();
+                        this.ADODataBase.Close();
+                        this.ADODataBase.Dispose();
                     }
                     catch (Exception ex)
                     {
@@ -244,11 +244,11 @@ namespace XMLConverter
             try
             {
                 this.Refresh();
-                ឨᙆ(30, ᙵ.ahd);
+                ShowProgress(30, ᙵ.ahd);
                 OleDbConnection connection = new OleDbConnection(ᙵ.ahf + GlobModl.TempDir + ᙵ.ᠠᙅ);
                 connection.Open();
                 this.Refresh();
-                ឨᙆ(50, ᙵ.ᠢᙅ);
+                ShowProgress(50, ᙵ.ᠢᙅ);
 
                 string sql = "Create table " + TabName + ᙵ.ᠤᙅ + TabName + ᙵ.ᠦᙅ;
                 try
@@ -371,11 +371,11 @@ namespace XMLConverter
                     FileSystem.FileClose(numArray);
                 }
                 this.Refresh();
-                XmlNode xmlNode = Newtonsoft.Json.JsonConvert.DeserializeXmlNode(buffer, this.akg);
+                XmlNode xmlNode = Newtonsoft.Json.JsonConvert.DeserializeXmlNode(buffer, this.strFname);
                 XmlTextReader xmlReader = new XmlTextReader(xmlNode.OuterXml, XmlNodeType.Element, null);
                 xmlReader.XmlResolver = null;
-                this.akp = new DataSet();
-                this.akp.ReadXml(xmlReader);
+                this.dsSource = new DataSet();
+                this.dsSource.ReadXml(xmlReader);
                 GlobModl.tableName = null;
                 this.DataGridView1.Visible = false;
                 this.BindingNavigator1.Visible = false;
@@ -385,7 +385,7 @@ namespace XMLConverter
                 dataGrid1.PreferredRowHeight = 30;
                 dataGrid1.Visible = true;
                 dataGrid1.TableStyles.Clear();
-                dataGrid1.DataSource = this.akp;
+                dataGrid1.DataSource = this.dsSource;
                 dataGrid1.Refresh();
                 dataGrid1.BackgroundColor = Color.Lavender;
                 dataGrid1.CaptionBackColor = Color.SlateBlue;

@@ -10,9 +10,9 @@ using Microsoft.VisualBasic.CompilerServices;
 namespace XMLConverter
 {
     /// <summary>
-    /// The declarations the other frmMain parts read but lost: backing fields of the control
-    /// properties, controls InitializeComponent creates, state fields, and the designer's handler
-    /// names joined to the bodies written under readable names.
+    /// Declarations the other frmMain parts use: backing fields of the control properties,
+    /// controls InitializeComponent creates, state fields, and the designer's handler names
+    /// joined to the bodies of the same menu items and buttons.
     /// </summary>
     public partial class frmMain : Form
     {
@@ -37,7 +37,7 @@ namespace XMLConverter
             _ToolStripMenuItem14, _ToolStripMenuItem15, _ToolStripMenuItem16, _ToolStripMenuItem18, _ToolStripMenuItem19, _ToolStripMenuItem30,
             _ToolStripMenuItem36, _ToolStripMenuItemOracleView;
 
-        // Controls created in InitializeComponent (frmMain.3.cs) that had no declaration.
+        // Controls InitializeComponent creates without a property.
         internal XPButton btnLeft, btnRght, tlBtnFileOpen, tlBtnDBOpen, tlBtnSave, tlBtnDTD, tlBtnXSD, tlBtnXML, tlBtnIE, tlBtnXML2;
         internal ToolStripMenuItem mnuCreateFunction, mnuCreatePackage, mnuCreateProc, mnuCreateTrigger, mnuDeleteFunction, mnuDeletePackage,
             mnuDeleteProc, mnuDeleteTable, mnuDeleteTrigger, mnuDeleteView, ToolStripMenuItem20, ToolStripMenuItem23, ToolStripMenuItem24,
@@ -49,57 +49,25 @@ namespace XMLConverter
         internal PrintDialog PrintDialog1;
         internal PageSetupDialog PageSetupDialog1;
 
-        // State. akg is the source file or database name, akh the output extension.
-        private int akd, akn, akt, aku, akv, akw, akz, ᠲᙆ, editState, headerHeight, splitStart, objectCount, SheetsInWBk;
-        private bool ake, akk, akl, akm, aky, isBusy, isModified;
-        private string akh, aki, akj, akx, dbName;
-        private string[] akq;
-        private bool[] ᠵᙆ;
-        private DataSet akp, scriptData;
-        // dbConnection serves the tree's catalog queries; akr stays open for a table's edits.
-        private OleDbConnection akr, aks, ADOAccess, ADODataBase, dbConnection;
+        // State kept between events; targetExt is the extension of the output shown (dtd, xsd or xml).
+        private int selectedRow, lastColumnIndex, currentRow, currentColumn, editedRow, hiddenPaneWidth, hiddenPane, clickedColumn, editState, headerHeight, splitStart, objectCount, SheetsInWBk;
+        private bool isSplitting, allTablesChecked, allViewsChecked, allSynonymsChecked, isTableEmpty, isBusy, isModified;
+        private string targetExt, sourceTableName, sourceColName, currentCellValue, dbName;
+        private string[] selectedTables;
+        private bool[] arrColumnState;
+        private DataSet dsSource, scriptData;
+        // dbConnection serves the tree's catalog queries; ADODataBase stays open for a table's edits.
+        private OleDbConnection ADOAccess, ADODataBase, dbConnection;
 
-        // The same state under the names the other copy of the code uses.
-        private bool isSplitting { get => ake; set => ake = value; }
-        private bool isLoading { get => _isLoading; set => _isLoading = value; }
-        private bool[] keyStates { get => ᠵᙆ; set => ᠵᙆ = value; }
-        private bool[] arrColumnState { get => ᠵᙆ; set => ᠵᙆ = value; }
-        private string[] selectedColumns { get => akq; set => akq = value; }
-        private int currentRow { get => akt; set => akt = value; }
-        private int currentColumn { get => aku; set => aku = value; }
-        private int editedRow { get => akv; set => akv = value; }
-        private string currentCellValue { get => akx; set => akx = value; }
-        private bool isTableEmpty { get => aky; set => aky = value; }
-        private int lastColumnIndex { get => akn; set => akn = value; }
-        private DataSet dsSource { get => akp; set => akp = value; }
-        private ImagingVariables imagingVars { get => _imagingVariables; set => _imagingVariables = value; }
-        private ImagingVariables ImageResources => _imagingVariables;
         private DBTreeView XMLTrVw => XMLVw.XMLTrVw;
-        // LoadSettings stores the saved layout where FrmMain_Load reads it.
-        private int savedHeight { set => aju = value; }
-        private int savedWidth { set => ajv = value; }
-        private int savedLeftPanelHeight { set => ajw = value; }
-        private int savedLeftPanelWidth { set => ajx = value; }
-        private int savedRightPanelWidth { set => ajy = value; }
-        private int savedWindowState { set => aka = value; }
-        private int savedTop { set => akb = value; }
-        private int savedLeft { set => akc = value; }
 
-        // Calls under other names, joined to the bodies.
+        // The Load handler the constructor subscribes; FrmMain_Load holds the body.
         private void frmMain_Load(object sender, EventArgs e)
         {
             StartPosition = FormStartPosition.Manual; // Mono centres a CenterScreen form after Load, over the saved position
             FrmMain_Load(sender, e);
             frmMain_Resize(sender, e); // the panes at the sizes Load restored
         }
-        private void Bgp() => LoadSettings();
-        private void ᝫᙆ(string strFName) => Load_Data(strFName);
-        private void ᝬᙆ(bool reopen) => OpenDatabase(reopen);
-        private bool ឭᙆ() => SaveCellToDatabase();
-        private void ឨᙆ(int percent, string status) => ShowProgress(percent, status);
-        private void InfoBar(int percent, string status) => ShowProgress(percent, status);
-        private void ProgressBar(int percent, string status) => ShowProgress(percent, status);
-        private void ProgressBarPositionSaved(int percent, string status) => ShowProgress(percent, status);
 
         // Designer handler names, joined to the bodies of the same menu item or button.
         private void ToolStripMenuItem4_Click(object sender, EventArgs e) => mnuHelp_Click(sender, e);
@@ -225,7 +193,7 @@ namespace XMLConverter
             grid.DataBindingComplete += SizeGridColumns;
             grid.AllowUserToResizeColumns = GlobModl.DGVAllowUserToResizeColumns;
             grid.AlternatingRowsDefaultCellStyle.BackColor = GlobModl.AlternateColors ? Color.FromArgb(Conversions.ToInteger(GlobModl.DataGridAltBackColor)) : Color.Empty;
-            grid.DefaultCellStyle.Font = new Font(GlobModl.GridFont, (float)Conversions.ToInteger(GlobModl.GridFontSize), XMLTrVw.FontValue(GlobModl.GridFontStyle));
+            grid.DefaultCellStyle.Font = new Font(GlobModl.GridFont, Conversions.ToInteger(GlobModl.GridFontSize), XMLTrVw.FontValue(GlobModl.GridFontStyle));
             SizeGridColumns(grid, null);
         }
 
@@ -238,11 +206,11 @@ namespace XMLConverter
                 DataGridView1.AutoResizeColumns(mode);
         }
 
-        // Jobs of later issues: the generators, table loading and the readers of each source kind.
-        private void amb(int mode) => throw new NotImplementedException();
-        private void amc() => throw new NotImplementedException();
-        private void ឲᙆ() => throw new NotImplementedException();
-        private void ធᙆ() => FillTableForEdit();
+        // The actions of RunButton_Click, ExportButton_Click and ExecuteButton_Click, which no
+        // control raises, and the column letters of Xls2Mdb's row range have no body; each throws.
+        private void Export(int mode) => throw new NotImplementedException();
+        private void Execute() => throw new NotImplementedException();
+        private void Run() => throw new NotImplementedException();
         private string CellColName(int column) => throw new NotImplementedException();
     }
 }

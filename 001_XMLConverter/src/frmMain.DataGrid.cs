@@ -17,57 +17,57 @@ namespace XMLConverter
 			{
 				return;
 			}
-			if (GlobModl.fType > 4 & Operators.CompareString(akp.Tables[GlobModl.tableName].Prefix, "Table", false) == 0)
+			if (GlobModl.fType > 4 & Operators.CompareString(dsSource.Tables[GlobModl.tableName].Prefix, "Table", false) == 0)
 			{
 				try
 				{
-					if (akd <= akp.Tables[0].Rows.Count)
+					if (selectedRow <= dsSource.Tables[0].Rows.Count)
 					{
-						DataGrid1.UnSelect(akd);
+						DataGrid1.UnSelect(selectedRow);
 					}
 					DataGrid1.ReadOnly = Operators.ConditionalCompareObjectNotEqual(DataGrid1.Tag, "", false);
 					flag = true;
 					if (GlobModl.fType == 5)
 					{
-						flag = ឭᙆ();
+						flag = SaveCellToDatabase();
 					}
-					if (akp.Tables[0].Rows.Count > 0)
+					if (dsSource.Tables[0].Rows.Count > 0)
 					{
 						if (!flag)
 						{
-							DataGrid1.CurrentCell = new DataGridCell(akt, aku);
+							DataGrid1.CurrentCell = new DataGridCell(currentRow, currentColumn);
 							DataGrid1.Refresh();
 						}
-						akt = DataGrid1.CurrentRowIndex;
-						aku = DataGrid1.CurrentCell.ColumnNumber;
-						if (Information.IsDBNull(RuntimeHelpers.GetObjectValue(DataGrid1[akt, aku])))
+						currentRow = DataGrid1.CurrentRowIndex;
+						currentColumn = DataGrid1.CurrentCell.ColumnNumber;
+						if (Information.IsDBNull(RuntimeHelpers.GetObjectValue(DataGrid1[currentRow, currentColumn])))
 						{
-							akx = null;
+							currentCellValue = null;
 						}
 						else
 						{
-							akx = Conversions.ToString(DataGrid1[akt, aku]);
+							currentCellValue = Conversions.ToString(DataGrid1[currentRow, currentColumn]);
 						}
 						try
 						{
-							string text = akp.Tables[0].Rows[akt].RowState.ToString();
-							aky = false;
+							string text = dsSource.Tables[0].Rows[currentRow].RowState.ToString();
+							isTableEmpty = false;
 						}
 						catch (Exception exception)
 						{
 							ProjectData.SetProjectError(exception);
-							aky = true;
-							akv = akt;
+							isTableEmpty = true;
+							editedRow = currentRow;
 							ProjectData.ClearProjectError();
 						}
 					}
 					else
 					{
-						akt = 0;
-						aku = 0;
-						akx = null;
-						aky = true;
-						akv = akt;
+						currentRow = 0;
+						currentColumn = 0;
+						currentCellValue = null;
+						isTableEmpty = true;
+						editedRow = currentRow;
 					}
 				}
 				catch (Exception exception2)
@@ -83,16 +83,16 @@ namespace XMLConverter
 			{
 				return;
 			}
-			if (GlobModl.fType > 4 & Operators.CompareString(akp.Tables[GlobModl.tableName].Prefix, "Table", false) == 0)
+			if (GlobModl.fType > 4 & Operators.CompareString(dsSource.Tables[GlobModl.tableName].Prefix, "Table", false) == 0)
 			{
 				try
 				{
-					if (akd != DataGrid1.CurrentRowIndex)
+					if (selectedRow != DataGrid1.CurrentRowIndex)
 					{
-						DataGrid1.UnSelect(akd);
+						DataGrid1.UnSelect(selectedRow);
 					}
 					DataGrid1.ReadOnly = DataGrid1.IsSelected(DataGrid1.CurrentRowIndex);
-					akd = DataGrid1.CurrentRowIndex;
+					selectedRow = DataGrid1.CurrentRowIndex;
 				}
 				catch (Exception exception)
 				{
@@ -112,9 +112,9 @@ namespace XMLConverter
 					if (hitTestInfo.Type == DataGrid.HitTestType.ColumnHeader)
 					{
 						DataGrid dataGrid2 = dataGrid;
-						ᠵᙆ[hitTestInfo.Column] = Conversions.ToBoolean(Interaction.IIf(akn == hitTestInfo.Column, !ᠵᙆ[hitTestInfo.Column], true));
-						akn = hitTestInfo.Column;
-						dataGrid2.CaptionText = Conversions.ToString(Operators.AddObject(string.Concat(string.Concat(string.Concat(GlobModl.tableName, " - Sorted by "), akp.Tables[0].Columns[hitTestInfo.Column].ColumnName), " column ["), RuntimeHelpers.GetObjectValue(Interaction.IIf(ᠵᙆ[hitTestInfo.Column], "Ascending ^]", "Descending v]"))));
+						arrColumnState[hitTestInfo.Column] = Conversions.ToBoolean(Interaction.IIf(lastColumnIndex == hitTestInfo.Column, !arrColumnState[hitTestInfo.Column], true));
+						lastColumnIndex = hitTestInfo.Column;
+						dataGrid2.CaptionText = Conversions.ToString(Operators.AddObject(string.Concat(string.Concat(string.Concat(GlobModl.tableName, " - Sorted by "), dsSource.Tables[0].Columns[hitTestInfo.Column].ColumnName), " column ["), RuntimeHelpers.GetObjectValue(Interaction.IIf(arrColumnState[hitTestInfo.Column], "Ascending ^]", "Descending v]"))));
 						dataGrid2.Tag = "sort";
 						dataGrid2.ReadOnly = true;
 					}
@@ -135,7 +135,7 @@ namespace XMLConverter
 			{
 				return;
 			}
-			if (!(GlobModl.fType > 4 & Operators.CompareString(akp.Tables[GlobModl.tableName].Prefix, "Table", false) == 0))
+			if (!(GlobModl.fType > 4 & Operators.CompareString(dsSource.Tables[GlobModl.tableName].Prefix, "Table", false) == 0))
 			{
 				return;
 			}
@@ -153,25 +153,25 @@ namespace XMLConverter
 					return;
 				}
 			}
-			if (!Conversions.ToBoolean(Operators.AndObject(Operators.AndObject(RuntimeHelpers.GetObjectValue(Interaction.IIf(e.KeyValue == 46, true, false)), Operators.CompareObjectEqual(DataGrid1.Tag, "", false)), akp.Tables[0].Rows.Count > 0)))
+			if (!Conversions.ToBoolean(Operators.AndObject(Operators.AndObject(RuntimeHelpers.GetObjectValue(Interaction.IIf(e.KeyCode == Keys.Delete, true, false)), Operators.CompareObjectEqual(DataGrid1.Tag, "", false)), dsSource.Tables[0].Rows.Count > 0)))
 			{
 				return;
 			}
 			if (MessageBox.Show("Would you like to delete this record?", "XML Converter", MessageBoxButtons.OKCancel, MessageBoxIcon.Question) != DialogResult.OK)
 			{
-				DataGrid1.UnSelect(akd);
+				DataGrid1.UnSelect(selectedRow);
 			}
 			else
 			{
-				DataRow dataRow = akp.Tables[0].Rows[DataGrid1.CurrentRowIndex];
+				DataRow dataRow = dsSource.Tables[0].Rows[DataGrid1.CurrentRowIndex];
 				try
 				{
 					string sQLstatement_ = string.Concat("DELETE from " + GlobModl.tableName, " where ROWID=?");
-					OleDbCommand oleDbCommand = new OleDbCommand(sQLstatement_, akr);
+					OleDbCommand oleDbCommand = new OleDbCommand(sQLstatement_, ADODataBase);
 					oleDbCommand.Parameters.AddWithValue("ROWID", dataRow["ROWID"]);
 					oleDbCommand.ExecuteNonQuery();
 					oleDbCommand.Cancel();
-					oleDbCommand = new OleDbCommand("COMMIT", akr);
+					oleDbCommand = new OleDbCommand("COMMIT", ADODataBase);
 					oleDbCommand.ExecuteNonQuery();
 					oleDbCommand.Cancel();
 				}
@@ -188,18 +188,18 @@ namespace XMLConverter
 				try
 				{
 					dataRow.Delete();
-					akp.Tables[0].AcceptChanges();
-					akp.AcceptChanges();
-					akp.GetChanges();
-					DataGrid1.SetDataBinding(akp, GlobModl.tableName);
+					dsSource.Tables[0].AcceptChanges();
+					dsSource.AcceptChanges();
+					dsSource.GetChanges();
+					DataGrid1.SetDataBinding(dsSource, GlobModl.tableName);
 					DataGrid1.Refresh();
-					if (akp.Tables[GlobModl.tableName].Rows.Count == 0)
+					if (dsSource.Tables[GlobModl.tableName].Rows.Count == 0)
 					{
-						akt = 0;
-						aku = 0;
-						akx = null;
-						aky = true;
-						akv = akt;
+						currentRow = 0;
+						currentColumn = 0;
+						currentCellValue = null;
+						isTableEmpty = true;
+						editedRow = currentRow;
 					}
 				}
 				catch (Exception exception2)

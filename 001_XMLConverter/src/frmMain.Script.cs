@@ -65,37 +65,37 @@ namespace XMLConverter
                         {
                             try
                             {
-                                this.akr.Close();
-                                this.akr.Dispose();
+                                this.ADODataBase.Close();
+                                this.ADODataBase.Dispose();
                             }
                             catch (Exception ex)
                             {
                                 ProjectData.SetProjectError(ex);
                                 ProjectData.ClearProjectError();
                             }
-                            this.akr = new OleDbConnection(GlobModl.strConn);
+                            this.ADODataBase = new OleDbConnection(GlobModl.strConn);
                             OleDbDataAdapter oleDbDataAdapter = new OleDbDataAdapter();
                             // Fill names its first result table "Table" by default. The mapping
                             // renames it to GlobModl.tableName, so the lookups by that name below
                             // find it.
                             oleDbDataAdapter.TableMappings.Add("Table", GlobModl.tableName);
-                            this.akr.Open();
-                            OleDbCommand oleDbCommand = new OleDbCommand(this.rchScript.Text, this.akr);
+                            this.ADODataBase.Open();
+                            OleDbCommand oleDbCommand = new OleDbCommand(this.rchScript.Text, this.ADODataBase);
                             oleDbCommand.CommandType = CommandType.Text;
                             oleDbDataAdapter.SelectCommand = oleDbCommand;
-                            this.akp = new DataSet(GlobModl.tableName);
-                            oleDbDataAdapter.Fill(this.akp);
+                            this.dsSource = new DataSet(GlobModl.tableName);
+                            oleDbDataAdapter.Fill(this.dsSource);
                             DataGrid dataGrid = this.DataGrid1;
                             this.prgrBar.Visible = true;
                             this.lblPrg.Visible = true;
-                            this.ឨᙆ(10, "Run SQL script");
+                            this.ShowProgress(10, "Run SQL script");
                             // MultipleTables picks the older DataGrid, with custom styles.
                             // Otherwise the DataGridView is used with the binding navigator. The
                             // unused control is undocked.
                             flag = GlobModl.MultipleTables;
                             if (flag)
                             {
-                                dataGrid.SetDataBinding(this.akp, GlobModl.tableName);
+                                dataGrid.SetDataBinding(this.dsSource, GlobModl.tableName);
                                 dataGrid.Dock = DockStyle.Fill;
                                 this.DataGridView1.Dock = DockStyle.None;
                                 this.btnOptions.Enabled = false;
@@ -108,15 +108,15 @@ namespace XMLConverter
                                 dataGrid.ParentRowsForeColor = Color.SlateBlue;
                                 // With fType 4 or less the grid is read-only.
                                 dataGrid.ReadOnly = (GlobModl.fType <= 4);
-                                this.ឨᙆ(90, "Run SQL script");
+                                this.ShowProgress(90, "Run SQL script");
                                 dataGrid.Name = "DataGrid1";
                                 dataGrid.CaptionText = GlobModl.tableName;
                                 // This clears the first 256 entries. The array must be at least
                                 // that long, or Array.Clear throws.
-                                Array.Clear(this.ᠵᙆ, 0, 256);
-                                this.akn = -1;
+                                Array.Clear(this.arrColumnState, 0, 256);
+                                this.lastColumnIndex = -1;
                                 this.DataGrid1.TableStyles.Clear();
-                                CurrencyManager currencyManager = (CurrencyManager)base.BindingContext[this.akp.Tables[GlobModl.tableName]];
+                                CurrencyManager currencyManager = (CurrencyManager)base.BindingContext[this.dsSource.Tables[GlobModl.tableName]];
                                 DataGridTableStyle tableStyle = new DataGridTableStyle();
                                 tableStyle.MappingName = GlobModl.tableName;
                                 tableStyle.BackColor = Color.White;
@@ -127,7 +127,7 @@ namespace XMLConverter
                                 tableStyle.AlternatingBackColor = Color.LightGray;
                                 tableStyle.RowHeaderWidth = 10;
                                 GridColumnStylesCollection gridColumnStyles = tableStyle.GridColumnStyles;
-                                DataTable dataTable = this.akp.Tables[GlobModl.tableName];
+                                DataTable dataTable = this.dsSource.Tables[GlobModl.tableName];
                                 int num = 0;
                                 IEnumerator enumerator = dataTable.Columns.GetEnumerator();
                                 while (enumerator.MoveNext())
@@ -173,30 +173,30 @@ namespace XMLConverter
                                 flag = (GlobModl.fType > 4);
                                 if (flag)
                                 {
-                                    this.akt = 0;
-                                    this.aku = 0;
+                                    this.currentRow = 0;
+                                    this.currentColumn = 0;
                                     // The first cell is read only when a row exists. An empty
                                     // table sets the fields without touching the grid.
-                                    flag = (this.akp.Tables[GlobModl.tableName].Rows.Count == 0);
+                                    flag = (this.dsSource.Tables[GlobModl.tableName].Rows.Count == 0);
                                     if (flag)
                                     {
-                                        this.akx = null;
-                                        this.aky = true;
-                                        this.akv = this.akt;
+                                        this.currentCellValue = null;
+                                        this.isTableEmpty = true;
+                                        this.editedRow = this.currentRow;
                                     }
                                     else
                                     {
-                                        this.aky = false;
+                                        this.isTableEmpty = false;
                                         // A DBNull cell is stored as null; any other value is
                                         // stored as its string form.
-                                        flag = Information.IsDBNull(RuntimeHelpers.GetObjectValue(this.DataGrid1[this.akt, this.aku]));
+                                        flag = Information.IsDBNull(RuntimeHelpers.GetObjectValue(this.DataGrid1[this.currentRow, this.currentColumn]));
                                         if (flag)
                                         {
-                                            this.akx = null;
+                                            this.currentCellValue = null;
                                         }
                                         else
                                         {
-                                            this.akx = Conversions.ToString(this.DataGrid1[this.akt, this.aku]);
+                                            this.currentCellValue = Conversions.ToString(this.DataGrid1[this.currentRow, this.currentColumn]);
                                         }
                                     }
                                 }
@@ -205,7 +205,7 @@ namespace XMLConverter
                             {
                                 // Unbound first (see tvwData_AfterSelect).
                                 this.DataGridView1.DataSource = null;
-                                this.BindingSource1.DataSource = this.akp.Tables[GlobModl.tableName];
+                                this.BindingSource1.DataSource = this.dsSource.Tables[GlobModl.tableName];
                                 this.BindingNavigator1.BindingSource = this.BindingSource1;
                                 this.DataGridView1.DataSource = this.BindingSource1;
                                 dataGrid.Dock = DockStyle.None;
@@ -228,7 +228,7 @@ namespace XMLConverter
                                 }
                             }
                             dataGrid = null;
-                            this.ឨᙆ(100, "Done");
+                            this.ShowProgress(100, "Done");
                             this.prgrBar.Visible = false;
                             this.lblPrg.Visible = false;
                             this.TabControl1.SelectedTab = this.TabPage1;
@@ -324,8 +324,8 @@ namespace XMLConverter
                                 // statement runs on a new connection built from GlobModl.strConn.
                                 try
                                 {
-                                    this.akr.Close();
-                                    this.akr.Dispose();
+                                    this.ADODataBase.Close();
+                                    this.ADODataBase.Dispose();
                                 }
                                 catch (Exception ex)
                                 {
@@ -334,8 +334,8 @@ namespace XMLConverter
                                 }
                                 try
                                 {
-                                    this.akr = new OleDbConnection(GlobModl.strConn);
-                                    this.akr.Open();
+                                    this.ADODataBase = new OleDbConnection(GlobModl.strConn);
+                                    this.ADODataBase.Open();
                                 }
                                 catch (Exception ex)
                                 {
@@ -345,7 +345,7 @@ namespace XMLConverter
                                 // If the reopen above failed, this execute throws, and the outer
                                 // catch reports it. Open errors are not lost even though they are
                                 // swallowed there.
-                                OleDbCommand oleDbCommand2 = new OleDbCommand(text2, this.akr);
+                                OleDbCommand oleDbCommand2 = new OleDbCommand(text2, this.ADODataBase);
                                 oleDbCommand2.ExecuteNonQuery();
                                 try
                                 {
@@ -362,7 +362,7 @@ namespace XMLConverter
                                 // the same connection.
                                 if (flag)
                                 {
-                                    oleDbCommand2 = new OleDbCommand("COMMIT", this.akr);
+                                    oleDbCommand2 = new OleDbCommand("COMMIT", this.ADODataBase);
                                     oleDbCommand2.ExecuteNonQuery();
                                     oleDbCommand2.Cancel();
                                 }
@@ -509,8 +509,8 @@ namespace XMLConverter
                                 string text2 = "Drop " + tableName + " " + text;
                                 try
                                 {
-                                    this.akr.Close();
-                                    this.akr.Dispose();
+                                    this.ADODataBase.Close();
+                                    this.ADODataBase.Dispose();
                                 }
                                 catch (Exception ex)
                                 {
@@ -519,15 +519,15 @@ namespace XMLConverter
                                 }
                                 try
                                 {
-                                    this.akr = new OleDbConnection(GlobModl.strConn);
-                                    this.akr.Open();
+                                    this.ADODataBase = new OleDbConnection(GlobModl.strConn);
+                                    this.ADODataBase.Open();
                                 }
                                 catch (Exception ex)
                                 {
                                     ProjectData.SetProjectError(ex);
                                     ProjectData.ClearProjectError();
                                 }
-                                OleDbCommand oleDbCommand = new OleDbCommand(text2, this.akr);
+                                OleDbCommand oleDbCommand = new OleDbCommand(text2, this.ADODataBase);
                                 oleDbCommand.ExecuteNonQuery();
                                 try
                                 {

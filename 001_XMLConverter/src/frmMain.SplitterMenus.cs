@@ -12,14 +12,14 @@ namespace XMLConverter
 		// Methods
 		private void spltrCenter_MouseDown(object sender, MouseEventArgs e)
 		{
-			this.ake = true;
+			this.isSplitting = true;
 			this.lblStatus.Text = string.Empty;
 			this.StatusStrip1.Refresh();
 		}
 
 		private void spltrCenter_MouseMove(object sender, MouseEventArgs e)
 		{
-			if (this.ake)
+			if (this.isSplitting)
 			{
 				// e.X is relative to the splitter, so adding it to Left moves the splitter's left
 				// edge to the cursor. This only happens between MouseDown and MouseUp.
@@ -32,7 +32,7 @@ namespace XMLConverter
 
 		private void spltrCenter_MouseUp(object sender, MouseEventArgs e)
 		{
-			this.ake = false;
+			this.isSplitting = false;
 			// Keep the splitter at least 20 px inside both form edges. With Width 800, a drop at
 			// Left 790 becomes 780, and a drop at 5 becomes 20.
 			if ((this.spltrCenter.Left + 20) > this.Width)
@@ -52,9 +52,9 @@ namespace XMLConverter
 			this.pnlRight.Left = this.pnlLeft.Width + 3;
 			this.lblTarget.Left = this.pnlRight.Left;
 			// Record the form width and panel widths as they stand after this drag.
-			this.ajv = this.Width;
-			this.ajx = this.pnlLeft.Width;
-			this.ajy = this.pnlRight.Width;
+			this.savedWidth = this.Width;
+			this.savedLeftPanelWidth = this.pnlLeft.Width;
+			this.savedRightPanelWidth = this.pnlRight.Width;
 			this.btnLeft.Left = this.spltrCenter.Left - 15;
 			// Place btnRght 15 px inside the client width left after subtracting the border and
 			// frame sizes on both sides.
@@ -72,9 +72,9 @@ namespace XMLConverter
 
 		private void mnuDtd_Click(object sender, EventArgs e)
 		{
-			this.akh = "dtd";
-			this.alu("");
-			if (this.akz == 2)
+			this.targetExt = "dtd";
+			this.CreateDtdFor("");
+			if (this.hiddenPane == 2)
 			{
 				this.btnSourceTarget.PerformClick();
 			}

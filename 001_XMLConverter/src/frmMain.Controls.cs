@@ -25,20 +25,20 @@ namespace XMLConverter
             // starting values.
             isSplitting = false;
             splitStart = 0;
-            isLoading = false;
+            _isLoading = false;
             isBusy = false;
             isModified = false;
             // 257 entries allow indices 0 through 256; an index outside that range throws
             // IndexOutOfRangeException.
-            keyStates = new bool[257];
+            arrColumnState = new bool[257];
             mnutvwData = new ContextMenuStrip();
             scriptData = new DataSet();
             // One slot to start with, and that slot stays null until something writes to it.
-            selectedColumns = new string[1];
+            selectedTables = new string[1];
             currentColumn = 0;
             menuColumn = new ContextMenuStrip();
             XMLVw = new XMLView(true);
-            imagingVars = new ImagingVariables();
+            _imagingVariables = new ImagingVariables();
             // This must stay last. It assigns every control property below, and each property
             // setter that hooks events relies on the handlers it names.
             InitializeComponent();

@@ -19,8 +19,7 @@ namespace XMLConverter
             [DebuggerNonUserCode]
             get
             {
-                MenuItem mnuSchmAddBlnkRow = this.ᤏᙆ;
-                return mnuSchmAddBlnkRow;
+                return this._MenuSchmAdd29;
             }
 
             // Synchronized locks on this instance, so two setters on the same view cannot
@@ -35,22 +34,20 @@ namespace XMLConverter
                 EventHandler value2 = mnuSchmAddBlnkRow_Click;
                 // Unhook the previous item first. Otherwise a replaced menu item would keep
                 // calling this view's handler and keep this view reachable through its Click list.
-                bool flag = this.ᤏᙆ != null;
-                if (flag)
+                if (this._MenuSchmAdd29 != null)
                 {
-                    this.ᤏᙆ.Click -= value2;
+                    this._MenuSchmAdd29.Click -= value2;
                 }
                 // Assigning null is allowed. The old item is unhooked and nothing new is hooked,
                 // so the view stops reacting to this menu entry.
-                this.ᤏᙆ = value;
+                this._MenuSchmAdd29 = value;
                 // The null check is repeated after the assignment because the new value, not the
                 // old one, decides whether to subscribe.
-                flag = (this.ᤏᙆ != null);
-                if (flag)
+                if (this._MenuSchmAdd29 != null)
                 {
                     // This runs after the field is updated. When the handler later fires, reading
                     // this property returns the new item.
-                    this.ᤏᙆ.Click += value2;
+                    this._MenuSchmAdd29.Click += value2;
                 }
             }
         }
@@ -60,8 +57,7 @@ namespace XMLConverter
             [DebuggerNonUserCode]
             get
             {
-                MenuItem mnuSchmInsertRowsAbove = this.bew;
-                return mnuSchmInsertRowsAbove;
+                return this._MenuSchmAdd30;
             }
 
             [MethodImpl(MethodImplOptions.Synchronized), DebuggerNonUserCode]
@@ -70,16 +66,14 @@ namespace XMLConverter
                 // This follows the same detach-then-attach pattern. Assigning the same item again
                 // removes the handler and adds it back, so it stays subscribed exactly once.
                 EventHandler value2 = mnuSchmInsertRowsAbove_Click;
-                bool flag = this.bew != null;
-                if (flag)
+                if (this._MenuSchmAdd30 != null)
                 {
-                    this.bew.Click -= value2;
+                    this._MenuSchmAdd30.Click -= value2;
                 }
-                this.bew = value;
-                flag = (this.bew != null);
-                if (flag)
+                this._MenuSchmAdd30 = value;
+                if (this._MenuSchmAdd30 != null)
                 {
-                    this.bew.Click += value2;
+                    this._MenuSchmAdd30.Click += value2;
                 }
             }
         }
@@ -89,8 +83,7 @@ namespace XMLConverter
             [DebuggerNonUserCode]
             get
             {
-                MenuItem mnuSchmInsertRowsBelow = this.ᤑᙆ;
-                return mnuSchmInsertRowsBelow;
+                return this._MenuSchmAdd31;
             }
 
             [MethodImpl(MethodImplOptions.Synchronized), DebuggerNonUserCode]
@@ -99,16 +92,14 @@ namespace XMLConverter
                 // Same pattern. The Click handler follows whichever item is stored, so swapping
                 // items never leaves two handlers attached.
                 EventHandler value2 = mnuSchmInsertRowsBelow_Click;
-                bool flag = this.ᤑᙆ != null;
-                if (flag)
+                if (this._MenuSchmAdd31 != null)
                 {
-                    this.ᤑᙆ.Click -= value2;
+                    this._MenuSchmAdd31.Click -= value2;
                 }
-                this.ᤑᙆ = value;
-                flag = (this.ᤑᙆ != null);
-                if (flag)
+                this._MenuSchmAdd31 = value;
+                if (this._MenuSchmAdd31 != null)
                 {
-                    this.ᤑᙆ.Click += value2;
+                    this._MenuSchmAdd31.Click += value2;
                 }
             }
         }
@@ -118,8 +109,7 @@ namespace XMLConverter
             [DebuggerNonUserCode]
             get
             {
-                MenuItem mnuSchmAddNode = this.ᤒᙆ;
-                return mnuSchmAddNode;
+                return this._MenuSchmAdd32;
             }
 
             [MethodImpl(MethodImplOptions.Synchronized), DebuggerNonUserCode]
@@ -127,16 +117,14 @@ namespace XMLConverter
             {
                 // Same pattern for this menu entry. A null value only unhooks the item.
                 EventHandler value2 = mnuSchmAddNode_Click;
-                bool flag = this.ᤒᙆ != null;
-                if (flag)
+                if (this._MenuSchmAdd32 != null)
                 {
-                    this.ᤒᙆ.Click -= value2;
+                    this._MenuSchmAdd32.Click -= value2;
                 }
-                this.ᤒᙆ = value;
-                flag = (this.ᤒᙆ != null);
-                if (flag)
+                this._MenuSchmAdd32 = value;
+                if (this._MenuSchmAdd32 != null)
                 {
-                    this.ᤒᙆ.Click += value2;
+                    this._MenuSchmAdd32.Click += value2;
                 }
             }
         }
@@ -146,8 +134,7 @@ namespace XMLConverter
             [DebuggerNonUserCode]
             get
             {
-                MenuItem mnuSchmAddChoice = this.ᤓᙆ;
-                return mnuSchmAddChoice;
+                return this._MenuSchmAdd_1;
             }
 
             // This setter only stores the item and wires no Click handler, so any behaviour for
@@ -155,7 +142,7 @@ namespace XMLConverter
             [MethodImpl(MethodImplOptions.Synchronized), DebuggerNonUserCode]
             set
             {
-                ᤓᙆ = value;
+                _MenuSchmAdd_1 = value;
             }
         }
 
@@ -164,8 +151,7 @@ namespace XMLConverter
             [DebuggerNonUserCode]
             get
             {
-                MenuItem mnuSchmAddAttribute = this.ᤔᙆ;
-                return mnuSchmAddAttribute;
+                return this._MenuSchm_2;
             }
 
             // This also only stores the item. No handler is attached or detached when it is
@@ -173,7 +159,7 @@ namespace XMLConverter
             [MethodImpl(MethodImplOptions.Synchronized), DebuggerNonUserCode]
             set
             {
-                ᤔᙆ = value;
+                _MenuSchm_2 = value;
             }
         }
 
@@ -182,8 +168,7 @@ namespace XMLConverter
             [DebuggerNonUserCode]
             get
             {
-                MenuItem mnuSchmCut = this.ᤕᙆ;
-                return mnuSchmCut;
+                return this._MenuSchmCut;
             }
 
             [MethodImpl(MethodImplOptions.Synchronized), DebuggerNonUserCode]
@@ -192,16 +177,14 @@ namespace XMLConverter
                 // The clipboard menu entries Cut, Copy, Paste and Delete each keep exactly one
                 // Click subscription to their own handler, moved across on reassignment.
                 EventHandler value2 = mnuSchmCut_Click;
-                bool flag = this.ᤕᙆ != null;
-                if (flag)
+                if (this._MenuSchmCut != null)
                 {
-                    this.ᤕᙆ.Click -= value2;
+                    this._MenuSchmCut.Click -= value2;
                 }
-                this.ᤕᙆ = value;
-                flag = (this.ᤕᙆ != null);
-                if (flag)
+                this._MenuSchmCut = value;
+                if (this._MenuSchmCut != null)
                 {
-                    this.ᤕᙆ.Click += value2;
+                    this._MenuSchmCut.Click += value2;
                 }
             }
         }
@@ -211,8 +194,7 @@ namespace XMLConverter
             [DebuggerNonUserCode]
             get
             {
-                MenuItem mnuSchmCopy = this.ᤖᙆ;
-                return mnuSchmCopy;
+                return this._MenuSchmCopy;
             }
 
             [MethodImpl(MethodImplOptions.Synchronized), DebuggerNonUserCode]
@@ -220,16 +202,14 @@ namespace XMLConverter
             {
                 // Same detach-then-attach rule as Cut, wired to the copy handler.
                 EventHandler value2 = mnuSchmCopy_Click;
-                bool flag = this.ᤖᙆ != null;
-                if (flag)
+                if (this._MenuSchmCopy != null)
                 {
-                    this.ᤖᙆ.Click -= value2;
+                    this._MenuSchmCopy.Click -= value2;
                 }
-                this.ᤖᙆ = value;
-                flag = (this.ᤖᙆ != null);
-                if (flag)
+                this._MenuSchmCopy = value;
+                if (this._MenuSchmCopy != null)
                 {
-                    this.ᤖᙆ.Click += value2;
+                    this._MenuSchmCopy.Click += value2;
                 }
             }
         }
@@ -239,8 +219,7 @@ namespace XMLConverter
             [DebuggerNonUserCode]
             get
             {
-                MenuItem mnuSchmPaste = this.ᤗᙆ;
-                return mnuSchmPaste;
+                return this._MenuSchmPaste;
             }
 
             [MethodImpl(MethodImplOptions.Synchronized), DebuggerNonUserCode]
@@ -248,16 +227,14 @@ namespace XMLConverter
             {
                 // Same rule, wired to the paste handler.
                 EventHandler value2 = mnuSchmPaste_Click;
-                bool flag = this.ᤗᙆ != null;
-                if (flag)
+                if (this._MenuSchmPaste != null)
                 {
-                    this.ᤗᙆ.Click -= value2;
+                    this._MenuSchmPaste.Click -= value2;
                 }
-                this.ᤗᙆ = value;
-                flag = (this.ᤗᙆ != null);
-                if (flag)
+                this._MenuSchmPaste = value;
+                if (this._MenuSchmPaste != null)
                 {
-                    this.ᤗᙆ.Click += value2;
+                    this._MenuSchmPaste.Click += value2;
                 }
             }
         }
@@ -267,8 +244,7 @@ namespace XMLConverter
             [DebuggerNonUserCode]
             get
             {
-                MenuItem mnuSchmDelete = this.ᤀᙆ;
-                return mnuSchmDelete;
+                return this._MenuSchmDelete;
             }
 
             [MethodImpl(MethodImplOptions.Synchronized), DebuggerNonUserCode]
@@ -276,16 +252,14 @@ namespace XMLConverter
             {
                 // Same rule, wired to the delete handler.
                 EventHandler value2 = mnuSchmDelete_Click;
-                bool flag = this.ᤀᙆ != null;
-                if (flag)
+                if (this._MenuSchmDelete != null)
                 {
-                    this.ᤀᙆ.Click -= value2;
+                    this._MenuSchmDelete.Click -= value2;
                 }
-                this.ᤀᙆ = value;
-                flag = (this.ᤀᙆ != null);
-                if (flag)
+                this._MenuSchmDelete = value;
+                if (this._MenuSchmDelete != null)
                 {
-                    this.ᤀᙆ.Click += value2;
+                    this._MenuSchmDelete.Click += value2;
                 }
             }
         }
@@ -299,8 +273,7 @@ namespace XMLConverter
             [DebuggerNonUserCode]
             get
             {
-                PictureBox btnNewXMLF = this.bex;
-                return btnNewXMLF;
+                return this._btnNewXML;
             }
 
             [MethodImpl(MethodImplOptions.Synchronized), DebuggerNonUserCode]
@@ -314,22 +287,20 @@ namespace XMLConverter
                 EventHandler value4 = btnNewXMLF_Click;
                 // When the field is still null, for example on first assignment, there is nothing
                 // to detach and only the subscribe step runs.
-                bool flag = this.bex != null;
-                if (flag)
+                if (this._btnNewXML != null)
                 {
-                    this.bex.MouseLeave -= value2;
-                    this.bex.MouseEnter -= value3;
-                    this.bex.Click -= value4;
+                    this._btnNewXML.MouseLeave -= value2;
+                    this._btnNewXML.MouseEnter -= value3;
+                    this._btnNewXML.Click -= value4;
                 }
                 // The field is replaced between the two blocks, so the old box is never subscribed
                 // again and the new box is never subscribed twice.
-                this.bex = value;
-                flag = (this.bex != null);
-                if (flag)
+                this._btnNewXML = value;
+                if (this._btnNewXML != null)
                 {
-                    this.bex.MouseLeave += value2;
-                    this.bex.MouseEnter += value3;
-                    this.bex.Click += value4;
+                    this._btnNewXML.MouseLeave += value2;
+                    this._btnNewXML.MouseEnter += value3;
+                    this._btnNewXML.Click += value4;
                 }
             }
         }
@@ -339,8 +310,7 @@ namespace XMLConverter
             [DebuggerNonUserCode]
             get
             {
-                PictureBox btnNewXSDF = this.ᤚᙆ;
-                return btnNewXSDF;
+                return this._btnNewXSD;
             }
 
             [MethodImpl(MethodImplOptions.Synchronized), DebuggerNonUserCode]
@@ -350,20 +320,18 @@ namespace XMLConverter
                 EventHandler value2 = btnNewXSDF_Leave;
                 EventHandler value3 = btnNewXSDF_Enter;
                 EventHandler value4 = btnNewXSDF_Click;
-                bool flag = this.ᤚᙆ != null;
-                if (flag)
+                if (this._btnNewXSD != null)
                 {
-                    this.ᤚᙆ.MouseLeave -= value2;
-                    this.ᤚᙆ.MouseEnter -= value3;
-                    this.ᤚᙆ.Click -= value4;
+                    this._btnNewXSD.MouseLeave -= value2;
+                    this._btnNewXSD.MouseEnter -= value3;
+                    this._btnNewXSD.Click -= value4;
                 }
-                this.ᤚᙆ = value;
-                flag = (this.ᤚᙆ != null);
-                if (flag)
+                this._btnNewXSD = value;
+                if (this._btnNewXSD != null)
                 {
-                    this.ᤚᙆ.MouseLeave += value2;
-                    this.ᤚᙆ.MouseEnter += value3;
-                    this.ᤚᙆ.Click += value4;
+                    this._btnNewXSD.MouseLeave += value2;
+                    this._btnNewXSD.MouseEnter += value3;
+                    this._btnNewXSD.Click += value4;
                 }
             }
         }
@@ -373,8 +341,7 @@ namespace XMLConverter
             [DebuggerNonUserCode]
             get
             {
-                PictureBox btnOpenF = this.ᤛᙆ;
-                return btnOpenF;
+                return this._btnOpen;
             }
 
             [MethodImpl(MethodImplOptions.Synchronized), DebuggerNonUserCode]
@@ -385,20 +352,18 @@ namespace XMLConverter
                 EventHandler value2 = btnOpenF_Leave;
                 EventHandler value3 = btnOpenF_Enter;
                 EventHandler value4 = btnOpenF_Click;
-                bool flag = this.ᤛᙆ != null;
-                if (flag)
+                if (this._btnOpen != null)
                 {
-                    this.ᤛᙆ.MouseLeave -= value2;
-                    this.ᤛᙆ.MouseEnter -= value3;
-                    this.ᤛᙆ.Click -= value4;
+                    this._btnOpen.MouseLeave -= value2;
+                    this._btnOpen.MouseEnter -= value3;
+                    this._btnOpen.Click -= value4;
                 }
-                this.ᤛᙆ = value;
-                flag = (this.ᤛᙆ != null);
-                if (flag)
+                this._btnOpen = value;
+                if (this._btnOpen != null)
                 {
-                    this.ᤛᙆ.MouseLeave += value2;
-                    this.ᤛᙆ.MouseEnter += value3;
-                    this.ᤛᙆ.Click += value4;
+                    this._btnOpen.MouseLeave += value2;
+                    this._btnOpen.MouseEnter += value3;
+                    this._btnOpen.Click += value4;
                 }
             }
         }
@@ -408,8 +373,7 @@ namespace XMLConverter
             [DebuggerNonUserCode]
             get
             {
-                PictureBox btnSaveF = this.ᤙᙆ;
-                return btnSaveF;
+                return this._btnSave;
             }
 
             [MethodImpl(MethodImplOptions.Synchronized), DebuggerNonUserCode]
@@ -419,20 +383,18 @@ namespace XMLConverter
                 EventHandler value2 = btnSaveF_Leave;
                 EventHandler value3 = btnSaveF_Enter;
                 EventHandler value4 = btnSaveF_Click;
-                bool flag = this.ᤙᙆ != null;
-                if (flag)
+                if (this._btnSave != null)
                 {
-                    this.ᤙᙆ.MouseLeave -= value2;
-                    this.ᤙᙆ.MouseEnter -= value3;
-                    this.ᤙᙆ.Click -= value4;
+                    this._btnSave.MouseLeave -= value2;
+                    this._btnSave.MouseEnter -= value3;
+                    this._btnSave.Click -= value4;
                 }
-                this.ᤙᙆ = value;
-                flag = (this.ᤙᙆ != null);
-                if (flag)
+                this._btnSave = value;
+                if (this._btnSave != null)
                 {
-                    this.ᤙᙆ.MouseLeave += value2;
-                    this.ᤙᙆ.MouseEnter += value3;
-                    this.ᤙᙆ.Click += value4;
+                    this._btnSave.MouseLeave += value2;
+                    this._btnSave.MouseEnter += value3;
+                    this._btnSave.Click += value4;
                 }
             }
         }
@@ -442,8 +404,7 @@ namespace XMLConverter
             [DebuggerNonUserCode]
             get
             {
-                PictureBox btnPrintF = this.ᤝᙆ;
-                return btnPrintF;
+                return this._btnPrint;
             }
 
             [MethodImpl(MethodImplOptions.Synchronized), DebuggerNonUserCode]
@@ -454,20 +415,18 @@ namespace XMLConverter
                 EventHandler value2 = btnPrintF_Click;
                 EventHandler value3 = btnPrintF_Leave;
                 EventHandler value4 = btnPrintF_Enter;
-                bool flag = this.ᤝᙆ != null;
-                if (flag)
+                if (this._btnPrint != null)
                 {
-                    this.ᤝᙆ.Click -= value2;
-                    this.ᤝᙆ.MouseLeave -= value3;
-                    this.ᤝᙆ.MouseEnter -= value4;
+                    this._btnPrint.Click -= value2;
+                    this._btnPrint.MouseLeave -= value3;
+                    this._btnPrint.MouseEnter -= value4;
                 }
-                this.ᤝᙆ = value;
-                flag = (this.ᤝᙆ != null);
-                if (flag)
+                this._btnPrint = value;
+                if (this._btnPrint != null)
                 {
-                    this.ᤝᙆ.Click += value2;
-                    this.ᤝᙆ.MouseLeave += value3;
-                    this.ᤝᙆ.MouseEnter += value4;
+                    this._btnPrint.Click += value2;
+                    this._btnPrint.MouseLeave += value3;
+                    this._btnPrint.MouseEnter += value4;
                 }
             }
         }
@@ -477,8 +436,7 @@ namespace XMLConverter
             [DebuggerNonUserCode]
             get
             {
-                PictureBox btnSchmCutF = this.ᤞᙆ;
-                return btnSchmCutF;
+                return this._btnSchmCut;
             }
 
             [MethodImpl(MethodImplOptions.Synchronized), DebuggerNonUserCode]
@@ -489,20 +447,18 @@ namespace XMLConverter
                 EventHandler value2 = btnSchmCutF_Leave;
                 EventHandler value3 = btnSchmCutF_Enter;
                 EventHandler value4 = btnSchmCutF_Click;
-                bool flag = this.ᤞᙆ != null;
-                if (flag)
+                if (this._btnSchmCut != null)
                 {
-                    this.ᤞᙆ.MouseLeave -= value2;
-                    this.ᤞᙆ.MouseEnter -= value3;
-                    this.ᤞᙆ.Click -= value4;
+                    this._btnSchmCut.MouseLeave -= value2;
+                    this._btnSchmCut.MouseEnter -= value3;
+                    this._btnSchmCut.Click -= value4;
                 }
-                this.ᤞᙆ = value;
-                flag = (this.ᤞᙆ != null);
-                if (flag)
+                this._btnSchmCut = value;
+                if (this._btnSchmCut != null)
                 {
-                    this.ᤞᙆ.MouseLeave += value2;
-                    this.ᤞᙆ.MouseEnter += value3;
-                    this.ᤞᙆ.Click += value4;
+                    this._btnSchmCut.MouseLeave += value2;
+                    this._btnSchmCut.MouseEnter += value3;
+                    this._btnSchmCut.Click += value4;
                 }
             }
         }
@@ -512,8 +468,7 @@ namespace XMLConverter
             [DebuggerNonUserCode]
             get
             {
-                PictureBox btnSchmCopyF = this.bey;
-                return btnSchmCopyF;
+                return this._btnSchmCopy;
             }
 
             [MethodImpl(MethodImplOptions.Synchronized), DebuggerNonUserCode]
@@ -523,20 +478,18 @@ namespace XMLConverter
                 EventHandler value2 = btnSchmCopyF_Leave;
                 EventHandler value3 = btnSchmCopyF_Enter;
                 EventHandler value4 = btnSchmCopyF_Click;
-                bool flag = this.bey != null;
-                if (flag)
+                if (this._btnSchmCopy != null)
                 {
-                    this.bey.MouseLeave -= value2;
-                    this.bey.MouseEnter -= value3;
-                    this.bey.Click -= value4;
+                    this._btnSchmCopy.MouseLeave -= value2;
+                    this._btnSchmCopy.MouseEnter -= value3;
+                    this._btnSchmCopy.Click -= value4;
                 }
-                this.bey = value;
-                flag = (this.bey != null);
-                if (flag)
+                this._btnSchmCopy = value;
+                if (this._btnSchmCopy != null)
                 {
-                    this.bey.MouseLeave += value2;
-                    this.bey.MouseEnter += value3;
-                    this.bey.Click += value4;
+                    this._btnSchmCopy.MouseLeave += value2;
+                    this._btnSchmCopy.MouseEnter += value3;
+                    this._btnSchmCopy.Click += value4;
                 }
             }
         }
@@ -546,8 +499,7 @@ namespace XMLConverter
             [DebuggerNonUserCode]
             get
             {
-                PictureBox btnSchmPasteF = this.bez;
-                return btnSchmPasteF;
+                return this._btnSchmPaste;
             }
 
             [MethodImpl(MethodImplOptions.Synchronized), DebuggerNonUserCode]
@@ -557,20 +509,18 @@ namespace XMLConverter
                 EventHandler value2 = btnSchmPasteF_Leave;
                 EventHandler value3 = btnSchmPasteF_Enter;
                 EventHandler value4 = btnSchmPasteF_Click;
-                bool flag = this.bez != null;
-                if (flag)
+                if (this._btnSchmPaste != null)
                 {
-                    this.bez.MouseLeave -= value2;
-                    this.bez.MouseEnter -= value3;
-                    this.bez.Click -= value4;
+                    this._btnSchmPaste.MouseLeave -= value2;
+                    this._btnSchmPaste.MouseEnter -= value3;
+                    this._btnSchmPaste.Click -= value4;
                 }
-                this.bez = value;
-                flag = (this.bez != null);
-                if (flag)
+                this._btnSchmPaste = value;
+                if (this._btnSchmPaste != null)
                 {
-                    this.bez.MouseLeave += value2;
-                    this.bez.MouseEnter += value3;
-                    this.bez.Click += value4;
+                    this._btnSchmPaste.MouseLeave += value2;
+                    this._btnSchmPaste.MouseEnter += value3;
+                    this._btnSchmPaste.Click += value4;
                 }
             }
         }
@@ -580,8 +530,7 @@ namespace XMLConverter
             [DebuggerNonUserCode]
             get
             {
-                PictureBox btnSchmPrprtF = this.bfa;
-                return btnSchmPrprtF;
+                return this._btnSchmPrprt;
             }
 
             [MethodImpl(MethodImplOptions.Synchronized), DebuggerNonUserCode]
@@ -591,20 +540,18 @@ namespace XMLConverter
                 EventHandler value2 = btnSchmPrprtF_Leave;
                 EventHandler value3 = btnSchmPrprtF_Enter;
                 EventHandler value4 = btnSchmPrprtF_Click;
-                bool flag = this.bfa != null;
-                if (flag)
+                if (this._btnSchmPrprt != null)
                 {
-                    this.bfa.MouseLeave -= value2;
-                    this.bfa.MouseEnter -= value3;
-                    this.bfa.Click -= value4;
+                    this._btnSchmPrprt.MouseLeave -= value2;
+                    this._btnSchmPrprt.MouseEnter -= value3;
+                    this._btnSchmPrprt.Click -= value4;
                 }
-                this.bfa = value;
-                flag = (this.bfa != null);
-                if (flag)
+                this._btnSchmPrprt = value;
+                if (this._btnSchmPrprt != null)
                 {
-                    this.bfa.MouseLeave += value2;
-                    this.bfa.MouseEnter += value3;
-                    this.bfa.Click += value4;
+                    this._btnSchmPrprt.MouseLeave += value2;
+                    this._btnSchmPrprt.MouseEnter += value3;
+                    this._btnSchmPrprt.Click += value4;
                 }
             }
         }
@@ -614,8 +561,7 @@ namespace XMLConverter
             [DebuggerNonUserCode]
             get
             {
-                PictureBox btnOpenToF = this.bfb;
-                return btnOpenToF;
+                return this._btnOpenTo;
             }
 
             [MethodImpl(MethodImplOptions.Synchronized), DebuggerNonUserCode]
@@ -625,20 +571,18 @@ namespace XMLConverter
                 EventHandler value2 = btnOpenToF_Leave;
                 EventHandler value3 = btnOpenToF_Enter;
                 EventHandler value4 = btnOpenToF_Click;
-                bool flag = this.bfb != null;
-                if (flag)
+                if (this._btnOpenTo != null)
                 {
-                    this.bfb.MouseLeave -= value2;
-                    this.bfb.MouseEnter -= value3;
-                    this.bfb.Click -= value4;
+                    this._btnOpenTo.MouseLeave -= value2;
+                    this._btnOpenTo.MouseEnter -= value3;
+                    this._btnOpenTo.Click -= value4;
                 }
-                this.bfb = value;
-                flag = (this.bfb != null);
-                if (flag)
+                this._btnOpenTo = value;
+                if (this._btnOpenTo != null)
                 {
-                    this.bfb.MouseLeave += value2;
-                    this.bfb.MouseEnter += value3;
-                    this.bfb.Click += value4;
+                    this._btnOpenTo.MouseLeave += value2;
+                    this._btnOpenTo.MouseEnter += value3;
+                    this._btnOpenTo.Click += value4;
                 }
             }
         }
@@ -648,8 +592,7 @@ namespace XMLConverter
             [DebuggerNonUserCode]
             get
             {
-                PictureBox btnAssignToF = this.bfc;
-                return btnAssignToF;
+                return this._btnAssignTo;
             }
 
             [MethodImpl(MethodImplOptions.Synchronized), DebuggerNonUserCode]
@@ -659,20 +602,18 @@ namespace XMLConverter
                 EventHandler value2 = btnAssignToF_Leave;
                 EventHandler value3 = btnAssignToF_Enter;
                 EventHandler value4 = btnAssignToF_Click;
-                bool flag = this.bfc != null;
-                if (flag)
+                if (this._btnAssignTo != null)
                 {
-                    this.bfc.MouseLeave -= value2;
-                    this.bfc.MouseEnter -= value3;
-                    this.bfc.Click -= value4;
+                    this._btnAssignTo.MouseLeave -= value2;
+                    this._btnAssignTo.MouseEnter -= value3;
+                    this._btnAssignTo.Click -= value4;
                 }
-                this.bfc = value;
-                flag = (this.bfc != null);
-                if (flag)
+                this._btnAssignTo = value;
+                if (this._btnAssignTo != null)
                 {
-                    this.bfc.MouseLeave += value2;
-                    this.bfc.MouseEnter += value3;
-                    this.bfc.Click += value4;
+                    this._btnAssignTo.MouseLeave += value2;
+                    this._btnAssignTo.MouseEnter += value3;
+                    this._btnAssignTo.Click += value4;
                 }
             }
         }
@@ -682,8 +623,7 @@ namespace XMLConverter
             [DebuggerNonUserCode]
             get
             {
-                ListBox errorListBoxF = this.bfd;
-                return errorListBoxF;
+                return this._ErrorListBox;
             }
 
             [MethodImpl(MethodImplOptions.Synchronized), DebuggerNonUserCode]
@@ -692,18 +632,16 @@ namespace XMLConverter
                 // Only DoubleClick is wired for the list, so a single click just selects an entry
                 // and triggers nothing from this view.
                 EventHandler value2 = ErrorListBoxF_DoubleClick;
-                bool flag = this.bfd != null;
-                if (flag)
+                if (this._ErrorListBox != null)
                 {
                     // Unhooking before replacement stops a discarded list from calling into this
                     // view.
-                    this.bfd.DoubleClick -= value2;
+                    this._ErrorListBox.DoubleClick -= value2;
                 }
-                this.bfd = value;
-                flag = (this.bfd != null);
-                if (flag)
+                this._ErrorListBox = value;
+                if (this._ErrorListBox != null)
                 {
-                    this.bfd.DoubleClick += value2;
+                    this._ErrorListBox.DoubleClick += value2;
                 }
             }
         }
@@ -713,8 +651,7 @@ namespace XMLConverter
             [DebuggerNonUserCode]
             get
             {
-                ProgressBar openProgressF = this.bfe;
-                return openProgressF;
+                return this._OpenProgress;
             }
 
             [MethodImpl(MethodImplOptions.Synchronized), DebuggerNonUserCode]
@@ -722,7 +659,7 @@ namespace XMLConverter
             {
                 // The progress bar is only stored. No events are subscribed, so replacing it needs
                 // no cleanup here.
-                bfe = value;
+                _OpenProgress = value;
             }
         }
 
@@ -731,15 +668,14 @@ namespace XMLConverter
             [DebuggerNonUserCode]
             get
             {
-                ImageList schmImgListF = this.bff;
-                return schmImgListF;
+                return this._SchmImgList;
             }
 
             [MethodImpl(MethodImplOptions.Synchronized), DebuggerNonUserCode]
             set
             {
                 // The image list is stored without any event wiring.
-                bff = value;
+                _SchmImgList = value;
             }
         }
 
@@ -748,8 +684,7 @@ namespace XMLConverter
             [DebuggerNonUserCode]
             get
             {
-                WebBrowser iEXMLBrowserF = this.bfg;
-                return iEXMLBrowserF;
+                return this._IEXMLBrowser;
             }
 
             [MethodImpl(MethodImplOptions.Synchronized), DebuggerNonUserCode]
@@ -757,15 +692,15 @@ namespace XMLConverter
             {
                 // The browser is stored without any event wiring, so navigation events are not
                 // handled through this property.
-                bfg = value;
+                _IEXMLBrowser = value;
             }
         }
 
-        private MenuItem ᤏᙆ, bew, ᤑᙆ, ᤒᙆ, ᤓᙆ, ᤔᙆ, ᤕᙆ, ᤖᙆ, ᤗᙆ, ᤀᙆ;
-        private PictureBox bex, ᤚᙆ, ᤛᙆ, ᤙᙆ, ᤝᙆ, ᤞᙆ, bey, bez, bfa, bfb, bfc;
-        private ListBox bfd;
-        private ProgressBar bfe;
-        private ImageList bff;
-        private WebBrowser bfg;
+        private MenuItem _MenuSchmAdd29, _MenuSchmAdd30, _MenuSchmAdd31, _MenuSchmAdd32, _MenuSchmAdd_1, _MenuSchm_2, _MenuSchmCut, _MenuSchmCopy, _MenuSchmPaste, _MenuSchmDelete;
+        private PictureBox _btnNewXML, _btnNewXSD, _btnOpen, _btnSave, _btnPrint, _btnSchmCut, _btnSchmCopy, _btnSchmPaste, _btnSchmPrprt, _btnOpenTo, _btnAssignTo;
+        private ListBox _ErrorListBox;
+        private ProgressBar _OpenProgress;
+        private ImageList _SchmImgList;
+        private WebBrowser _IEXMLBrowser;
     }
 }

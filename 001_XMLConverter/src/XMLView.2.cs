@@ -31,7 +31,7 @@ namespace XMLConverter
                 // The delegate is built once and used for both -= and +=. Removal matches by
                 // target and method, so a freshly built delegate for the same method would also
                 // work; keeping one local just keeps both calls in step.
-                EventHandler value2 = mnuSchmAddBlnkRow_Click;
+                EventHandler value2 = MenuSchmAdd29_Click;
                 // Unhook the previous item first. Otherwise a replaced menu item would keep
                 // calling this view's handler and keep this view reachable through its Click list.
                 if (this._MenuSchmAdd29 != null)
@@ -65,7 +65,7 @@ namespace XMLConverter
             {
                 // This follows the same detach-then-attach pattern. Assigning the same item again
                 // removes the handler and adds it back, so it stays subscribed exactly once.
-                EventHandler value2 = mnuSchmInsertRowsAbove_Click;
+                EventHandler value2 = MenuSchmAdd30_Click;
                 if (this._MenuSchmAdd30 != null)
                 {
                     this._MenuSchmAdd30.Click -= value2;
@@ -91,7 +91,7 @@ namespace XMLConverter
             {
                 // Same pattern. The Click handler follows whichever item is stored, so swapping
                 // items never leaves two handlers attached.
-                EventHandler value2 = mnuSchmInsertRowsBelow_Click;
+                EventHandler value2 = MenuSchmAdd31_Click;
                 if (this._MenuSchmAdd31 != null)
                 {
                     this._MenuSchmAdd31.Click -= value2;
@@ -116,7 +116,7 @@ namespace XMLConverter
             set
             {
                 // Same pattern for this menu entry. A null value only unhooks the item.
-                EventHandler value2 = mnuSchmAddNode_Click;
+                EventHandler value2 = MenuSchmAdd32_Click;
                 if (this._MenuSchmAdd32 != null)
                 {
                     this._MenuSchmAdd32.Click -= value2;

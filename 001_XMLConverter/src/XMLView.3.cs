@@ -664,11 +664,10 @@ namespace XMLConverter
         private void MenuSchmAdd26_Click(object sender, EventArgs e) { AddSchemaConstruct("unique", "name", "NewUnique"); }
         private void MenuSchmAdd27_Click(object sender, EventArgs e) { AddSchemaConstruct("key", "name", "NewKey"); }
         private void MenuSchmAdd28_Click(object sender, EventArgs e) { AddSchemaConstruct("keyref", "name", "NewKeyRef"); }
-        // MenuSchmAdd29..32 ("New Field", "Selector", "Notation", "Redefine") are wired to these.
-        private void mnuSchmAddBlnkRow_Click(object sender, EventArgs e) { AddSchemaConstruct("field", "xpath", "."); }
-        private void mnuSchmInsertRowsAbove_Click(object sender, EventArgs e) { AddSchemaConstruct("selector", "xpath", "."); }
-        private void mnuSchmInsertRowsBelow_Click(object sender, EventArgs e) { AddSchemaConstruct("notation", "name", "NewNotation"); }
-        private void mnuSchmAddNode_Click(object sender, EventArgs e) { AddSchemaConstruct("redefine", "schemaLocation", "NewSchema.xsd"); }
+        private void MenuSchmAdd29_Click(object sender, EventArgs e) { AddSchemaConstruct("field", "xpath", "."); }
+        private void MenuSchmAdd30_Click(object sender, EventArgs e) { AddSchemaConstruct("selector", "xpath", "."); }
+        private void MenuSchmAdd31_Click(object sender, EventArgs e) { AddSchemaConstruct("notation", "name", "NewNotation"); }
+        private void MenuSchmAdd32_Click(object sender, EventArgs e) { AddSchemaConstruct("redefine", "schemaLocation", "NewSchema.xsd"); }
 
         private void MenuItemSchm_Popup(object sender, EventArgs e)
         {

@@ -282,9 +282,9 @@ namespace XMLConverter
                 // All three handlers are removed from the old box and added to the new one
                 // together. Moving only some of them would leave hover and click split across two
                 // controls.
-                EventHandler value2 = btnNewXMLF_Leave;
-                EventHandler value3 = btnNewXMLF_Enter;
-                EventHandler value4 = btnNewXMLF_Click;
+                EventHandler value2 = btnNewXML_Leave;
+                EventHandler value3 = btnNewXML_Enter;
+                EventHandler value4 = btnNewXML_Click;
                 // When the field is still null, for example on first assignment, there is nothing
                 // to detach and only the subscribe step runs.
                 if (this._btnNewXML != null)
@@ -317,9 +317,9 @@ namespace XMLConverter
             set
             {
                 // Same three-handler move for this button: leave, enter and click.
-                EventHandler value2 = btnNewXSDF_Leave;
-                EventHandler value3 = btnNewXSDF_Enter;
-                EventHandler value4 = btnNewXSDF_Click;
+                EventHandler value2 = btnNewXSD_Leave;
+                EventHandler value3 = btnNewXSD_Enter;
+                EventHandler value4 = btnNewXSD_Click;
                 if (this._btnNewXSD != null)
                 {
                     this._btnNewXSD.MouseLeave -= value2;
@@ -349,9 +349,9 @@ namespace XMLConverter
             {
                 // Same three-handler move. A null value leaves the button with no hover or click
                 // behaviour from this view.
-                EventHandler value2 = btnOpenF_Leave;
-                EventHandler value3 = btnOpenF_Enter;
-                EventHandler value4 = btnOpenF_Click;
+                EventHandler value2 = btnOpen_Leave;
+                EventHandler value3 = btnOpen_Enter;
+                EventHandler value4 = btnOpen_Click;
                 if (this._btnOpen != null)
                 {
                     this._btnOpen.MouseLeave -= value2;
@@ -380,9 +380,9 @@ namespace XMLConverter
             set
             {
                 // Same three-handler move for the save button.
-                EventHandler value2 = btnSaveF_Leave;
-                EventHandler value3 = btnSaveF_Enter;
-                EventHandler value4 = btnSaveF_Click;
+                EventHandler value2 = btnSave_Leave;
+                EventHandler value3 = btnSave_Enter;
+                EventHandler value4 = btnSave_Click;
                 if (this._btnSave != null)
                 {
                     this._btnSave.MouseLeave -= value2;
@@ -412,9 +412,9 @@ namespace XMLConverter
             {
                 // The handlers are listed in a different order here than in the other buttons.
                 // Only matching each -= with its += matters, because these are separate events.
-                EventHandler value2 = btnPrintF_Click;
-                EventHandler value3 = btnPrintF_Leave;
-                EventHandler value4 = btnPrintF_Enter;
+                EventHandler value2 = btnPrint_Click;
+                EventHandler value3 = btnPrint_Leave;
+                EventHandler value4 = btnPrint_Enter;
                 if (this._btnPrint != null)
                 {
                     this._btnPrint.Click -= value2;
@@ -444,9 +444,9 @@ namespace XMLConverter
             {
                 // The schema toolbar buttons repeat the same three-handler move for their own
                 // handlers.
-                EventHandler value2 = btnSchmCutF_Leave;
-                EventHandler value3 = btnSchmCutF_Enter;
-                EventHandler value4 = btnSchmCutF_Click;
+                EventHandler value2 = btnSchmCut_Leave;
+                EventHandler value3 = btnSchmCut_Enter;
+                EventHandler value4 = btnSchmCut_Click;
                 if (this._btnSchmCut != null)
                 {
                     this._btnSchmCut.MouseLeave -= value2;
@@ -475,9 +475,9 @@ namespace XMLConverter
             set
             {
                 // Same three-handler move for this button.
-                EventHandler value2 = btnSchmCopyF_Leave;
-                EventHandler value3 = btnSchmCopyF_Enter;
-                EventHandler value4 = btnSchmCopyF_Click;
+                EventHandler value2 = btnSchmCopy_Leave;
+                EventHandler value3 = btnSchmCopy_Enter;
+                EventHandler value4 = btnSchmCopy_Click;
                 if (this._btnSchmCopy != null)
                 {
                     this._btnSchmCopy.MouseLeave -= value2;
@@ -506,9 +506,9 @@ namespace XMLConverter
             set
             {
                 // Same three-handler move for this button.
-                EventHandler value2 = btnSchmPasteF_Leave;
-                EventHandler value3 = btnSchmPasteF_Enter;
-                EventHandler value4 = btnSchmPasteF_Click;
+                EventHandler value2 = btnSchmPaste_Leave;
+                EventHandler value3 = btnSchmPaste_Enter;
+                EventHandler value4 = btnSchmPaste_Click;
                 if (this._btnSchmPaste != null)
                 {
                     this._btnSchmPaste.MouseLeave -= value2;
@@ -537,9 +537,9 @@ namespace XMLConverter
             set
             {
                 // Same three-handler move for this button.
-                EventHandler value2 = btnSchmPrprtF_Leave;
-                EventHandler value3 = btnSchmPrprtF_Enter;
-                EventHandler value4 = btnSchmPrprtF_Click;
+                EventHandler value2 = btnSchmPrprt_Leave;
+                EventHandler value3 = btnSchmPrprt_Enter;
+                EventHandler value4 = btnSchmPrprt_Click;
                 if (this._btnSchmPrprt != null)
                 {
                     this._btnSchmPrprt.MouseLeave -= value2;
@@ -568,9 +568,9 @@ namespace XMLConverter
             set
             {
                 // Same three-handler move for this button.
-                EventHandler value2 = btnOpenToF_Leave;
-                EventHandler value3 = btnOpenToF_Enter;
-                EventHandler value4 = btnOpenToF_Click;
+                EventHandler value2 = btnOpenTo_Leave;
+                EventHandler value3 = btnOpenTo_Enter;
+                EventHandler value4 = btnOpenTo_Click;
                 if (this._btnOpenTo != null)
                 {
                     this._btnOpenTo.MouseLeave -= value2;
@@ -599,9 +599,9 @@ namespace XMLConverter
             set
             {
                 // Same three-handler move for this button.
-                EventHandler value2 = btnAssignToF_Leave;
-                EventHandler value3 = btnAssignToF_Enter;
-                EventHandler value4 = btnAssignToF_Click;
+                EventHandler value2 = btnAssignTo_Leave;
+                EventHandler value3 = btnAssignTo_Enter;
+                EventHandler value4 = btnAssignTo_Click;
                 if (this._btnAssignTo != null)
                 {
                     this._btnAssignTo.MouseLeave -= value2;
@@ -631,7 +631,7 @@ namespace XMLConverter
             {
                 // Only DoubleClick is wired for the list, so a single click just selects an entry
                 // and triggers nothing from this view.
-                EventHandler value2 = ErrorListBoxF_DoubleClick;
+                EventHandler value2 = ErrorListBox_DoubleClick;
                 if (this._ErrorListBox != null)
                 {
                     // Unhooking before replacement stops a discarded list from calling into this

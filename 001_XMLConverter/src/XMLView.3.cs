@@ -484,7 +484,7 @@ namespace XMLConverter
         }
 
         /// <summary>Puts the caret on the place of the double-clicked error in the Script tab.</summary>
-        private void ErrorListBoxF_DoubleClick(object sender, EventArgs e)
+        private void ErrorListBox_DoubleClick(object sender, EventArgs e)
         {
             int i = ErrorListBox.SelectedIndex;
             if (i < 0 || i >= ErrPlaces.Count)
@@ -514,7 +514,7 @@ namespace XMLConverter
             }
         }
 
-        private void btnAssignToF_Click(object sender, EventArgs e)
+        private void btnAssignTo_Click(object sender, EventArgs e)
         {
             if (SchemaDoc != null)
             {
@@ -757,17 +757,17 @@ namespace XMLConverter
             }
         }
 
-        private void btnNewXMLF_Click(object sender, EventArgs e)
+        private void btnNewXML_Click(object sender, EventArgs e)
         {
             PopulateTabs("<?xml version=\"1.0\" encoding=\"utf-8\"?>\n", 1, "xml");
         }
 
-        private void btnNewXSDF_Click(object sender, EventArgs e)
+        private void btnNewXSD_Click(object sender, EventArgs e)
         {
             PopulateTabs(NewXSD, 1, "xsd");
         }
 
-        private void btnOpenF_Click(object sender, EventArgs e)
+        private void btnOpen_Click(object sender, EventArgs e)
         {
             openDialog.Filter = "XML Files (*.xml)|*.xml|XSD Files (*.xsd)|*.xsd|DTD Files (*.dtd)|*.dtd|All Files (*.*)|*.*";
             if (openDialog.ShowDialog() == DialogResult.OK)
@@ -790,7 +790,7 @@ namespace XMLConverter
             if (FileExt == "xsd") lblSchmLine.Text = lblLineNumber.Text;
         }
 
-        private void btnSaveF_Click(object sender, EventArgs e)
+        private void btnSave_Click(object sender, EventArgs e)
         {
             // The demo check of File > Save Output (frmMain.SaveTarget).
             if (GlobModl.bConsoleAppExprd)
@@ -813,7 +813,7 @@ namespace XMLConverter
             }
         }
 
-        private void btnPrintF_Click(object sender, EventArgs e)
+        private void btnPrint_Click(object sender, EventArgs e)
         {
             string[] lines = rchTextBox.Lines;
             int li = 0;
@@ -847,13 +847,13 @@ namespace XMLConverter
             }
         }
 
-        private void btnSchmCutF_Click(object sender, EventArgs e) { mnuSchmCut_Click(sender, e); }
-        private void btnSchmCopyF_Click(object sender, EventArgs e) { mnuSchmCopy_Click(sender, e); }
-        private void btnSchmPasteF_Click(object sender, EventArgs e) { mnuSchmPaste_Click(sender, e); }
-        private void btnSchmPrprtF_Click(object sender, EventArgs e) { MenuSchmPrpt_Click(sender, e); }
+        private void btnSchmCut_Click(object sender, EventArgs e) { mnuSchmCut_Click(sender, e); }
+        private void btnSchmCopy_Click(object sender, EventArgs e) { mnuSchmCopy_Click(sender, e); }
+        private void btnSchmPaste_Click(object sender, EventArgs e) { mnuSchmPaste_Click(sender, e); }
+        private void btnSchmPrprt_Click(object sender, EventArgs e) { MenuSchmPrpt_Click(sender, e); }
 
         /// <summary>Open XSD in separate window: the schema in a view of its own.</summary>
-        private void btnOpenToF_Click(object sender, EventArgs e)
+        private void btnOpenTo_Click(object sender, EventArgs e)
         {
             if (SchemaDoc != null)
             {
@@ -1014,28 +1014,28 @@ namespace XMLConverter
         private void btnTreeReplace_Mouse_Leave(object sender, EventArgs e) => Hover(sender, false);
         private void btnTreeFonts_Mouse_Enter(object sender, EventArgs e) => Hover(sender, true);
         private void btnTreeFonts_Mouse_Leave(object sender, EventArgs e) => Hover(sender, false);
-        private void btnNewXMLF_Enter(object sender, EventArgs e) => Hover(sender, true);
-        private void btnNewXMLF_Leave(object sender, EventArgs e) => Hover(sender, false);
-        private void btnNewXSDF_Enter(object sender, EventArgs e) => Hover(sender, true);
-        private void btnNewXSDF_Leave(object sender, EventArgs e) => Hover(sender, false);
-        private void btnOpenF_Enter(object sender, EventArgs e) => Hover(sender, true);
-        private void btnOpenF_Leave(object sender, EventArgs e) => Hover(sender, false);
-        private void btnSaveF_Enter(object sender, EventArgs e) => Hover(sender, true);
-        private void btnSaveF_Leave(object sender, EventArgs e) => Hover(sender, false);
-        private void btnPrintF_Enter(object sender, EventArgs e) => Hover(sender, true);
-        private void btnPrintF_Leave(object sender, EventArgs e) => Hover(sender, false);
-        private void btnSchmCutF_Enter(object sender, EventArgs e) => Hover(sender, true);
-        private void btnSchmCutF_Leave(object sender, EventArgs e) => Hover(sender, false);
-        private void btnSchmCopyF_Enter(object sender, EventArgs e) => Hover(sender, true);
-        private void btnSchmCopyF_Leave(object sender, EventArgs e) => Hover(sender, false);
-        private void btnSchmPasteF_Enter(object sender, EventArgs e) => Hover(sender, true);
-        private void btnSchmPasteF_Leave(object sender, EventArgs e) => Hover(sender, false);
-        private void btnSchmPrprtF_Enter(object sender, EventArgs e) => Hover(sender, true);
-        private void btnSchmPrprtF_Leave(object sender, EventArgs e) => Hover(sender, false);
-        private void btnOpenToF_Enter(object sender, EventArgs e) => Hover(sender, true);
-        private void btnOpenToF_Leave(object sender, EventArgs e) => Hover(sender, false);
-        private void btnAssignToF_Enter(object sender, EventArgs e) => Hover(sender, true);
-        private void btnAssignToF_Leave(object sender, EventArgs e) => Hover(sender, false);
+        private void btnNewXML_Enter(object sender, EventArgs e) => Hover(sender, true);
+        private void btnNewXML_Leave(object sender, EventArgs e) => Hover(sender, false);
+        private void btnNewXSD_Enter(object sender, EventArgs e) => Hover(sender, true);
+        private void btnNewXSD_Leave(object sender, EventArgs e) => Hover(sender, false);
+        private void btnOpen_Enter(object sender, EventArgs e) => Hover(sender, true);
+        private void btnOpen_Leave(object sender, EventArgs e) => Hover(sender, false);
+        private void btnSave_Enter(object sender, EventArgs e) => Hover(sender, true);
+        private void btnSave_Leave(object sender, EventArgs e) => Hover(sender, false);
+        private void btnPrint_Enter(object sender, EventArgs e) => Hover(sender, true);
+        private void btnPrint_Leave(object sender, EventArgs e) => Hover(sender, false);
+        private void btnSchmCut_Enter(object sender, EventArgs e) => Hover(sender, true);
+        private void btnSchmCut_Leave(object sender, EventArgs e) => Hover(sender, false);
+        private void btnSchmCopy_Enter(object sender, EventArgs e) => Hover(sender, true);
+        private void btnSchmCopy_Leave(object sender, EventArgs e) => Hover(sender, false);
+        private void btnSchmPaste_Enter(object sender, EventArgs e) => Hover(sender, true);
+        private void btnSchmPaste_Leave(object sender, EventArgs e) => Hover(sender, false);
+        private void btnSchmPrprt_Enter(object sender, EventArgs e) => Hover(sender, true);
+        private void btnSchmPrprt_Leave(object sender, EventArgs e) => Hover(sender, false);
+        private void btnOpenTo_Enter(object sender, EventArgs e) => Hover(sender, true);
+        private void btnOpenTo_Leave(object sender, EventArgs e) => Hover(sender, false);
+        private void btnAssignTo_Enter(object sender, EventArgs e) => Hover(sender, true);
+        private void btnAssignTo_Leave(object sender, EventArgs e) => Hover(sender, false);
 
         /// <summary>
         /// Shows any exception from building the schema tree as an error box instead of letting it

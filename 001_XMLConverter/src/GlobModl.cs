@@ -181,16 +181,16 @@ namespace XMLConverter
 		public static int FirstTab = 1;
 
 		/// <summary>
-		/// Must stay above AppPath. Static initialisers run in text order, and AppPath reads ajr.
+		/// Must stay above AppPath. Static initialisers run in text order, and AppPath reads ExeVersionInfo.
 		/// </summary>
-		private static System.Diagnostics.FileVersionInfo ajr = System.Diagnostics.FileVersionInfo.GetVersionInfo(System.Windows.Forms.Application.ExecutablePath);
+		private static System.Diagnostics.FileVersionInfo ExeVersionInfo = System.Diagnostics.FileVersionInfo.GetVersionInfo(System.Windows.Forms.Application.ExecutablePath);
 		/// <summary>
 		/// Removes the recorded original file name from the executable path. Each Replace is
 		/// case-sensitive, so it tries the name as stored, fully uppercased, and with only the last
 		/// three characters uppercased. For "C:\Tools\app.exe" the forms are "app.exe", "APP.EXE"
 		/// and "app.EXE", and the result "C:\Tools\" keeps its trailing backslash.
 		/// </summary>
-		public static string AppPath = Strings.Replace(Strings.Replace(Strings.Replace(System.Windows.Forms.Application.ExecutablePath, ajr.OriginalFilename, "", 1, -1, 0), Strings.UCase(ajr.OriginalFilename), "", 1, -1, 0), Strings.Mid(ajr.OriginalFilename, 1, Strings.Len(ajr.OriginalFilename) - 3) + Strings.UCase(Strings.Right(ajr.OriginalFilename, 3)), "", 1, -1, 0);
+		public static string AppPath = Strings.Replace(Strings.Replace(Strings.Replace(System.Windows.Forms.Application.ExecutablePath, ExeVersionInfo.OriginalFilename, "", 1, -1, 0), Strings.UCase(ExeVersionInfo.OriginalFilename), "", 1, -1, 0), Strings.Mid(ExeVersionInfo.OriginalFilename, 1, Strings.Len(ExeVersionInfo.OriginalFilename) - 3) + Strings.UCase(Strings.Right(ExeVersionInfo.OriginalFilename, 3)), "", 1, -1, 0);
 		/// <summary>
 		/// The path is joined with a backslash, so it assumes Windows paths. The folder is not
 		/// created here.

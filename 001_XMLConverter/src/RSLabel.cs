@@ -87,12 +87,11 @@ namespace XMLConverter
 
         protected override bool ProcessKeyMessage(ref Message m)
         {
-            bool ayv = false;
             // This overwrites the stored value on every key message received.
             PreProcessKey = m.WParam.ToInt32();
 
             // False reports that the message was not processed here.
-            return ayv;
+            return false;
 
         }
 

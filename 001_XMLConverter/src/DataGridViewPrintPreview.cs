@@ -152,7 +152,7 @@ namespace XMLConverter
             }
         }
 
-        private images myImages;
+        private ImagingVariables myImages;
         private ToolTip toolTip1;
         private int currentPage;
         public int PagesCount;
@@ -168,7 +168,7 @@ namespace XMLConverter
             btnPrint = new Button();
             btnSave = new Button();
             printDocument1 = new PrintDocument();
-            myImages = new images();
+            myImages = new ImagingVariables();
             this.currentPage = 0;
             this.PagesCount = 0;
 

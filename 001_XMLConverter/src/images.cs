@@ -1,9 +1,0 @@
-namespace XMLConverter
-{
-    /// <summary>
-    /// The image holder under the name DataGridViewPrintPreview uses for it.
-    /// </summary>
-    public class images : ImagingVariables
-    {
-    }
-}

@@ -74,7 +74,7 @@ namespace XMLConverter
         public string ErrMessageYearsStart = "";
         public bool notEmptyOnly { get; set; }
         public Color ProblemColor { get; set; }
-        private CountLabel GetProps;
+        private CountLabel PartPlace;
         private CountLabel dlm;
         private int DatePartsCount;
 
@@ -419,10 +419,10 @@ namespace XMLConverter
             // Only the text before the caret is searched here. The date handlers search the whole
             // text.
             int lpo = Text.Substring(0, SelectionStart).LastIndexOf(DelimiterChar);
-            // GetProps.Text is the 1-based place the typed key takes within the current part. It
+            // PartPlace.Text is the 1-based place the typed key takes within the current part. It
             // is the caret minus the index of the last delimiter before it. An empty box gives
             // 0-(-1)=1, and "12:3" with the caret at the end gives 4-2=2.
-            GetProps.Text = SelectionStart - Text.Substring(0, SelectionStart).LastIndexOf(DelimiterChar);
+            PartPlace.Text = SelectionStart - Text.Substring(0, SelectionStart).LastIndexOf(DelimiterChar);
             dlm.Text = 0;
             dlm.BackColor = BackColor;
             dlm.ForeColor = ForeColor;
@@ -449,7 +449,7 @@ namespace XMLConverter
             if (SelectedText == Text & char.IsLetter(e.KeyChar) == false)
             {
                 lpo = -1;
-                GetProps.Text = 0;
+                PartPlace.Text = 0;
                 dlm.Text = 0;
                 Text = "";
                 txl = 0;
@@ -465,7 +465,7 @@ namespace XMLConverter
                         // seconds also toggles AM/PM.
                         if (txl >= DatePartsCount & SelectedText != Text)
                         {
-                            if (lpo > 1 & GetProps.Text == 2 & (Stencil == Stencils.HHMM12 | Stencil == Stencils.HHMMSS12))
+                            if (lpo > 1 & PartPlace.Text == 2 & (Stencil == Stencils.HHMM12 | Stencil == Stencils.HHMMSS12))
                             {
                                 var tmp = (DateTimeBox)Parent;
                                 tmp.AMPM.Text = Conversions.ToString(Interaction.IIf(tmp.AMPM.Text == "AM", "PM", "AM"));
@@ -476,7 +476,7 @@ namespace XMLConverter
                         {
                             // Typing the third place of a part with fewer than two delimiters
                             // means the delimiter is missing, so it is appended first.
-                            if (GetProps.Text == 3 & dlm.Text < 2)
+                            if (PartPlace.Text == 3 & dlm.Text < 2)
                             {
                                 if (Conversions.ToString(e.KeyChar) != DelimiterChar)
                                 {
@@ -487,17 +487,17 @@ namespace XMLConverter
                             toolTip1.SetToolTip(this, "");
                             // Taken for the second digit of a part, or for a first hour digit
                             // above 2, which cannot start a two-digit hour and is padded at once.
-                            if (GetProps.Text == 2 | Conversions.ToInteger(e.KeyChar.ToString()) > 2 & dlm.Text == 0)
+                            if (PartPlace.Text == 2 | Conversions.ToInteger(e.KeyChar.ToString()) > 2 & dlm.Text == 0)
                             {
                                 var nbr = Conversions.ToString(Interaction.IIf(lpo == -1, e.KeyChar.ToString(), Text.Substring(lpo + 1) + e.KeyChar.ToString()));
                                 if (dlm.Text < 2)
                                 {
                                     if (SelectionStart == txl)
                                     {
-                                        // GetProps.Text of 1 means the part is still empty, so a
+                                        // PartPlace.Text of 1 means the part is still empty, so a
                                         // leading zero goes in first: "5" in an empty box becomes
                                         // "05" and then "05:".
-                                        if (GetProps.Text == 1)
+                                        if (PartPlace.Text == 1)
                                             AppendText("0");
                                         AppendText(e.KeyChar.ToString());
                                     }
@@ -576,9 +576,9 @@ namespace XMLConverter
                                     }
                                 }
                             }
-                            else if (GetProps.Text == 1 & Conversions.ToInteger(e.KeyChar.ToString()) > 5 & dlm.Text < 3)
+                            else if (PartPlace.Text == 1 & Conversions.ToInteger(e.KeyChar.ToString()) > 5 & dlm.Text < 3)
                             {
-                                if (GetProps.Text == 1)
+                                if (PartPlace.Text == 1)
                                     AppendText("0");
                                 AppendText(e.KeyChar.ToString());
                                 if (dlm.Text < 2 & (Stencil == Stencils.HHMMSS24 | Stencil == Stencils.HHMMSS12) | dlm.Text < 1 & (Stencil == Stencils.HHMM24 | Stencil == Stencils.HHMM12))
@@ -588,7 +588,7 @@ namespace XMLConverter
                             }
                             else if (dlm.Text == 2 & (Stencil == Stencils.HHMM24 | Stencil == Stencils.HHMM12))
                                 e.Handled = true;
-                            else if (GetProps.Text > 2)
+                            else if (PartPlace.Text > 2)
                                 e.Handled = true;
                         }
                     }
@@ -598,7 +598,7 @@ namespace XMLConverter
                         // zero: "12:" plus ":" becomes "12:0:", and an empty box becomes "0:". A
                         // delimiter typed anywhere else goes in as typed.
                         var thd = tmp(Conversions.ToString(Interaction.IIf(lpo == -1, Text.Substring(lpo + 1), Text)));
-                        if (GetProps.Text == 1)
+                        if (PartPlace.Text == 1)
                         {
                             Text = thd.Text.Insert(lpo + 1, "0");
                             AppendText(DelimiterChar);
@@ -613,7 +613,7 @@ namespace XMLConverter
                 }
                 else
                 {
-                    // Backspace is always let through to the TextBox. GetProps and dlm are
+                    // Backspace is always let through to the TextBox. PartPlace and dlm are
                     // computed again at the start of the next key.
                     e.Handled = false;
                     if (txl - lpo == 1)
@@ -621,20 +621,20 @@ namespace XMLConverter
                         dlm.Text = dlm.Text - 1;
                         if (lpo > -1)
                         {
-                            GetProps.Text = 2;
+                            PartPlace.Text = 2;
                         }
                         else
                         {
-                            GetProps.Text = GetProps.Text - 1;
+                            PartPlace.Text = PartPlace.Text - 1;
                         }
                     }
                     else if (lpo > -1)
                     {
-                        GetProps.Text = txl - lpo - 1;
+                        PartPlace.Text = txl - lpo - 1;
                     }
                     else
                     {
-                        GetProps.Text = txl - 1;
+                        PartPlace.Text = txl - 1;
                     }
                 }
             }
@@ -661,7 +661,7 @@ namespace XMLConverter
             int lpo = Text.LastIndexOf(DelimiterChar);
             // Same rule as in keypressTIME, but lpo here is the last delimiter anywhere in the
             // text.
-            GetProps.Text = SelectionStart - Strings.Mid(Text, 1, SelectionStart).LastIndexOf(DelimiterChar);
+            PartPlace.Text = SelectionStart - Strings.Mid(Text, 1, SelectionStart).LastIndexOf(DelimiterChar);
             dlm.Text = 0;
             dlm.BackColor = BackColor;
             dlm.ForeColor = ForeColor;
@@ -685,7 +685,7 @@ namespace XMLConverter
             if (SelectedText == Text)
             {
                 lpo = -1;
-                GetProps.Text = 0;
+                PartPlace.Text = 0;
                 dlm.Text = 0;
                 Text = "";
                 txl = 0;
@@ -705,7 +705,7 @@ namespace XMLConverter
                             // With the caret after four year digits and no delimiter, or after two
                             // month digits, the delimiter is appended before the key. "2024" plus
                             // 3 becomes "2024/" and then, through the next branch, "2024/03/".
-                            if (GetProps.Text == 5 & dlm.Text < 1 | GetProps.Text == 3 & dlm.Text == 1)
+                            if (PartPlace.Text == 5 & dlm.Text < 1 | PartPlace.Text == 3 & dlm.Text == 1)
                             {
                                 if (Conversions.ToString(e.KeyChar) != DelimiterChar)
                                 {
@@ -716,17 +716,17 @@ namespace XMLConverter
                             toolTip1.SetToolTip(this, "");
                             // Taken for the second digit of a month or day, or a first digit above
                             // 1. nbr is the part typed so far plus this key.
-                            if ((GetProps.Text == 2 | Conversions.ToInteger(e.KeyChar.ToString()) > 1) & (dlm.Text == 1 | dlm.Text == 2))
+                            if ((PartPlace.Text == 2 | Conversions.ToInteger(e.KeyChar.ToString()) > 1) & (dlm.Text == 1 | dlm.Text == 2))
                             {
                                 var nbr = Conversions.ToString(Interaction.IIf(lpo == -1, e.KeyChar.ToString(), Text.Substring(lpo + 1) + e.KeyChar.ToString()));
-                                if ((GetProps.Text == 1 | GetProps.Text == 5) & dlm.Text < 2)
+                                if ((PartPlace.Text == 1 | PartPlace.Text == 5) & dlm.Text < 2)
                                 {
                                     AppendText("0");
                                     AppendText(e.KeyChar.ToString());
                                 }
                                 else
                                 {
-                                    if (GetProps.Text < 3)
+                                    if (PartPlace.Text < 3)
                                         AppendText(e.KeyChar.ToString());
                                 }
                                 if (lpo < 0 | lpo == 4)
@@ -776,7 +776,7 @@ namespace XMLConverter
                                     }
                                     else
                                     {
-                                        if (GetProps.Text == 2)
+                                        if (PartPlace.Text == 2)
                                             dlm.Text = dlm.Text + 1;
                                     }
                                     e.Handled = true;
@@ -788,9 +788,9 @@ namespace XMLConverter
                                     e.Handled = true;
                                 }
                             }
-                            else if (GetProps.Text == 1 & Conversions.ToInteger(e.KeyChar.ToString()) > 1 & (dlm.Text == 1 | dlm.Text == 2))
+                            else if (PartPlace.Text == 1 & Conversions.ToInteger(e.KeyChar.ToString()) > 1 & (dlm.Text == 1 | dlm.Text == 2))
                             {
-                                if (GetProps.Text == 1)
+                                if (PartPlace.Text == 1)
                                     AppendText("0");
                                 AppendText(e.KeyChar.ToString());
                                 if (dlm.Text < 2)
@@ -800,11 +800,11 @@ namespace XMLConverter
                                 }
                                 e.Handled = true;
                             }
-                            else if (GetProps.Text > 2 & dlm.Text == 3)
+                            else if (PartPlace.Text > 2 & dlm.Text == 3)
                             {
                                 e.Handled = true;
                             }
-                            else if (GetProps.Text == 1 & dlm.Text == 3)
+                            else if (PartPlace.Text == 1 & dlm.Text == 3)
                             {
                                 if (Conversions.ToInteger(e.KeyChar.ToString()) > 3)
                                 {
@@ -820,14 +820,14 @@ namespace XMLConverter
                             // gets "200" ("5" becomes "2005"). Two digits get 19 when above 29,
                             // else 20 ("95" becomes "1995", "24" becomes "2024"). Three digits get
                             // 1 when above 300, else 2 ("987" becomes "1987").
-                            if (GetProps.Text > 1 & GetProps.Text < 5)
+                            if (PartPlace.Text > 1 & PartPlace.Text < 5)
                             {
                                 var intext = tmp(Conversions.ToString(Interaction.IIf(lpo == -1, Text.Substring(lpo + 1), Text)));
-                                if (GetProps.Text == 2)
+                                if (PartPlace.Text == 2)
                                     Text = intext.Text.Insert(lpo + 1, "200");
-                                else if (GetProps.Text == 3)
+                                else if (PartPlace.Text == 3)
                                     Text = intext.Text.Insert(lpo + 1, Conversions.ToString(Interaction.IIf(Conversions.ToInteger(intext.Text) > 29, "19", "20")));
-                                else if (GetProps.Text == 4)
+                                else if (PartPlace.Text == 4)
                                     Text = intext.Text.Insert(lpo + 1, Conversions.ToString(Interaction.IIf(Conversions.ToInteger(intext.Text) > 300, "1", "2")));
                                 AppendText(DelimiterChar);
                                 dlm.Text = dlm.Text + 1;
@@ -846,20 +846,20 @@ namespace XMLConverter
                         dlm.Text = dlm.Text - 1;
                         if (lpo > -1)
                         {
-                            GetProps.Text = 2;
+                            PartPlace.Text = 2;
                         }
                         else
                         {
-                            GetProps.Text = GetProps.Text - 1;
+                            PartPlace.Text = PartPlace.Text - 1;
                         }
                     }
                     else if (lpo > -1)
                     {
-                        GetProps.Text = txl - lpo - 1;
+                        PartPlace.Text = txl - lpo - 1;
                     }
                     else
                     {
-                        GetProps.Text = txl - 1;
+                        PartPlace.Text = txl - 1;
                     }
                 }
             }
@@ -873,7 +873,7 @@ namespace XMLConverter
         {
             int txl = Text.Length;
             int lpo = Text.LastIndexOf(DelimiterChar);
-            GetProps.Text = SelectionStart - Strings.Mid(Text, 1, SelectionStart).LastIndexOf(DelimiterChar);
+            PartPlace.Text = SelectionStart - Strings.Mid(Text, 1, SelectionStart).LastIndexOf(DelimiterChar);
             dlm.Text = 0;
             dlm.BackColor = BackColor;
             dlm.ForeColor = ForeColor;
@@ -897,7 +897,7 @@ namespace XMLConverter
             if (SelectedText == Text)
             {
                 lpo = -1;
-                GetProps.Text = 0;
+                PartPlace.Text = 0;
                 dlm.Text = 0;
                 Text = "";
                 txl = 0;
@@ -916,7 +916,7 @@ namespace XMLConverter
                     {
                         if (Conversions.ToString(e.KeyChar) != DelimiterChar)
                         {
-                            if (GetProps.Text == 3 & dlm.Text < 2)
+                            if (PartPlace.Text == 3 & dlm.Text < 2)
                             {
                                 if (Conversions.ToString(e.KeyChar) != DelimiterChar)
                                 {
@@ -927,12 +927,12 @@ namespace XMLConverter
                             toolTip1.SetToolTip(this, "");
                             // In the MM stencils, a first month digit above 1 is padded at once.
                             // The second digit of any part is checked here too.
-                            if (GetProps.Text == 2 | Conversions.ToInteger(e.KeyChar.ToString()) > 1 & dlm.Text == 0 & (Stencil == Stencils.MMDDYY | Stencil == Stencils.MMDDYYYY))
+                            if (PartPlace.Text == 2 | Conversions.ToInteger(e.KeyChar.ToString()) > 1 & dlm.Text == 0 & (Stencil == Stencils.MMDDYY | Stencil == Stencils.MMDDYYYY))
                             {
                                 var nbr = Conversions.ToString(Interaction.IIf(lpo == -1, e.KeyChar.ToString(), Text.Substring(lpo + 1) + e.KeyChar.ToString()));
                                 if (dlm.Text < 2)
                                 {
-                                    if (GetProps.Text == 1)
+                                    if (PartPlace.Text == 1)
                                         AppendText("0");
                                     AppendText(e.KeyChar.ToString());
                                     if (lpo < 0 & Text.Length < 3)
@@ -1039,27 +1039,27 @@ namespace XMLConverter
                                     }
                                 }
                             }
-                            else if (GetProps.Text == 1 & Conversions.ToInteger(e.KeyChar.ToString()) > 3 & dlm.Text < 2 & (Stencil == Stencils.MMDDYY | Stencil == Stencils.MMDDYYYY))
+                            else if (PartPlace.Text == 1 & Conversions.ToInteger(e.KeyChar.ToString()) > 3 & dlm.Text < 2 & (Stencil == Stencils.MMDDYY | Stencil == Stencils.MMDDYYYY))
                             {
-                                if (GetProps.Text == 1)
+                                if (PartPlace.Text == 1)
                                     AppendText("0");
                                 AppendText(e.KeyChar.ToString());
                                 AppendText(DelimiterChar);
                                 dlm.Text = dlm.Text + 1;
                                 e.Handled = true;
                             }
-                            else if (GetProps.Text == 1 & Conversions.ToInteger(e.KeyChar.ToString()) > 3 & dlm.Text < 1 & (Stencil == Stencils.DDMMYY | Stencil == Stencils.DDMMYYYY))
+                            else if (PartPlace.Text == 1 & Conversions.ToInteger(e.KeyChar.ToString()) > 3 & dlm.Text < 1 & (Stencil == Stencils.DDMMYY | Stencil == Stencils.DDMMYYYY))
                             {
-                                if (GetProps.Text == 1)
+                                if (PartPlace.Text == 1)
                                     AppendText("0");
                                 AppendText(e.KeyChar.ToString());
                                 AppendText(DelimiterChar);
                                 dlm.Text = dlm.Text + 1;
                                 e.Handled = true;
                             }
-                            else if (GetProps.Text == 1 & Conversions.ToInteger(e.KeyChar.ToString()) > 1 & dlm.Text == 1 & (Stencil == Stencils.DDMMYY | Stencil == Stencils.DDMMYYYY))
+                            else if (PartPlace.Text == 1 & Conversions.ToInteger(e.KeyChar.ToString()) > 1 & dlm.Text == 1 & (Stencil == Stencils.DDMMYY | Stencil == Stencils.DDMMYYYY))
                             {
-                                if (GetProps.Text == 1)
+                                if (PartPlace.Text == 1)
                                     AppendText("0");
                                 AppendText(e.KeyChar.ToString());
                                 AppendText(DelimiterChar);
@@ -1070,24 +1070,24 @@ namespace XMLConverter
                             {
                                 // A first year digit above 2 raises the hint but is still typed. A
                                 // fifth year digit is dropped.
-                                if (GetProps.Text == 1 & dlm.Text == 2 & Conversions.ToInteger(e.KeyChar.ToString()) > 2)
+                                if (PartPlace.Text == 1 & dlm.Text == 2 & Conversions.ToInteger(e.KeyChar.ToString()) > 2)
                                 {
                                     showSystemErr(Conversions.ToString(Interaction.IIf(ErrMessageYearsStart == "", "Years start with 1 or 2", ErrMessageYearsStart)));
                                 }
-                                if (GetProps.Text > 4)
+                                if (PartPlace.Text > 4)
                                     e.Handled = true;
                             }
                             else if (Stencil == Stencils.DDMMYY | Stencil == Stencils.MMDDYY)
                             {
                                 // Two-digit years: a third year digit is dropped.
-                                if (GetProps.Text > 2)
+                                if (PartPlace.Text > 2)
                                     e.Handled = true;
                             }
                         }
                         else
                         {
                             var thd = tmp(Conversions.ToString(Interaction.IIf(lpo == -1, Text.Substring(lpo + 1), Text)));
-                            if (GetProps.Text == 1)
+                            if (PartPlace.Text == 1)
                             {
                                 Text = thd.Text.Insert(lpo + 1, "0");
                                 AppendText(DelimiterChar);
@@ -1107,20 +1107,20 @@ namespace XMLConverter
                         dlm.Text = dlm.Text - 1;
                         if (lpo > -1)
                         {
-                            GetProps.Text = 2;
+                            PartPlace.Text = 2;
                         }
                         else
                         {
-                            GetProps.Text = GetProps.Text - 1;
+                            PartPlace.Text = PartPlace.Text - 1;
                         }
                     }
                     else if (lpo > -1)
                     {
-                        GetProps.Text = txl - lpo - 1;
+                        PartPlace.Text = txl - lpo - 1;
                     }
                     else
                     {
-                        GetProps.Text = txl - 1;
+                        PartPlace.Text = txl - 1;
                     }
                 }
             }
@@ -1242,7 +1242,7 @@ namespace XMLConverter
         }
 
         /// <summary>
-        /// GetProps and dlm are struct fields, so they are changed in place. Copying either into a
+        /// PartPlace and dlm are struct fields, so they are changed in place. Copying either into a
         /// local and updating the copy would not reach the field.
         /// </summary>
         private struct CountLabel

@@ -124,8 +124,7 @@ namespace XMLConverter
 			[DebuggerNonUserCode]
 			get
 			{
-				Panel result = this._Panel1;
-				return result;
+				return this._Panel1;
 			}
 			[DebuggerNonUserCode, MethodImpl(MethodImplOptions.Synchronized)]
 			set
@@ -139,8 +138,7 @@ namespace XMLConverter
 			[DebuggerNonUserCode]
 			get
 			{
-				Label result = this._Label1;
-				return result;
+				return this._Label1;
 			}
 			[DebuggerNonUserCode, MethodImpl(MethodImplOptions.Synchronized)]
 			set
@@ -154,8 +152,7 @@ namespace XMLConverter
 			[DebuggerNonUserCode]
 			get
 			{
-				Label result = this._Label2;
-				return result;
+				return this._Label2;
 			}
 			[DebuggerNonUserCode, MethodImpl(MethodImplOptions.Synchronized)]
 			set
@@ -169,8 +166,7 @@ namespace XMLConverter
 			[DebuggerNonUserCode]
 			get
 			{
-				Label result = this._Label3;
-				return result;
+				return this._Label3;
 			}
 			[DebuggerNonUserCode, MethodImpl(MethodImplOptions.Synchronized)]
 			set
@@ -184,8 +180,7 @@ namespace XMLConverter
 			[DebuggerNonUserCode]
 			get
 			{
-				Button result = this._btnFilter;
-				return result;
+				return this._btnFilter;
 			}
 			[DebuggerNonUserCode, MethodImpl(MethodImplOptions.Synchronized)]
 			set
@@ -210,8 +205,7 @@ namespace XMLConverter
 			[DebuggerNonUserCode]
 			get
 			{
-				Button result = this._btnClose;
-				return result;
+				return this._btnClose;
 			}
 			[DebuggerNonUserCode, MethodImpl(MethodImplOptions.Synchronized)]
 			set
@@ -234,8 +228,7 @@ namespace XMLConverter
 			[DebuggerNonUserCode]
 			get
 			{
-				ComboBox result = this._ComboBox1;
-				return result;
+				return this._ComboBox1;
 			}
 			[DebuggerNonUserCode, MethodImpl(MethodImplOptions.Synchronized)]
 			set
@@ -249,8 +242,7 @@ namespace XMLConverter
 			[DebuggerNonUserCode]
 			get
 			{
-				ComboBox result = this._ComboBox2;
-				return result;
+				return this._ComboBox2;
 			}
 			[DebuggerNonUserCode, MethodImpl(MethodImplOptions.Synchronized)]
 			set
@@ -264,8 +256,7 @@ namespace XMLConverter
 			[DebuggerNonUserCode]
 			get
 			{
-				NumericTextBox result = this._TextBox1;
-				return result;
+				return this._TextBox1;
 			}
 			[DebuggerNonUserCode, MethodImpl(MethodImplOptions.Synchronized)]
 			set
@@ -279,8 +270,7 @@ namespace XMLConverter
 			[DebuggerNonUserCode]
 			get
 			{
-				NumericTextBox result = this._TextBox2;
-				return result;
+				return this._TextBox2;
 			}
 			[DebuggerNonUserCode, MethodImpl(MethodImplOptions.Synchronized)]
 			set
@@ -294,8 +284,7 @@ namespace XMLConverter
 			[DebuggerNonUserCode]
 			get
 			{
-				Button result = this._btnClear;
-				return result;
+				return this._btnClear;
 			}
 			[DebuggerNonUserCode, MethodImpl(MethodImplOptions.Synchronized)]
 			set
